@@ -1,0 +1,333 @@
+Imports System.Runtime.InteropServices
+Imports System.Threading
+
+Imports ZeusServerMSGS
+
+Imports DraneVex.Globales
+
+Imports DraneVex.comunicaciones_con_server
+
+Partial Public Class InterfazUsuario
+    Inherits Form
+
+    Private Sub Tree_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles Tree.AfterSelect
+        ' While this flag is False, selecting a node changes nothing on screen.
+        If DraneVex.comunicaciones_con_server.actualizar_visualizacion_nemos = False Then Exit Sub
+        'paso las propiedades del nemo seleccionado al objeto que tiene los datos en pantalla
+
+        If Tree.SelectedNode IsNot Nothing _
+            AndAlso Nemos.ContainsKey(Split(Tree.SelectedNode.Text, " | ").Last) _
+            AndAlso Tree.SelectedNode.Name.Contains(Nemos(Split(Tree.SelectedNode.Text, " | ").Last).Group & "\" & Tree.SelectedNode.Text) Then
+            'estacion seleccionada
+            Estacion_seleccionada_editar = Split(Tree.SelectedNode.Text, " | ").Last
+
+            ' The first station selection after the flag is cleared only sets LoadWithForm and
+            ' does not load the form. Every later selection loads the station's Data into the
+            ' form.
+            If LoadWithForm Then
+                LoadFormWith(Nemos(Split(Tree.SelectedNode.Text, " | ").Last).Data)
+            Else
+                LoadWithForm = True
+            End If
+
+            If TabPropiedadesEstaciones.SelectedTab.Name = "TabPageEstadisticas" Then
+                If CInt(Val(TextBoxDiasEstadistica.Text)) > 0 Then
+                    ' The range runs from midnight N days ago until now. For example, with N = 3
+                    ' at 10:00 on the 15th, it covers the 12th at 00:00 to the 15th at 10:00. Val
+                    ' turns non-numeric text into 0, so no statistics are loaded.
+                    cargarEstadisticasEstacionSeleccionada(Split(Tree.SelectedNode.Text, " | ").Last, New Date(Now.Year, Now.Month, Now.Day, 0, 0, 0).AddDays(CInt(Val(TextBoxDiasEstadistica.Text)) * -1), Now)
+                End If
+            End If
+
+            ' Editing is enabled here first, so the two checks below can lock ZeusID again
+            ' afterwards.
+            EnableDisableEditStations(True)
+
+            If nombre_alias.Text = ZeusID.Text Then
+                'si no hay nombre de alias se deja editar
+                ZeusID.Enabled = False
+            End If
+
+            ' A ZeusID accepted by CheckZID always stays locked, even if the alias check above
+            ' left it enabled.
+            If Globales.CheckZID(ZeusID.Text) Then
+                'si es equipo trazabilidad, no dejo editar el ZeusID
+                ZeusID.Enabled = False
+            End If
+
+            ' Selecting an existing station ends new-station mode.
+            nueva_estacion = False
+
+
+        Else
+            ' Any node that is not a station clears the selection and turns off editing.
+            Estacion_seleccionada_editar = ""
+            Me.ComboModelo.SelectedIndex = -1
+            EnableDisableEditStations(False)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The channels request is sent only if the station request succeeds. The one-second sleep runs
+    ''' on the calling thread, and the cursor is reset only on success.
+    ''' </summary>
+    Public Sub SendStationComplete(ByRef stationID As String)
+        If SendCommand("CMD_GET_SingleNemos", stationID, General.Host, General.PortWrite) Then
+            Thread.Sleep(1000)
+            SendCommand("CMD_GET_SingleNemosChannels", stationID, General.Host, General.PortWrite)
+            Me.Cursor = Cursors.Default
+        End If
+    End Sub
+
+    Private Sub Tree_NodeClick(eventSender As Object, eventArgs As TreeNodeMouseClickEventArgs) Handles Tree.NodeMouseClick
+        If eventArgs.Button = MouseButtons.Left Then
+            ' The station key is the text after the last " | " in the node text.
+            Dim station_id As String = Split(eventArgs.Node.Text, " | ").Last
+            If Nemos.ContainsKey(station_id) Then
+                'updateo datos si tengo disponibles
+                Try
+                    ' Data is replaced by an empty record that keeps only ZeusID, Group, alias and
+                    ' Model, so no old values show while the server reply is pending. Any
+                    ' exception is swallowed and no request is sent.
+                    Dim station_data As TPNemos = NewEmptyNemos()
+                    station_data.ZeusID = Nemos(station_id).ZeusID
+                    station_data.Group = Nemos(station_id).Group
+                    station_data.nombre_alias = Nemos(station_id).nombre_alias
+                    station_data.Model = Nemos(station_id).Model
+                    Nemos(station_id).Data = station_data
+                    SendStationComplete(station_id)
+                Catch ex As Exception
+
+                End Try
+            End If
+        End If
+
+
+        If eventArgs.Button = MouseButtons.Right Then
+            Dim station_id As String = Split(eventArgs.Node.Text, " | ").Last
+            If Nemos.ContainsKey(station_id) Then
+                ' The menu is shown before the node is selected, and that selection raises
+                ' AfterSelect.
+                MenuContextualEstaciones.Show(Tree, eventArgs.Location)
+                Tree.SelectedNode = eventArgs.Node
+            End If
+        End If
+
+    End Sub
+    Private Function GetChannelsList(modelo As String) As List(Of Short)
+        ' Count how many of each channel type we have for the model
+        Dim num_digital_inputs = GetModelDigitalInputNum(modelo)
+        Dim num_digital_outputs = GetModelDigitalOutputNum(modelo)
+        Dim num_pulse_accumulators = GetModelFlowMeterInputNum(modelo)
+        Dim num_analog_inputs = GetModelAnalogInputNum(modelo)
+        Dim num_onewire_inputs = GetModelOWInputNum(modelo)
+        Dim num_math_inputs = GetModelMathInputNum(modelo)
+        Dim num_aux_inputs = GetModelAuxInputNum(modelo)
+        Dim num_modbus_inputs = GetModelModbusInputNum(modelo)
+
+        Dim tmp_num_inputs As Short = 0
+        Dim n As List(Of Short) = New List(Of Short)
+
+        ' The "Sumas" model only gets the pseudo connection channel, whatever its counts are.
+        If modelo = "Sumas" Then
+            n.Add(Channel_IDs.CHANNEL_PSEUDO_CNX)
+            Return n
+        End If
+
+        If num_analog_inputs > 0 Then
+            tmp_num_inputs = num_analog_inputs
+            If tmp_num_inputs > 4 Then tmp_num_inputs = 4
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_ANALOG_BASE + scan_index)
+            Next
+        End If
+
+        If num_digital_inputs > 0 Then
+            tmp_num_inputs = num_digital_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_DIGITAL_INPUTS_BASE + scan_index)
+            Next
+        End If
+        ' The second digital bank holds inputs 8 to 15. With exactly 8 inputs the count here is 0
+        ' and nothing is added. With 12 inputs it adds base+8 to base+11.
+        If num_digital_inputs > 7 Then
+            tmp_num_inputs = num_digital_inputs
+            If tmp_num_inputs > 16 Then tmp_num_inputs = 16
+            tmp_num_inputs = tmp_num_inputs - 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_DIGITAL_INPUTS_BASE + 8 + scan_index)
+            Next
+        End If
+
+        ' Each pulse accumulator adds both a flowmeter channel and a sap flowmeter channel, up to
+        ' 8 of each.
+        If (num_pulse_accumulators > 0) Then
+            tmp_num_inputs = num_pulse_accumulators
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_FLOWMETER_BASE + scan_index)
+            Next
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_SAPFLOWMETER_BASE + scan_index)
+            Next
+        End If
+
+        ' Every model except TCR120_ALIAS gets the fixed range from F0 to DISTANCE_ADD.
+        If modelo <> TCR120_ALIAS Then
+            For num = Channel_IDs.CHANNEL_F0 To Channel_IDs.CHANNEL_DISTANCE_ADD
+                n.Add(CType(num, Short))
+            Next
+        End If
+
+        If num_digital_outputs > 0 Then
+            tmp_num_inputs = num_digital_outputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_DIGITAL_ENABLED_OUTPUT_BASE + scan_index)
+            Next
+        End If
+
+        If num_aux_inputs > 0 Then
+            tmp_num_inputs = num_aux_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_AUX_BASE + scan_index)
+            Next
+        End If
+
+        If num_math_inputs > 0 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 4 Then tmp_num_inputs = 4
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_4_BASE + scan_index)
+            Next
+        End If
+        ' Math channels are split into banks of 4, up to 32. For example, 10 inputs give MATH_4 0
+        ' to 3, MATH_8 0 to 3 and MATH_12 0 to 1.
+        If num_math_inputs > 4 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            tmp_num_inputs = tmp_num_inputs - 4
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_8_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 8 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 12 Then tmp_num_inputs = 12
+            tmp_num_inputs = tmp_num_inputs - 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_12_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 12 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 16 Then tmp_num_inputs = 16
+            tmp_num_inputs = tmp_num_inputs - 12
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_16_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 16 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 20 Then tmp_num_inputs = 20
+            tmp_num_inputs = tmp_num_inputs - 16
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_20_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 20 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 24 Then tmp_num_inputs = 24
+            tmp_num_inputs = tmp_num_inputs - 20
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_24_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 24 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 28 Then tmp_num_inputs = 28
+            tmp_num_inputs = tmp_num_inputs - 24
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_28_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 28 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 32 Then tmp_num_inputs = 32
+            tmp_num_inputs = tmp_num_inputs - 28
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_32_BASE + scan_index)
+            Next
+        End If
+
+        If num_onewire_inputs > 0 Then
+            tmp_num_inputs = num_onewire_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_ONEWIRE_INPUT_0_BASE + scan_index)
+            Next
+        End If
+
+        If num_modbus_inputs > 0 Then
+            tmp_num_inputs = num_modbus_inputs
+            If tmp_num_inputs > 32 Then tmp_num_inputs = 32
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MODBUS_INPUT_0_BASE + scan_index)
+            Next
+
+        End If
+
+        ' Modbus inputs 33 to 128 go to a second base. For example, 40 inputs give 32 at INPUT_0
+        ' and 8 at INPUT_32.
+        If num_modbus_inputs > 32 Then
+            tmp_num_inputs = num_modbus_inputs
+            If tmp_num_inputs > 128 Then tmp_num_inputs = 128
+            tmp_num_inputs = tmp_num_inputs - 32
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MODBUS_INPUT_32_BASE + scan_index)
+            Next
+        End If
+
+        Return n
+    End Function
+    Private Sub LoadChannelsList(ByRef mylistbox As ListBox, Estacion As String, modelo As String)
+        mylistbox.Items.Clear()
+        Dim Nemo_aux As New TPNemos
+        ' Missing Data is created here with only the identity fields, and it stays stored in
+        ' Nemos.
+        If Nemos.ContainsKey(Estacion) Then
+            If IsNothing(Nemos(Estacion).Data) Then
+                Dim aux = NewEmptyNemos()
+                aux.ZeusID = Nemos(Estacion).ZeusID
+                aux.Group = Nemos(Estacion).Group
+                aux.nombre_alias = Nemos(Estacion).nombre_alias
+                aux.Model = Nemos(Estacion).Model
+                Nemos(Estacion).Data = aux
+            End If
+            Nemo_aux = Nemos(Estacion).Data
+        End If
+        ' Data is always set by the block above when the key exists, so this only checks for an
+        ' unknown station. In that case the list stays empty.
+        If Nemos.ContainsKey(Estacion) AndAlso Nemos(Estacion).Data Is Nothing = False Then
+            ' When channel 1 has id 1, the station's own channel data is taken as loaded.
+            ' Otherwise default channel names are used.
+            If Nemo_aux.Channels_configuration(1).id = 1 Then
+                'uso los datos de la estacion para mostrar los nombres
+                For Each cfg As Short In GetChannelsList(modelo)
+                    ' Channels_configuration is indexed by channel number, so it must cover every
+                    ' id that GetChannelsList returns.
+                    mylistbox.Items.Add(cfg & " - " & Nemo_aux.Channels_configuration(cfg).ID)
+                Next
+            Else
+                'uso una instancia creada sin estacion seleccionada
+                For Each cfg As Short In GetChannelsList(modelo)
+                    Dim ll As New ChannelConfigurationClass(cfg)
+                    mylistbox.Items.Add(cfg & " - " & ll.ID)
+                Next
+            End If
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class InterfazUsuario
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LabelDireccionZeusWebPublica As System.Windows.Forms.Label
+    Friend WithEvents LabelInformacionURLpublicaZeusWeb As System.Windows.Forms.LinkLabel
+    Friend WithEvents LabelInformacionIpPublica As System.Windows.Forms.Label
+    Friend WithEvents LabelInformacionURLprivadaZeusWeb As System.Windows.Forms.LinkLabel
+    Friend WithEvents PanelContenedorModemGSM As System.Windows.Forms.Panel
+    Friend WithEvents SubPanelContenedorModemGSM As System.Windows.Forms.Panel
+    Friend WithEvents PanelContenedorServidorEmail As System.Windows.Forms.Panel
+    Friend WithEvents SubPanelContenedorServidorEmail As System.Windows.Forms.Panel
+    Friend WithEvents PanelContenedorPasarelaSMS As System.Windows.Forms.Panel
+    Friend WithEvents SubPanelContenedorPasarelaSMS As System.Windows.Forms.Panel
+    Public WithEvents BtnConfiguracionServidorEmail As System.Windows.Forms.Button
+    Public WithEvents BtnConfiguracionPlataformaEnvioSMS As System.Windows.Forms.Button
+    Public WithEvents BtnConfiguracionModemGSM As System.Windows.Forms.Button
+    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+    Friend WithEvents ColumnaTipoProgresoEstaciones As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents ColumnaEstacionProgresoEstaciones As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ColumnaProgresoProgresoEstaciones As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents ImagenCargandoURLZeusWebPublica As System.Windows.Forms.PictureBox
+    Friend WithEvents FlowLayoutPanelTabPropiedadesEstaciones As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorPrincipal As System.Windows.Forms.Button
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorAccionesAutomaticas As System.Windows.Forms.Button
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorDigitales As System.Windows.Forms.Button
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorAnalogicas As System.Windows.Forms.Button
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorModbusExpansiones As System.Windows.Forms.Button
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorVistas As System.Windows.Forms.Button
+    Friend WithEvents TabPropiedadesEstaciones_TabPageSelectorSinoptico As System.Windows.Forms.Button
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents BtnMuestraSelectorTabs As System.Windows.Forms.Button
+    Friend WithEvents Panel15 As System.Windows.Forms.Panel
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents FlowLayoutPanelTabCanalesExpansion As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents TabCanalesExpansion_TabPageSelector1 As System.Windows.Forms.Button
+    Friend WithEvents TabCanalesExpansion_TabPageSelector2 As System.Windows.Forms.Button
+    Friend WithEvents TabCanalesExpansion_TabPageSelector3 As System.Windows.Forms.Button
+    Friend WithEvents TabCanalesExpansion_TabPageSelector4 As System.Windows.Forms.Button
+    Friend WithEvents Panel16 As System.Windows.Forms.Panel
+    Friend WithEvents Panel17 As System.Windows.Forms.Panel
+    Friend WithEvents Panel18 As System.Windows.Forms.Panel
+    Friend WithEvents StatusBarPanel5 As System.Windows.Forms.Label
+    Friend WithEvents StatusBarPanel1 As System.Windows.Forms.Label
+    Friend WithEvents StatusBarPanel4 As System.Windows.Forms.Label
+    Friend WithEvents StatusBarPanel2 As System.Windows.Forms.Label
+    Friend WithEvents StatusBarPanel3 As System.Windows.Forms.PictureBox
+    Friend WithEvents LogoRaltefen As System.Windows.Forms.PictureBox
+    Friend WithEvents FlowLayoutPanelContenedorBotonAvisos As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents BtnAlertas As System.Windows.Forms.Button
+    Friend WithEvents BtnAvisos As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,74 @@
+Partial Class InterfazUsuario
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPageMatematicos As System.Windows.Forms.TabPage
+#Region " Math "
+    Friend WithEvents PanelMatematicos4 As Windows.Forms.Panel
+    Public WithEvents _MATH_Name_12 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_13 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_12 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_13 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_14 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_15 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_14 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_15 As System.Windows.Forms.TextBox
+    Public WithEvents _LabelMath_12 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_13 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_14 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_15 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math12 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math13 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math14 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math15 As System.Windows.Forms.Label
+    Friend WithEvents PanelMatematicos3 As Windows.Forms.Panel
+    Public WithEvents _MATH_Name_8 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_9 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_8 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_9 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_10 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_11 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_10 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_11 As System.Windows.Forms.TextBox
+    Public WithEvents _LabelMath_8 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_9 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_10 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_11 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math8 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math9 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math10 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math11 As System.Windows.Forms.Label
+    Friend WithEvents PanelMatematicos2 As Windows.Forms.Panel
+    Public WithEvents _MATH_Name_4 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_5 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_4 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_5 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_6 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_7 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_6 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_7 As System.Windows.Forms.TextBox
+    Public WithEvents _LabelMath_4 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_5 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_6 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_7 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math4 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math5 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math6 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math7 As System.Windows.Forms.Label
+    Friend WithEvents PanelMatematicos1 As Windows.Forms.Panel
+    Public WithEvents _MATH_Name_0 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_1 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_0 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_1 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_2 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Name_3 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_2 As System.Windows.Forms.TextBox
+    Public WithEvents _MATH_Unit_3 As System.Windows.Forms.TextBox
+    Public WithEvents _LabelMath_0 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_1 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_2 As System.Windows.Forms.Label
+    Public WithEvents _LabelMath_3 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math0 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math1 As System.Windows.Forms.Label
+    Public WithEvents _LabelUnit_Math2 As System.Windows.Forms.Label
+#End Region
+End Class
