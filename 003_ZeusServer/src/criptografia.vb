@@ -1,0 +1,1 @@
+' Rutinas de credenciales que comparten ZeusServer y DraneVex. Se compila en los dos proyectos.
