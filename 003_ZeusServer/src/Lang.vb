@@ -4,6 +4,16 @@ Friend Module Lang
     Dim Diccionario_traducciones As Dictionary(Of String, String()) = New Dictionary(Of String, String())
     Public Idiom As New System.Collections.Generic.List(Of String)
     ''' <summary>
+    ''' Códigos de idioma de LangSel, en el orden de las columnas de lang_pack.txt (el 1 es la clave).
+    ''' </summary>
+    Public Enum Language As Short
+        Español = 1
+        Inglés = 2
+        Francés = 3
+        Portugués = 4
+        Chino = 5
+    End Enum
+    ''' <summary>
     ''' Only lines that start with "{" are loaded; every other line of lang_pack.txt is ignored.
     ''' </summary>
     Public Function Init() As Boolean
