@@ -55,8 +55,12 @@ Module Utils
         Dim TokenHandle As IntPtr
 
         ' Logon provider 0 selects the system default provider.
-        LogonUser(Username, Domain, Password, LogonType.LOGON32_LOGON_INTERACTIVE, 0, TokenHandle)
-        CloseHandle(TokenHandle)
+        Try
+            LogonUser(Username, Domain, Password, LogonType.LOGON32_LOGON_INTERACTIVE, 0, TokenHandle)
+            CloseHandle(TokenHandle)
+        Catch ex As DllNotFoundException
+            ' Sin advapi32 (fuera de Windows) no hay inicio de sesión de Windows: la clave no vale.
+        End Try
 
         If TokenHandle.ToInt32 <> 0 Then
             IsValid = True
@@ -102,14 +106,14 @@ Module Utils
     Public Function KillProcess(ProccessName As String) As Boolean
         Dim ResultBool As Boolean = False
 
-        If Process.GetProcessesByName(ProccessName).Count > 0 Then
-            Dim proc As Process = Process.GetProcessesByName(ProccessName)(0)
+        If BuscarProcesos.ProcesosPorNombre(ProccessName).Count > 0 Then
+            Dim proc As Process = BuscarProcesos.ProcesosPorNombre(ProccessName)(0)
 
             Try
                 proc.Kill()
                 ' Blocks, checking once a second, until no process of that name is found; there is
                 ' no timeout.
-                While Process.GetProcessesByName(ProccessName).Count > 0
+                While BuscarProcesos.ProcesosPorNombre(ProccessName).Count > 0
                     Thread.Sleep(1000)
                 End While
                 ResultBool = True

@@ -59,14 +59,18 @@ Module PrincipalConsole
 
     Public Sub main()
 
-        ' UserInteractive is False when the Service Control Manager starts the process.
-        If Environment.UserInteractive Then
+        ' UserInteractive is False when the Service Control Manager starts the process. Under Mono it
+        ' is always False, so a start under Mono is taken as a manual start.
+        If Environment.UserInteractive OrElse Type.GetType("Mono.Runtime") IsNot Nothing Then
 
             'Ejecuccion manual, la consola lo tenemos que ocultar nosotros porque en modo consola no se oculta solo
             RunAsService = False
 
-            'Ocultamos la ventana de Consola
-            ShowWindow(GetConsoleWindow, SW_HIDE)
+            'Ocultamos la ventana de Consola (user32/kernel32 no existen fuera de Windows)
+            Try
+                ShowWindow(GetConsoleWindow, SW_HIDE)
+            Catch ex As DllNotFoundException
+            End Try
 
             'Ejecutamos las cargas del proyecto
             myStart()
@@ -90,7 +94,7 @@ Module PrincipalConsole
 
         Public Sub New()
             ' Declare name of the event log.
-            ServiceName = Me.ServiceName
+            Me.ServiceName = PrincipalConsole.ServiceName
 
             ' Set service primary attributes, member variables 
             Me.CanStop = True
@@ -170,14 +174,14 @@ Module PrincipalConsole
     End Sub
 
     Private Sub reiniciar_proceso_zeus_server()
-        If Process.GetProcessesByName("ZeusServer").Count > 0 Then
-            Dim myProcess As Process = Process.GetProcessesByName("ZeusServer")(0)
+        If BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0 Then
+            Dim myProcess As Process = BuscarProcesos.ProcesosPorNombre("ZeusServer")(0)
             Try
                 myProcess.Kill()
 
                 ' This waits in 10 second steps until no process of that name remains. If Kill
                 ' throws, the wait is skipped, and a new copy is still started.
-                While Process.GetProcessesByName("ZeusServer").Count > 0
+                While BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0
                     'esperar 10 sec a que mueran para volver a lanzar
                     System.Threading.Thread.Sleep(10000)
                 End While
@@ -229,8 +233,8 @@ Module PrincipalConsole
                 End Try
 
                 'ok, detenido. matamos proceso (si existiera), por si acaso de seguridad.
-                If Process.GetProcessesByName("ZeusServer").Count > 0 Then
-                    Dim myProcess As Process = Process.GetProcessesByName("ZeusServer")(0)
+                If BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0 Then
+                    Dim myProcess As Process = BuscarProcesos.ProcesosPorNombre("ZeusServer")(0)
                     Try
 
                         Try
@@ -240,7 +244,7 @@ Module PrincipalConsole
 
                         myProcess.Kill()
 
-                        While Process.GetProcessesByName("ZeusServer").Count > 0
+                        While BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0
                             'esperar 1 seg a que mueran para volver a lanzar
                             System.Threading.Thread.Sleep(1000)
                         End While

@@ -1,0 +1,129 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' Ejecuta InstallUtils.exe bajo Mono como lo haría un usuario, con HOME en una carpeta temporal:
+''' el registro de Mono (~/.mono/registry) y la carpeta de datos quedan dentro de ella. Necesita
+''' una pantalla (xvfb-run) y, para "-a", xdotool para aceptar el mensaje de error. "-u" detiene los
+''' procesos de Zeus de este usuario, así que las pruebas que los arrancan no van en paralelo.
+''' </summary>
+<Collection("Procesos Zeus")>
+Public Class InstallUtilsTests
+
+    Private Const LlaveRun As String = "software/microsoft/windows/currentversion/run"
+    Private Const LlaveZeus As String = "software/vb and vba program settings/raltefen/zeus"
+
+    <Fact>
+    Public Sub Instalar_ArrancaWatchdogYEscribeRun_Desinstalar_LoDetieneYBorraRun()
+        ' "-u" detiene por nombre todos los procesos de Zeus del usuario: no se prueba con otros en marcha.
+        Assert.True({"ZeusServer.exe", "DraneVex.exe"}.All(Function(p) Ayudas.ProcesoDe(p, 0) Is Nothing), "Hay procesos de Zeus en marcha")
+        Dim carpeta As String = Ayudas.CarpetaConProgramas()
+        Try
+            Assert.True(Ayudas.Ejecutar("InstallUtils.exe", "-i", carpeta).WaitForExit(20000))
+            Dim run As Dictionary(Of String, String) = Ayudas.LeerValores(carpeta, LlaveRun)
+            Assert.Equal(carpeta & "\ZeusServer.exe", run("Zeus Server"))
+            Assert.Equal(carpeta & "\DraneVex.exe", run("Zeus UI"))
+            Assert.NotNull(Ayudas.ProcesoDe(carpeta & "\WatchDogZeusServer.exe", 5000))
+
+            Assert.True(Ayudas.Ejecutar("InstallUtils.exe", "-u", carpeta).WaitForExit(20000))
+            Assert.Empty(Ayudas.LeerValores(carpeta, LlaveRun))
+            Assert.Null(Ayudas.ProcesoDe(carpeta & "\WatchDogZeusServer.exe", 0))
+        Finally
+            Ayudas.Limpiar(carpeta)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CambiarModo_SinInicioDeSesionWindows_VuelveAlModoAnteriorYGuardaMensaje()
+        Dim carpeta As String = Ayudas.CarpetaConProgramas()
+        Try
+            ' Como hace DraneVex: guarda el modo pedido y llama a "-a <clave>".
+            Ayudas.EscribirValores(carpeta, LlaveZeus, New Dictionary(Of String, String) From {{"ZeusExecution", "Service"}})
+            Dim cambio As Process = Ayudas.Ejecutar("InstallUtils.exe", "-a clave", carpeta)
+            Dim aceptar As Process = Process.Start("xdotool", "search --sync --name ""Credentials error|Low user permissions"" key --window %1 Return")
+            Dim termino As Boolean = cambio.WaitForExit(20000)
+            If Not aceptar.HasExited Then aceptar.Kill()
+            Assert.True(termino)
+            Dim zeus As Dictionary(Of String, String) = Ayudas.LeerValores(carpeta, LlaveZeus)
+            Assert.Equal("Application", zeus("ZeusExecution"))
+            Assert.Equal("", zeus("MsgChangeZeusExecution"))
+        Finally
+            Ayudas.Limpiar(carpeta)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpcionDesconocida_CierraSinTocarNada()
+        Dim carpeta As String = Ayudas.CarpetaConProgramas()
+        Try
+            Assert.True(Ayudas.Ejecutar("InstallUtils.exe", "-x", carpeta).WaitForExit(20000))
+            Assert.False(Directory.Exists(Path.Combine(carpeta, ".mono", "registry", "CurrentUser", "software")))
+        Finally
+            Ayudas.Limpiar(carpeta)
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>
+''' Carpeta temporal con copias de los programas (hace de carpeta de instalación y de HOME), su
+''' arranque bajo Mono y la lectura de los archivos del registro de Mono.
+''' </summary>
+Public Module Ayudas
+
+    Public Function CarpetaConProgramas() As String
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(carpeta)
+        For Each programa As String In {"InstallUtils.exe", "WatchDogZeusServer.exe"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, programa), Path.Combine(carpeta, programa))
+        Next
+        Return carpeta
+    End Function
+
+    Public Function Ejecutar(programa As String, argumentos As String, carpeta As String) As Process
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(carpeta, programa) & """ " & argumentos) With {
+            .UseShellExecute = False, .WorkingDirectory = carpeta}
+        info.EnvironmentVariables("HOME") = carpeta
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(info)
+    End Function
+
+    Public Function LeerValores(carpeta As String, llave As String) As Dictionary(Of String, String)
+        Dim archivo As String = Path.Combine(carpeta, ".mono/registry/CurrentUser", llave, "values.xml")
+        If Not File.Exists(archivo) Then Return New Dictionary(Of String, String)
+        Return XDocument.Load(archivo).Root.Elements("value").ToDictionary(Function(v) v.Attribute("name").Value, Function(v) v.Value)
+    End Function
+
+    Public Sub EscribirValores(carpeta As String, llave As String, valores As Dictionary(Of String, String))
+        Dim archivo As String = Path.Combine(carpeta, ".mono/registry/CurrentUser", llave, "values.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(archivo))
+        Call New XElement("values", valores.Select(Function(v) New XElement("value", New XAttribute("name", v.Key), New XAttribute("type", "string"), v.Value))).Save(archivo)
+    End Sub
+
+    ''' <summary>
+    ''' El proceso cuya línea de órdenes lleva un programa que acaba así, esperando hasta espera ms.
+    ''' </summary>
+    Public Function ProcesoDe(programa As String, espera As Integer) As Process
+        Dim limite As Date = Now.AddMilliseconds(espera)
+        Do
+            For Each carpeta As String In Directory.GetDirectories("/proc")
+                Try
+                    If File.ReadAllText(carpeta & "/cmdline").Split(ChrW(0)).Any(Function(a) a.EndsWith(programa)) Then Return Process.GetProcessById(CInt(Path.GetFileName(carpeta)))
+                Catch ex As Exception
+                End Try
+            Next
+            Threading.Thread.Sleep(200)
+        Loop While Now < limite
+        Return Nothing
+    End Function
+
+    Public Sub Limpiar(carpeta As String)
+        Dim resto As Process = ProcesoDe(carpeta & "\WatchDogZeusServer.exe", 0)
+        If resto IsNot Nothing Then resto.Kill()
+        Try
+            Directory.Delete(carpeta, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+End Module
