@@ -731,7 +731,7 @@ Module APIRest
 
                 Try
                     For Each station In InstanciaCommsServer.colas_comandos_enviar_estaciones
-                        For Each command In station.Value
+                        For Each command As CommsServerClass.DatosComandoEstacion In station.Value
                             If command.Usuario = userName AndAlso Not command.NoEsperarRespuesta Then
                                 pendingMessagesJSON.Add(New KeyValue(station.Key, command.Comando))
                             End If

@@ -19,7 +19,7 @@ Partial Public Module GeneralConsole
         If RunAsService = False Then
 
             watchdog_path = My.Application.Info.DirectoryPath & "\WatchDogZeusServer.exe"
-            If Process.GetProcessesByName("WatchDogZeusServer").Length = 0 Then
+            If BuscarProcesos.ProcesosPorNombre("WatchDogZeusServer").Length = 0 Then
                 'Lanzo el watchdog
                 Try
                     If File.Exists(watchdog_path) Then
@@ -31,7 +31,7 @@ Partial Public Module GeneralConsole
             End If
 
             Dim ui_path As String = My.Application.Info.DirectoryPath & "\DraneVex.exe"
-            If Process.GetProcessesByName("DraneVex").Length = 0 Then
+            If BuscarProcesos.ProcesosPorNombre("DraneVex").Length = 0 Then
                 'Lanzo la UI
                 Try
                     If File.Exists(ui_path) Then

@@ -406,7 +406,7 @@ Partial Public Module GeneralConsole
     Public Class Service
         Inherits ServiceProcess.ServiceBase
         Public Sub New()
-            Me.ServiceName = ServiceName
+            Me.ServiceName = GeneralConsole.ServiceName
             Me.CanStop = True
             Me.CanPauseAndContinue = False
             Me.AutoLog = False

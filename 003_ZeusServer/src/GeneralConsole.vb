@@ -66,6 +66,7 @@ Partial Public Module GeneralConsole
     End Function
 
     Private Sub myStart()
+        InstanciaCommsServer = New CommsServerClass
         StartZeus()
     End Sub
 
@@ -76,7 +77,8 @@ Partial Public Module GeneralConsole
     'El punto de entrada de la Aplicación
     <STAThread>
     Public Sub main()
-        If Not Environment.UserInteractive Then
+        ' Under Mono UserInteractive is always False, so a plain start under Mono takes the desktop branch.
+        If Not Environment.UserInteractive AndAlso Type.GetType("Mono.Runtime") Is Nothing Then
             ' Usuario no interactivo, ejecutar como servicio
             RunAsService = True
             ' ServiceBase.Run blocks until the service is stopped.
@@ -87,9 +89,13 @@ Partial Public Module GeneralConsole
         Else
             ' Usuario interactivo, ejecutar como aplicacion de escritorio normal
             RunAsService = False
-            Dim hWnd As IntPtr = GetConsoleWindow()
-            ' Hides the console window so the desktop process runs with no visible console.
-            ShowWindow(hWnd, SW_HIDE)
+            Try
+                Dim hWnd As IntPtr = GetConsoleWindow()
+                ' Hides the console window so the desktop process runs with no visible console.
+                ShowWindow(hWnd, SW_HIDE)
+            Catch ex As DllNotFoundException
+                ' Without user32/kernel32 (Mono on Linux) there is no console window to hide.
+            End Try
             myStart()
         End If
     End Sub

@@ -124,7 +124,7 @@ Partial Module Informes
                 Dim CanalesSuma(0) As Short
                 CanalesSuma(0) = 0
 
-                Dim Resultado As bd.valores_devueltos_funcion_bd = Await bd.abrir_historicos(BaseDatos, bd.LecturaEscritura.Lectura, Estacion, bd.MetodoOrdenacionBD.Ascendente, "", "", "", "", CanalesSuma.Select(Function(x) CStr(x)).ToList, Consulta, True, "", "00:00:00", 0).ConfigureAwait(False)
+                Dim Resultado As bd.valores_devueltos_funcion_bd = Await bd.abrir_historicos(BaseDatos, bd.LecturaEscritura.Lectura, Estacion, bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", CanalesSuma.Select(Function(x) CStr(x)).ToList, Consulta, True, "", "00:00:00", 0).ConfigureAwait(False)
                 BaseDatos = Resultado.base_datos
 
                 ' The loop reads the current row before advancing, so it is entered only when
@@ -296,7 +296,7 @@ Partial Module Informes
             Dim BaseDatosInforme As Object = bd.nueva_variable_bd(Nothing)
             dsInforme.Tables("Informe").BeginLoadData()
 
-            Dim ResultadoInforme As bd.valores_devueltos_funcion_bd = Await bd.abrir_historicos(BaseDatosInforme, bd.LecturaEscritura.Lectura, Estacion, bd.MetodoOrdenacionBD.Ascendente, "", "", "", "", Canales.Select(Function(x) CStr(x)).ToList, ConsultaInforme, True, "", "00:00:00", 0).ConfigureAwait(False)
+            Dim ResultadoInforme As bd.valores_devueltos_funcion_bd = Await bd.abrir_historicos(BaseDatosInforme, bd.LecturaEscritura.Lectura, Estacion, bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", Canales.Select(Function(x) CStr(x)).ToList, ConsultaInforme, True, "", "00:00:00", 0).ConfigureAwait(False)
             BaseDatosInforme = ResultadoInforme.base_datos
 
             If ResultadoInforme.hay_resultados Then

@@ -54,7 +54,7 @@ Partial Module Informes
       Dim logoCell As New PdfPCell
       ' White text on a white background, so this cell only reserves vertical space below the
       ' logo.
-      logoCell.Phrase = New Phrase("report" & vbCrLf & vbCrLf, New Font(Font.FontFamily.HELVETICA, 12, Font.NORMAL, BaseColor.WHITE))
+      logoCell.Phrase = New Phrase("report" & vbCrLf & vbCrLf, New Font(Font.HELVETICA, 12, Font.NORMAL, BaseColor.WHITE))
       logoCell.BackgroundColor = BaseColor.WHITE
 
       logoCell.BorderWidthBottom = 0
@@ -97,16 +97,16 @@ Partial Module Informes
       Dim factor As Single = 0.4
       ' Each channel is raised by 0.4*255 = 102, capped at 255, then averaged with LIGHT_GRAY. For
       ' example, G 64 gives min(255,166) = 166, and (166+192)/2 = 179.
-      Dim LightHeaderColor = New BaseColor((CInt(Math.Min(255, header_background.R + 255 * factor)) + BaseColor.LIGHT_GRAY.R) / 2,
-                                           (CInt(Math.Min(255, header_background.G + 255 * factor)) + BaseColor.LIGHT_GRAY.G) / 2,
-                                           (CInt(Math.Min(255, header_background.B + 255 * factor)) + BaseColor.LIGHT_GRAY.B) / 2)
+      Dim LightHeaderColor = New BaseColor((CInt(Math.Min(255, header_background.R + 255 * factor)) + BaseColor.LightGray.R) \ 2,
+                                           (CInt(Math.Min(255, header_background.G + 255 * factor)) + BaseColor.LightGray.G) \ 2,
+                                           (CInt(Math.Min(255, header_background.B + 255 * factor)) + BaseColor.LightGray.B) \ 2)
       ' Same lightening, but averaged with GRAY for the table borders. For example, G 64 gives
       ' (166+128)/2 = 147.
-      Dim BorderDarkColor = New BaseColor((CInt(Math.Min(255, header_background.R + 255 * factor)) + iTextSharp.text.BaseColor.GRAY.R) / 2,
-                          (CInt(Math.Min(255, header_background.G + 255 * factor)) + iTextSharp.text.BaseColor.GRAY.G) / 2,
-                           (CInt(Math.Min(255, header_background.B + 255 * factor)) + iTextSharp.text.BaseColor.GRAY.B) / 2)
+      Dim BorderDarkColor = New BaseColor((CInt(Math.Min(255, header_background.R + 255 * factor)) + iTextSharp.text.BaseColor.GRAY.R) \ 2,
+                          (CInt(Math.Min(255, header_background.G + 255 * factor)) + iTextSharp.text.BaseColor.GRAY.G) \ 2,
+                           (CInt(Math.Min(255, header_background.B + 255 * factor)) + iTextSharp.text.BaseColor.GRAY.B) \ 2)
 
-      colorBarCell.Phrase = New Phrase(titulo_informe, New Font(Font.FontFamily.HELVETICA, 10, Font.BOLD, New BaseColor(255, 255, 255)))
+      colorBarCell.Phrase = New Phrase(titulo_informe, New Font(Font.HELVETICA, 10, Font.BOLD, New BaseColor(255, 255, 255)))
       colorBarCell.Border = 0
       colorBarCell.CellEvent = New CellRoundRectangle(header_background)
       colorBarCell.PaddingTop = 5
@@ -137,7 +137,7 @@ Partial Module Informes
 
       Dim textCell As New PdfPCell
 
-      textCell.Phrase = New Phrase(contenido_cabecera & vbCrLf & avisos_cabecera & vbCrLf & vbCrLf, New Font(Font.FontFamily.HELVETICA, 8.5))
+      textCell.Phrase = New Phrase(contenido_cabecera & vbCrLf & avisos_cabecera & vbCrLf & vbCrLf, New Font(Font.HELVETICA, 8.5))
 
       textCell.BorderWidthBottom = 0
       textCell.BorderWidthLeft = 0
@@ -159,10 +159,10 @@ Partial Module Informes
          Dim table As New PdfPTable(columnas(0).Split(sepCharCSV).Count)
          table.WidthPercentage = 100
 
-         Dim FontTable As New Font(iTextSharp.text.Font.FontFamily.HELVETICA, 6)
-         Dim FontTableRed As New Font(iTextSharp.text.Font.FontFamily.HELVETICA, 6, Font.NORMAL, BaseColor.RED)
-         Dim FontTableBody As New Font(iTextSharp.text.Font.FontFamily.HELVETICA, 8)
-         Dim FontTotales As New Font(iTextSharp.text.Font.FontFamily.HELVETICA, 7, iTextSharp.text.Font.BOLD)
+         Dim FontTable As New Font(iTextSharp.text.Font.HELVETICA, 6)
+         Dim FontTableRed As New Font(iTextSharp.text.Font.HELVETICA, 6, Font.NORMAL, BaseColor.RED)
+         Dim FontTableBody As New Font(iTextSharp.text.Font.HELVETICA, 8)
+         Dim FontTotales As New Font(iTextSharp.text.Font.HELVETICA, 7, iTextSharp.text.Font.BOLD)
          Dim encabezado As Boolean = True
          Dim primeraFila As Boolean = True
          Dim backgroundFila As Boolean = False
@@ -281,7 +281,7 @@ Partial Module Informes
 
          Dim newCell As New PdfPCell
 
-         newCell.Phrase = New Phrase(Lang.Translate("No hay registros", CodigoIdioma), New Font(Font.FontFamily.HELVETICA, 10))
+         newCell.Phrase = New Phrase(Lang.Translate("No hay registros", CodigoIdioma), New Font(Font.HELVETICA, 10))
          newCell.BorderWidthBottom = 0
          newCell.BorderWidthLeft = 0
          newCell.BorderWidthTop = 0

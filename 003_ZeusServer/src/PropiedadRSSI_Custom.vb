@@ -411,7 +411,7 @@ Public Class PropiedadRSSI
         ' The order matters. Setting Tag_ID first registers "_propiedad_RSSI" in m_valor with 0,
         ' and only then is the initial reading of 32 written.
         Me.Tag_ID = "_propiedad_RSSI"
-        Me.Item("_propiedad_RSSI") = 32
+        Me("_propiedad_RSSI") = 32
     End Sub
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -431,15 +431,15 @@ Public Class PropiedadRSSI
             ' The reading maps to icons as follows: 7 or less gives icon 1, 8–9 gives icon 2,
             ' 10–11 gives icon 3, 12–14 gives icon 4, and 15 or more gives icon 5. For example,
             ' the constructor's 32 selects imagen_cobertura_5.
-            If Me.Item("_propiedad_RSSI") <= 7 Then
+            If Me("_propiedad_RSSI") <= 7 Then
                 imagen_usar = Me.imagen_cobertura_1
-            ElseIf Me.Item("_propiedad_RSSI") >= 8 AndAlso Me.Item("_propiedad_RSSI") <= 9 Then
+            ElseIf Me("_propiedad_RSSI") >= 8 AndAlso Me("_propiedad_RSSI") <= 9 Then
                 imagen_usar = Me.imagen_cobertura_2
-            ElseIf Me.Item("_propiedad_RSSI") >= 10 AndAlso Me.Item("_propiedad_RSSI") <= 11 Then
+            ElseIf Me("_propiedad_RSSI") >= 10 AndAlso Me("_propiedad_RSSI") <= 11 Then
                 imagen_usar = Me.imagen_cobertura_3
-            ElseIf Me.Item("_propiedad_RSSI") >= 12 AndAlso Me.Item("_propiedad_RSSI") <= 14 Then
+            ElseIf Me("_propiedad_RSSI") >= 12 AndAlso Me("_propiedad_RSSI") <= 14 Then
                 imagen_usar = Me.imagen_cobertura_4
-            ElseIf Me.Item("_propiedad_RSSI") >= 15 Then
+            ElseIf Me("_propiedad_RSSI") >= 15 Then
                 imagen_usar = Me.imagen_cobertura_5
             End If
 
@@ -449,7 +449,7 @@ Public Class PropiedadRSSI
             ' This is the height of the image and the text as one block, used to centre both
             ' vertically. With a client height of 100 and a block of 40, the image top is 50 - 20
             ' = 30 and the text starts at 30 + image height + 3.
-            altura_del_texto = Me.graphics.MeasureString("RSSI:" & Me.Item("_propiedad_RSSI"), fuente_texto).Height + imagen_usar.Height
+            altura_del_texto = Me.graphics.MeasureString("RSSI:" & Me("_propiedad_RSSI"), fuente_texto).Height + imagen_usar.Height
 
             brush_fondo = New SolidBrush(Me.color_fondo)
             ' The background is filled with a 1 px inset on every side, leaving the outer pixel
@@ -479,8 +479,8 @@ Public Class PropiedadRSSI
             Me.graphics.DrawImage(imagen_usar, Me.ClientRectangle.Width \ 2 - imagen_usar.Width \ 2, CSng(Me.ClientRectangle.Height \ 2 - altura_del_texto \ 2), imagen_usar.Width, imagen_usar.Height)
             ' The text is centred on its own measured width. The integer division "\" puts the
             ' image and the text on whole-pixel offsets.
-            Me.graphics.DrawString("RSSI:" & Me.Item("_propiedad_RSSI"), fuente_texto, brush_texto, _
-                                    CSng(Me.ClientRectangle.Width \ 2 - Me.graphics.MeasureString("RSSI:" & Me.Item("_propiedad_RSSI"), fuente_texto).Width \ 2), Me.ClientRectangle.Height \ 2 - altura_del_texto \ 2 + imagen_usar.Height + 3)
+            Me.graphics.DrawString("RSSI:" & Me("_propiedad_RSSI"), fuente_texto, brush_texto, _
+                                    CSng(Me.ClientRectangle.Width \ 2 - Me.graphics.MeasureString("RSSI:" & Me("_propiedad_RSSI"), fuente_texto).Width \ 2), Me.ClientRectangle.Height \ 2 - altura_del_texto \ 2 + imagen_usar.Height + 3)
 
             fuente_texto.Dispose()
 

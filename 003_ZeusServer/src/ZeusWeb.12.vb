@@ -10,7 +10,6 @@ Imports CommsServerClass
 Partial Module ZeusWeb
 
 
-    Private Const passFirmaTokensWeb = "TOKEN_SIGNING_SECRET_PLACEHOLDER"                                     ' pass para meter en el JWT el HmacSHA256  que firmará todo el JWT
 
 
     Private Function obtener_diccionario_canales_estaciones_dashboard(ByVal nombre_usuario As String, ByVal idioma As Short, ByRef lista_estaciones_en_la_que_fijarse_para_comprobar_fecha_ultima_conexion As List(Of String)) As Dictionary(Of String, List(Of String))
@@ -387,7 +386,7 @@ Partial Module ZeusWeb
         If String.IsNullOrWhiteSpace(Data_Str) = False Then  ' if no hay nada que encriptar y devolver, servidor caido o la web no ha hecho bien la request
             Dim AES As System.Security.Cryptography.Aes = APIRest.CreateAESKeys
             Try
-                AES = APIRest.GetAESKey("AES_KEY_ID_PLACEHOLDER", Globales.EncryptStringLegacy("AES_SECRET_PLACEHOLDER"))
+                AES = APIRest.GetAESKey("AES_KEY_ID_PLACEHOLDER", EncryptStringLegacy("AES_SECRET_PLACEHOLDER"))
                 Encrypted_Data_Str = Convert.ToBase64String(AES.IV) & Convert.ToBase64String(APIRest.EncryptStringToBytes_Aes(Data_Str, AES.Key, AES.IV))
 
                 Encrypted_Data_Str = System.Web.HttpUtility.UrlEncode(Encrypted_Data_Str, System.Text.Encoding.UTF8)

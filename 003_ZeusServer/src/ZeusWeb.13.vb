@@ -4,7 +4,6 @@ Imports Newtonsoft.Json
 
 Partial Module ZeusWeb
 
-    Const passFirmaTokensWeb = "<TOKEN_SIGNING_SECRET>"
 
 
     Public Class PropiedadesSinopticoWeb
@@ -43,7 +42,7 @@ Partial Module ZeusWeb
         End If
 
         Try
-            hashtocheck = APIRest.DecryptStringFromBytes_Aes(Convert.FromBase64String(pseudohash), APIRest.GetAESKey("<AES_KEY_PART_1>", Globales.EncryptStringLegacy("<AES_KEY_PART_2>")).Key, Convert.FromBase64String(creation_time_str))
+            hashtocheck = APIRest.DecryptStringFromBytes_Aes(Convert.FromBase64String(pseudohash), APIRest.GetAESKey("<AES_KEY_PART_1>", EncryptStringLegacy("<AES_KEY_PART_2>")).Key, Convert.FromBase64String(creation_time_str))
         Catch ex As Exception
             'no es un token válido
             Return Nothing

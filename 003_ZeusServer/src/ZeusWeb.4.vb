@@ -1,6 +1,5 @@
 Partial Module ZeusWeb
 
-    Private Const passFirmaTokensWeb = "PLACEHOLDER_TOKEN_SIGNING_KEY"
 
     Public Function DevolverPaginaContenidoIframeUrlExternaOpdfInforme(ByRef parametros_get As Dictionary(Of String, String), ByRef cookies As Dictionary(Of String, String)) As String
         Dim cadena_html As New Text.StringBuilder

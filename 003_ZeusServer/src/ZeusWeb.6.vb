@@ -6,7 +6,7 @@ Imports MySqlConnector
 Imports System.IO
 Imports Newtonsoft.Json
 
-Module ZeusWeb
+Partial Module ZeusWeb
 #Region "DIGITALZEUSPLAN"
     ''' <summary>
     ''' Renders one dashboard element as HTML, branching on its exact runtime type, so a subclass of

@@ -71,6 +71,75 @@ Partial Module bd
         End Select
     End Function
 
+    ' Avanza a la fila siguiente del lector abierto por abrir_historicos, abrir_sms, abrir_estadisticas...
+    Public Async Function fila_siguiente_bd(ByVal base_datos As Object) As Threading.Tasks.Task(Of valores_devueltos_funcion_bd)
+        Select Case MyDBMS
+            Case tipo_DBMS.MySQL
+                Return Await bd_mysql.fila_siguiente_bd_MySQL(CType(base_datos, bd_mysql.BaseDatos_MySQL)).ConfigureAwait(False)
+            Case tipo_DBMS.SQLServer
+                Return Await bd_sqlserver.fila_siguiente_bd_SQLServer(CType(base_datos, bd_sqlserver.BaseDatos_SQLServer)).ConfigureAwait(False)
+            Case tipo_DBMS.SQLite
+                Return Await bd_sqlite.fila_siguiente_bd_SQLite(CType(base_datos, bd_sqlite.BaseDatos_SQLite)).ConfigureAwait(False)
+            Case Else
+                Dim resultado As valores_devueltos_funcion_bd
+                resultado.base_datos = base_datos
+                resultado.hay_resultados = False
+                resultado.acceso_bd_correcto = False
+                Return resultado
+        End Select
+    End Function
+
+    Public Async Function add_historico_bd(ByVal base_datos As Object, ByVal Estacion As String, ByVal fecha As Date, ByVal Motivo As Short, ByVal Canal As Short, ByVal Dato As Double, Optional hacer_reintentos As Boolean = True) As Threading.Tasks.Task(Of valores_devueltos_funcion_bd)
+        Select Case MyDBMS
+            Case tipo_DBMS.MySQL
+                Return Await bd_mysql.add_historico_bd_MySQL(CType(base_datos, bd_mysql.BaseDatos_MySQL), Estacion, fecha, Motivo, Canal, Dato, hacer_reintentos).ConfigureAwait(False)
+            Case tipo_DBMS.SQLServer
+                Return Await bd_sqlserver.add_historico_bd_SQLServer(CType(base_datos, bd_sqlserver.BaseDatos_SQLServer), Estacion, fecha, Motivo, Canal, Dato, hacer_reintentos).ConfigureAwait(False)
+            Case tipo_DBMS.SQLite
+                Return Await bd_sqlite.add_historico_bd_SQLite(CType(base_datos, bd_sqlite.BaseDatos_SQLite), Estacion, fecha, Motivo, Canal, Dato, hacer_reintentos).ConfigureAwait(False)
+            Case Else
+                Dim resultado As valores_devueltos_funcion_bd
+                resultado.base_datos = base_datos
+                resultado.hay_resultados = False
+                resultado.acceso_bd_correcto = False
+                Return resultado
+        End Select
+    End Function
+
+    Public Async Function add_sms_bd(ByVal base_datos As Object, ByVal Numero As String, ByVal Dato As String) As Threading.Tasks.Task(Of valores_devueltos_funcion_bd)
+        Select Case MyDBMS
+            Case tipo_DBMS.MySQL
+                Return Await bd_mysql.add_sms_bd_MySQL(CType(base_datos, bd_mysql.BaseDatos_MySQL), Numero, Dato).ConfigureAwait(False)
+            Case tipo_DBMS.SQLServer
+                Return Await bd_sqlserver.add_sms_bd_SQLServer(CType(base_datos, bd_sqlserver.BaseDatos_SQLServer), Numero, Dato).ConfigureAwait(False)
+            Case tipo_DBMS.SQLite
+                Return Await bd_sqlite.add_sms_bd_SQLite(CType(base_datos, bd_sqlite.BaseDatos_SQLite), Numero, Dato).ConfigureAwait(False)
+            Case Else
+                Dim resultado As valores_devueltos_funcion_bd
+                resultado.base_datos = base_datos
+                resultado.hay_resultados = False
+                resultado.acceso_bd_correcto = False
+                Return resultado
+        End Select
+    End Function
+
+    Public Async Function add_estadistica_bd(ByVal base_datos As Object, ByVal Estacion As String, ByVal fecha As Date, ByVal num_historicos As Integer, ByVal num_alarmas As Integer, ByVal num_bytes_enviados As Integer, ByVal num_bytes_recibidos As Integer, ByVal nueva_conexion As Boolean, ByVal comentarios As String) As Threading.Tasks.Task(Of valores_devueltos_funcion_bd)
+        Select Case MyDBMS
+            Case tipo_DBMS.MySQL
+                Return Await bd_mysql.add_estadistica_bd_MySQL(CType(base_datos, bd_mysql.BaseDatos_MySQL), Estacion, fecha, num_historicos, num_alarmas, num_bytes_enviados, num_bytes_recibidos, nueva_conexion, comentarios).ConfigureAwait(False)
+            Case tipo_DBMS.SQLServer
+                Return Await bd_sqlserver.add_estadistica_bd_SQLServer(CType(base_datos, bd_sqlserver.BaseDatos_SQLServer), Estacion, fecha, num_historicos, num_alarmas, num_bytes_enviados, num_bytes_recibidos, nueva_conexion, comentarios).ConfigureAwait(False)
+            Case tipo_DBMS.SQLite
+                Return Await bd_sqlite.add_estadistica_bd_SQLite(CType(base_datos, bd_sqlite.BaseDatos_SQLite), Estacion, fecha, num_historicos, num_alarmas, num_bytes_enviados, num_bytes_recibidos, nueva_conexion, comentarios).ConfigureAwait(False)
+            Case Else
+                Dim resultado As valores_devueltos_funcion_bd
+                resultado.base_datos = base_datos
+                resultado.hay_resultados = False
+                resultado.acceso_bd_correcto = False
+                Return resultado
+        End Select
+    End Function
+
 #End Region
 
 

@@ -60,11 +60,9 @@ Partial Module bd_mysql
             End Try
         End While
 
-        delete_historicos_test_acceso_bd_MySQL = New valores_devueltos_funcion_bd
-
-        delete_historicos_test_acceso_bd_MySQL.base_datos = base_datos                  'Pasamos la base de datos no modificada a la devuelta.
-        delete_historicos_test_acceso_bd_MySQL.hay_resultados = True             'delete_historico_test_acceso_bd no devuelve nunca resultados. Siempre acierta, da igual lo que encuentre o no, sólo hay que garantizar que no siga colgado.
-        delete_historicos_test_acceso_bd_MySQL.acceso_bd_correcto = acceso_bd_correcto
+        'Pasamos la base de datos no modificada a la devuelta.
+        'delete_historico_test_acceso_bd no devuelve nunca resultados. Siempre acierta, da igual lo que encuentre o no, sólo hay que garantizar que no siga colgado.
+        Return New valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = True, .acceso_bd_correcto = acceso_bd_correcto}
     End Function
 
     ''' <summary>
@@ -113,11 +111,9 @@ Partial Module bd_mysql
             End Try
         End While
 
-        delete_sms_test_acceso_bd_MySQL = New valores_devueltos_funcion_bd
-
-        delete_sms_test_acceso_bd_MySQL.base_datos = base_datos                  'Pasamos la base de datos no modificada a la devuelta.
-        delete_sms_test_acceso_bd_MySQL.hay_resultados = True             'delete_sms_test_acceso_bd no devuelve nunca resultados. Siempre acierta, da igual lo que encuentre o no, sólo hay que garantizar que no siga colgado.
-        delete_sms_test_acceso_bd_MySQL.acceso_bd_correcto = acceso_bd_correcto
+        'Pasamos la base de datos no modificada a la devuelta.
+        'delete_sms_test_acceso_bd no devuelve nunca resultados. Siempre acierta, da igual lo que encuentre o no, sólo hay que garantizar que no siga colgado.
+        Return New valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = True, .acceso_bd_correcto = acceso_bd_correcto}
     End Function
 
 #End Region

@@ -1,6 +1,6 @@
 Imports System.Data.SQLite
 
-Module bd_sqlite
+Partial Module bd_sqlite
 
 
     Public Async Function crear_bd_estadisticas_SQLite() As Task(Of Boolean)

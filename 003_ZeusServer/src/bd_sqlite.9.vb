@@ -202,7 +202,7 @@ Partial Module bd_sqlite
             End Try
         End While
 
-        abrir_sms_desconocidos_SQLite = New valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = hay_datos, .acceso_bd_correcto = acceso_correcto}
+        Return New valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = hay_datos, .acceso_bd_correcto = acceso_correcto}
 
     End Function
 
@@ -255,7 +255,7 @@ Partial Module bd_sqlite
         Catch ex As Exception
         End Try
 
-        actualizar_estructura_bd_estadisticas_SQLite = True
+        Return True
     End Function
 
 #End Region

@@ -7,7 +7,7 @@ Imports System.Text
 ''' run on the same thread that took the lock. The sms and sms_desconocidos closes share
 ''' rwl_SMS_SQLite.
 ''' </summary>
-Module bd_sqlite
+Partial Module bd_sqlite
     Public BDPath_SQLite As String
     Private rwl_Historicos_SQLite As New ReaderWriterLockSlim
     Private rwl_SMS_SQLite As New ReaderWriterLockSlim

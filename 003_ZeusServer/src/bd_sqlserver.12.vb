@@ -710,7 +710,7 @@ Partial Module bd_sqlserver
                         ' re-protected with the current routines below. A row whose decryption
                         ' throws is skipped and keeps its legacy value, with NULL in
                         ' AuthEncrypted2.
-                        dict_usu_passEncrypted.Add(reader2.Item("nombre_de_usuario"), Globales.DecryptStringLegacy(reader2.Item("AuthEncrypted")))
+                        dict_usu_passEncrypted.Add(reader2.Item("nombre_de_usuario"), DecryptStringLegacy(reader2.Item("AuthEncrypted")))
                     Catch ex As Exception
                         Dim er_aux_1 As Exception = ex
                     End Try

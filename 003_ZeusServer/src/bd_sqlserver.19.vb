@@ -14,7 +14,7 @@ Partial Module bd_sqlserver
     '*****************************************************
     Async Function BorrarRegistrosBDCaducados_SQLServer(ModoBorrado As bd.ModoBorradoRegistrosCaducados, intervalo As Int16) As Task(Of Boolean)
 
-        Dim BD As New BaseDatos_SQLServer
+        Dim base_datos_SQLServer As New BaseDatos_SQLServer
 
         ' Zero or a negative interval turns the purge off: nothing is opened or logged, and the
         ' result is still True.
@@ -41,35 +41,35 @@ Partial Module bd_sqlserver
             Case bd.ModoBorradoRegistrosCaducados.Historicos
                 addToSQLErrors("-- Iniciando borrado de registros caducados en la base de datos de Historicos")
 
-                ' The open call hands back the object to use, so BD must be taken from its result
+                ' The open call hands back the object to use, so base_datos_SQLServer must be taken from its result
                 ' and not kept from the New above.
-                Dim result = Await abrir_historicos_SQLServer(BD, bd.LecturaEscritura.Escritura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "", True, "", "00:00:00", 0).ConfigureAwait(False)
-                BD = result.base_datos
+                Dim result = Await abrir_historicos_SQLServer(base_datos_SQLServer, bd.LecturaEscritura.Escritura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "", True, "", "00:00:00", 0).ConfigureAwait(False)
+                base_datos_SQLServer = result.base_datos
             Case bd.ModoBorradoRegistrosCaducados.SMS
                 addToSQLErrors("-- Iniciando borrado de registros caducados en la base de datos de SMS")
 
-                Dim result = Await abrir_sms_SQLServer(BD, bd.LecturaEscritura.Escritura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).ConfigureAwait(False)
-                BD = result.base_datos
+                Dim result = Await abrir_sms_SQLServer(base_datos_SQLServer, bd.LecturaEscritura.Escritura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).ConfigureAwait(False)
+                base_datos_SQLServer = result.base_datos
             Case bd.ModoBorradoRegistrosCaducados.Estadisticas
                 addToSQLErrors("-- Iniciando borrado de registros caducados en la base de datos de estadisticas de estaciones")
 
-                Dim result = Await abrir_estadisticas_SQLServer(BD, bd.LecturaEscritura.Escritura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").ConfigureAwait(False)
-                BD = result.base_datos
+                Dim result = Await abrir_estadisticas_SQLServer(base_datos_SQLServer, bd.LecturaEscritura.Escritura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").ConfigureAwait(False)
+                base_datos_SQLServer = result.base_datos
             Case bd.ModoBorradoRegistrosCaducados.ComandosEncoladosEstaciones
                 addToSQLErrors("-- Iniciando borrado de registros caducados en la base de datos de estaciones para los comandos encolados a estaciones")
 
-                Dim result = Await abrir_estaciones_SQLServer(BD, bd.LecturaEscritura.Escritura, "comandos_encolados_estaciones").ConfigureAwait(False)
-                BD = result.base_datos
+                Dim result = Await abrir_estaciones_SQLServer(base_datos_SQLServer, bd.LecturaEscritura.Escritura, "comandos_encolados_estaciones").ConfigureAwait(False)
+                base_datos_SQLServer = result.base_datos
             Case bd.ModoBorradoRegistrosCaducados.SMSDesconocidos
                 addToSQLErrors("-- Iniciando borrado de registros caducados en la base de datos de sms con formato desconocido")
 
-                Dim result = Await abrir_sms_desconocidos_SQLServer(BD, bd.LecturaEscritura.Escritura, bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").ConfigureAwait(False)
-                BD = result.base_datos
+                Dim result = Await abrir_sms_desconocidos_SQLServer(base_datos_SQLServer, bd.LecturaEscritura.Escritura, bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").ConfigureAwait(False)
+                base_datos_SQLServer = result.base_datos
             Case bd.ModoBorradoRegistrosCaducados.DispositivosPush
                 addToSQLErrors("-- Iniciando borrado de registros caducados en la base de datos de dispositivos push")
 
-                Dim result = Await abrir_usuarios_SQLServer(BD, bd.LecturaEscritura.Escritura, "dispositivosPushCliente", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "").ConfigureAwait(False)
-                BD = result.base_datos
+                Dim result = Await abrir_usuarios_SQLServer(base_datos_SQLServer, bd.LecturaEscritura.Escritura, "dispositivosPushCliente", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, "").ConfigureAwait(False)
+                base_datos_SQLServer = result.base_datos
 
         End Select
 
@@ -77,8 +77,8 @@ Partial Module bd_sqlserver
 
             ' The command must join the open transaction. SqlClient refuses to run a command
             ' without it while the connection has a pending local transaction.
-            Dim command As SqlCommand = BD.SQLconnect.CreateCommand()
-            command.Transaction = BD.transaccion
+            Dim command As SqlCommand = base_datos_SQLServer.SQLconnect.CreateCommand()
+            command.Transaction = base_datos_SQLServer.transaccion
 
 
             Select Case ModoBorrado
@@ -150,7 +150,7 @@ Partial Module bd_sqlserver
         End Try
 
         ' Every error above is caught, so this close is reached on every path.
-        cerrar_base_datos_SQLServer(BD)
+        cerrar_base_datos_SQLServer(base_datos_SQLServer)
 
         ' The end message is written even when a step failed. Failures show only in the error log.
         Select Case ModoBorrado

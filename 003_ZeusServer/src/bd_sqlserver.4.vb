@@ -25,8 +25,8 @@ Partial Module bd_sqlserver
         ' The If turns a Nothing setting into an empty string, so Replace does not throw on it.
         nombre_base_datos_sqlserver = If(GetSetting(MANUFACTURER, PNAME, "SQLServer_BD", "") Is Nothing, "", GetSetting(MANUFACTURER, PNAME, "SQLServer_BD", "")).Replace("'", "''")
         ' The decrypted value goes through the same Nothing guard before Replace.
-        usuario_sqlserver = If(Globales.DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Username", "")) Is Nothing, "", Globales.DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Username", ""))).Replace("'", "''")
-        contraseña_sqlserver = If(Globales.DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Pass", "")) Is Nothing, "", Globales.DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Pass", ""))).Replace("'", "''")
+        usuario_sqlserver = If(DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Username", "")) Is Nothing, "", DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Username", ""))).Replace("'", "''")
+        contraseña_sqlserver = If(DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Pass", "")) Is Nothing, "", DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Pass", ""))).Replace("'", "''")
         trusted_connection = GetSetting(MANUFACTURER, PNAME, "SQLServer_Trusted_Connection", "False")
         ' The port is appended as "host,port" only for TCP/IP, so "srv" with port 1433 gives "Data
         ' Source=srv,1433". Shared Memory and Named Pipes get the bare host.

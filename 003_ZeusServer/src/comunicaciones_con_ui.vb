@@ -1825,7 +1825,7 @@ Module comunicaciones_con_ui
             For i As Integer = 2 To dt_historicos.Tables("Historicos").Columns.Count - 1
                 Dim encontrado As Boolean = False
                 For index As Short = 0 To Nemos(ZeusName).Channels_configuration.Count - 1
-                    If Nemos(ZeusName).Channels_configuration.Item(index)(True, -1) = dt_historicos.Tables("Historicos").Columns.Item(i).ColumnName Then
+                    If Nemos(ZeusName).Channels_configuration(index)(True, -1) = dt_historicos.Tables("Historicos").Columns.Item(i).ColumnName Then
                         MyListOfZeusChannels.Add(index)
                         encontrado = True
                     End If

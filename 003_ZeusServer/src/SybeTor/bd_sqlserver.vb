@@ -2,7 +2,6 @@ Imports ZeusServer
 Imports System.Data.SqlClient
 Imports System.Threading
 
-Namespace Global.SybeTor
 Partial Module bd_sqlserver
 
 
@@ -150,4 +149,3 @@ Partial Module bd_sqlserver
 #End Region
 
 End Module
-End Namespace

@@ -1,0 +1,103 @@
+' Piezas comunes de las páginas de ZeusWeb: cabecera, pie, popup de perfil, menús inferiores de la app,
+' token CSRF de los formularios y la configuración hcfx de una estación.
+Imports System.Security.Cryptography
+Imports System.Text
+Imports System.Web
+
+Partial Module ZeusWeb
+
+    ' Cabecera html de todas las páginas (hasta el cierre de <head>)
+    Public Function DevolverCabecera(ByVal idioma As Short, ByVal titulo As String, ByVal ocultar_menu As Boolean) As String
+        Dim sb As New StringBuilder
+        sb.AppendLine("<!DOCTYPE HTML>")
+        sb.AppendLine("<html lang=""" & If(idioma = 2, "en", "es") & """>")
+        sb.AppendLine("<head>")
+        sb.AppendLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8"" />")
+        sb.AppendLine("<meta name=""viewport"" content=""width=device-width, initial-scale=1, minimum-scale=1, maximum-scale=1, viewport-fit=cover"" />")
+        sb.AppendLine("<title>" & HttpUtility.HtmlEncode(If(titulo <> "", titulo & " - ", "") & PNAME) & "</title>")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/bootstrap.css"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/style.css"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""fonts/css/fontawesome-all.min.css"">")
+        sb.AppendLine("<link rel=""icon"" type=""image/png"" href=""images/favicon.png"">")
+        If ocultar_menu Then sb.AppendLine("<style>#footer-bar, .header-bar {display:none !important;}</style>")
+        sb.AppendLine("</head>")
+        Return sb.ToString
+    End Function
+
+    ' Scripts comunes al final de todas las páginas
+    Public Function DevolverPie() As String
+        Dim sb As New StringBuilder
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/bootstrap.min.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/custom.js""></script>")
+        Return sb.ToString
+    End Function
+
+    ' Popup con los datos personales del usuario
+    Public Function DevolverPopupEditarMiPerfil(ByVal usuario As String, ByVal idioma As Short) As String
+        Dim sb As New StringBuilder
+        If usuario Is Nothing OrElse Not DatosUsuarios.ContainsKey(usuario) Then Return ""
+        With DatosUsuarios(usuario)
+            sb.AppendLine("    <div id=""popup-editar-mi-perfil"" class=""menu menu-box-modal rounded-m"" data-menu-width=""350"">")
+            sb.AppendLine("        <div class=""content"">")
+            sb.AppendLine("            <h4 class=""font-700"">" & HttpUtility.HtmlEncode(Lang.Translate("Mi perfil", idioma)) & "</h4>")
+            sb.AppendLine("            <p class=""mb-1"">" & HttpUtility.HtmlEncode(Lang.Translate("Usuario", idioma)) & ": " & HttpUtility.HtmlEncode(usuario) & "</p>")
+            sb.AppendLine("            <p class=""mb-1"">" & HttpUtility.HtmlEncode(Lang.Translate("Nombre", idioma)) & ": " & HttpUtility.HtmlEncode(.nombre_personal & " " & .apellidos) & "</p>")
+            sb.AppendLine("            <p class=""mb-1"">Email: " & HttpUtility.HtmlEncode(.email) & "</p>")
+            sb.AppendLine("            <a href=""#"" class=""close-menu btn btn-sm rounded-s bg-highlight font-600"">" & HttpUtility.HtmlEncode(Lang.Translate("Cerrar", idioma)) & "</a>")
+            sb.AppendLine("        </div>")
+            sb.AppendLine("    </div>")
+        End With
+        Return sb.ToString
+    End Function
+
+    ' Menús desplegables inferiores de la app: árbol de estaciones y de informes del usuario
+    Public Function DevolverMenusDesplegablesInferioresEstacionesInformes(ByVal usuario As String, ByVal id_seleccionado As String, ByVal idioma As Short) As String
+        Dim sb As New StringBuilder
+        If usuario Is Nothing OrElse Not DatosUsuarios.ContainsKey(usuario) Then Return ""
+        sb.AppendLine("    <div id=""menu-arbol-estaciones"" class=""menu menu-box-bottom rounded-m"" data-menu-height=""400"">")
+        sb.AppendLine("        <div class=""content""><h4 class=""font-700"">" & HttpUtility.HtmlEncode(Lang.Translate("Estaciones", idioma)) & "</h4><div class=""list-group list-custom-small"">")
+        For Each estacion As String In DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.ToList
+            If Nemos.ContainsKey(estacion) Then
+                sb.AppendLine("            <a href=""station.html?estacion=" & HttpUtility.UrlEncode(estacion, Encoding.UTF8) & """" & If(estacion = id_seleccionado, " class=""color-highlight""", "") & "><span>" & HttpUtility.HtmlEncode(Nemos(estacion).nombre_alias) & "</span></a>")
+            End If
+        Next
+        sb.AppendLine("        </div></div>")
+        sb.AppendLine("    </div>")
+        sb.AppendLine("    <div id=""menu-arbol-informes"" class=""menu menu-box-bottom rounded-m"" data-menu-height=""400"">")
+        sb.AppendLine("        <div class=""content""><h4 class=""font-700"">" & HttpUtility.HtmlEncode(Lang.Translate("Informes", idioma)) & "</h4><div class=""list-group list-custom-small"">")
+        For Each informe As String In DatosUsuarios(usuario).Reports.Keys.ToList
+            sb.AppendLine("            <a href=""report.html?informe=" & HttpUtility.UrlEncode(informe, Encoding.UTF8) & """" & If(informe = id_seleccionado, " class=""color-highlight""", "") & "><span>" & HttpUtility.HtmlEncode(informe) & "</span></a>")
+        Next
+        sb.AppendLine("        </div></div>")
+        sb.AppendLine("    </div>")
+        Return sb.ToString
+    End Function
+
+    ' Token aleatorio para el campo oculto csrf-token de los formularios
+    Public Function generarCSRFTokenFormulario() As String
+        Dim bytes(31) As Byte
+        Using rng As RandomNumberGenerator = RandomNumberGenerator.Create()
+            rng.GetBytes(bytes)
+        End Using
+        Return Convert.ToBase64String(bytes).Replace("+", "-").Replace("/", "_").TrimEnd("="c)
+    End Function
+
+    ' Configuración hcfx de una estación: la última bajada de la estación y la que está pendiente de subir
+    Public Function DevolverHCFXestacion(ByVal parametros_get As Dictionary(Of String, String), ByVal cookies As Dictionary(Of String, String), ByVal cabeceras As Dictionary(Of String, String), ByVal usuario As String) As Dictionary(Of String, String)
+        Dim resultado As New Dictionary(Of String, String)
+        Dim estacion As String = If(parametros_get.ContainsKey("estacion"), parametros_get("estacion"), "")
+        If usuario <> "" AndAlso DatosUsuarios.ContainsKey(usuario) AndAlso DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.Contains(estacion, StringComparer.OrdinalIgnoreCase) AndAlso hcfx_estaciones.ContainsKey(estacion) Then
+            resultado.Add("hcfx_bajada", If(hcfx_estaciones(estacion).hcfx_bajada, ""))
+            resultado.Add("hcfx_subida", If(hcfx_estaciones(estacion).hcfx_subida, ""))
+        End If
+        Return resultado
+    End Function
+
+    ' Descarta los emails de dominios de correo temporal
+    Public Function comprobar_dominio_email_no_fake(ByVal email As String) As Boolean
+        Dim dominios_temporales As String() = {"mailinator.com", "guerrillamail.com", "10minutemail.com", "yopmail.com", "tempmail.com", "trashmail.com", "sharklasers.com"}
+        Dim dominio As String = Mid(email, email.LastIndexOf("@") + 2).ToLowerInvariant
+        Return Not dominios_temporales.Contains(dominio)
+    End Function
+
+End Module
