@@ -1,5 +1,6 @@
 Imports System.Collections.Concurrent
 Imports ProtoBuf
+Imports System.Globalization
 
 ' Clases de datos que comparten ZeusServer y DraneVex (protobuf). Se compila en los dos proyectos.
 Partial Module Globales
@@ -676,5 +677,487 @@ Partial Module Globales
         End Sub
 
     End Class
+
+    Public Function GetModelDigitalInputNum(ByVal Modelo As String) As Short
+
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case NEMOS_LQ_ALIAS
+                GetModelDigitalInputNum = 4
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case NEMOS_N100_ALIAS
+                GetModelDigitalInputNum = 2
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelDigitalInputNum = 4
+
+            Case NEMOS_N200_ALIAS
+                GetModelDigitalInputNum = 4
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelDigitalInputNum = 4
+
+            Case TCR200_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case TCR200_PLUS_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case TCR210_ALIAS
+                GetModelDigitalInputNum = 9
+
+            Case HERMES_LC2_ALIAS
+                GetModelDigitalInputNum = 9
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelDigitalInputNum = 9
+
+            Case HERMES_LC1_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case TCR120_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case M100_ALIAS, M101_ALIAS
+                GetModelDigitalInputNum = 2
+
+            Case M102_ALIAS, M103_ALIAS
+                GetModelDigitalInputNum = 8
+
+            Case VIRTUAL_ALIAS
+                GetModelDigitalInputNum = 8
+
+        End Select
+
+    End Function
+
+    Public Function GetModelDigitalOutputNum(ByVal Modelo As String) As Short
+
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case NEMOS_LQ_ALIAS
+                GetModelDigitalOutputNum = 0
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case NEMOS_N100_ALIAS
+                GetModelDigitalOutputNum = 0
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelDigitalOutputNum = 0
+
+            Case NEMOS_N200_ALIAS
+                GetModelDigitalOutputNum = 7
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelDigitalOutputNum = 7
+
+            Case TCR200_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case TCR200_PLUS_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case TCR210_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case HERMES_LC2_ALIAS
+                GetModelDigitalOutputNum = 2
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case HERMES_LC1_ALIAS
+                GetModelDigitalOutputNum = 6
+
+            Case TCR120_ALIAS
+                GetModelDigitalOutputNum = 4
+
+            Case M100_ALIAS, M101_ALIAS, M102_ALIAS
+                GetModelDigitalOutputNum = 1
+
+            Case M103_ALIAS
+                GetModelDigitalOutputNum = 2
+
+            Case VIRTUAL_ALIAS
+                GetModelDigitalOutputNum = 6
+
+        End Select
+
+    End Function
+
+    Public Function GetModelFlowMeterInputNum(ByVal Modelo As String) As Short
+
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case NEMOS_LQ_ALIAS
+                GetModelFlowMeterInputNum = 2
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case NEMOS_N100_ALIAS
+                GetModelFlowMeterInputNum = 2
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelFlowMeterInputNum = 2
+
+            Case NEMOS_N200_ALIAS
+                GetModelFlowMeterInputNum = 4
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelFlowMeterInputNum = 4
+
+            Case TCR200_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case TCR200_PLUS_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case TCR210_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case HERMES_LC2_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case HERMES_LC1_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case TCR120_ALIAS
+                GetModelFlowMeterInputNum = 0
+
+            Case M100_ALIAS, M101_ALIAS
+                GetModelFlowMeterInputNum = 2
+
+            Case M102_ALIAS, M103_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+            Case VIRTUAL_ALIAS
+                GetModelFlowMeterInputNum = 8
+
+        End Select
+
+    End Function
+
+    Public Function GetModelMathInputNum(ByVal Modelo As String) As Short
+
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelMathInputNum = 16
+
+            Case NEMOS_LQ_ALIAS
+                GetModelMathInputNum = 16
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelMathInputNum = 16
+
+            Case NEMOS_N100_ALIAS
+                GetModelMathInputNum = 16
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelMathInputNum = 16
+
+            Case NEMOS_N200_ALIAS
+                GetModelMathInputNum = 16
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelMathInputNum = 16
+
+            Case TCR200_ALIAS
+                GetModelMathInputNum = 8
+
+            Case TCR200_PLUS_ALIAS
+                GetModelMathInputNum = 32
+
+            Case TCR210_ALIAS
+                GetModelMathInputNum = 16
+
+            Case HERMES_LC2_ALIAS
+                GetModelMathInputNum = 16
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelMathInputNum = 16
+
+            Case HERMES_LC1_ALIAS
+                GetModelMathInputNum = 16
+
+            Case TCR120_ALIAS
+                GetModelMathInputNum = 0
+
+            Case M100_ALIAS, M101_ALIAS
+                GetModelMathInputNum = 16
+
+            Case M102_ALIAS, M103_ALIAS
+                GetModelMathInputNum = 32
+
+            Case VIRTUAL_ALIAS
+                GetModelMathInputNum = 32
+
+        End Select
+
+    End Function
+
+    Public Function GetModelAnalogInputNum(ByVal Modelo As String) As Short
+
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case NEMOS_LQ_ALIAS
+                GetModelAnalogInputNum = 1
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case NEMOS_N100_ALIAS
+                GetModelAnalogInputNum = 1
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelAnalogInputNum = 3
+
+            Case NEMOS_N200_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case TCR200_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case TCR200_PLUS_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case TCR210_ALIAS
+                GetModelAnalogInputNum = 0
+
+            Case HERMES_LC2_ALIAS
+                GetModelAnalogInputNum = 0
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelAnalogInputNum = 0
+
+            Case HERMES_LC1_ALIAS
+                GetModelAnalogInputNum = 0
+
+            Case TCR120_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case M100_ALIAS, M101_ALIAS
+                GetModelAnalogInputNum = 2
+
+            Case M102_ALIAS, M103_ALIAS
+                GetModelAnalogInputNum = 4
+
+            Case VIRTUAL_ALIAS
+                GetModelAnalogInputNum = 4
+
+        End Select
+
+    End Function
+
+    Public Function GetModelAuxInputNum(ByVal Modelo As String) As Short
+
+        If Modelo = NEMOS_ALIAS Then
+            Return 0
+        Else
+            Return 0
+        End If
+
+    End Function
+
+    Public Function GetModelModbusInputNum(ByVal Modelo As String) As Short
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case NEMOS_LQ_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelModbusInputNum = 32
+
+            Case NEMOS_N100_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case NEMOS_N200_ALIAS
+                GetModelModbusInputNum = 32
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelModbusInputNum = 32
+
+            Case TCR200_ALIAS
+                GetModelModbusInputNum = 32
+
+            Case TCR200_PLUS_ALIAS
+                GetModelModbusInputNum = 128
+
+            Case TCR210_ALIAS
+                GetModelModbusInputNum = 96
+
+            Case HERMES_LC2_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case HERMES_LC1_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case TCR120_ALIAS
+                GetModelModbusInputNum = 0
+
+            Case M100_ALIAS
+                GetModelModbusInputNum = 128
+
+            Case M101_ALIAS
+                GetModelModbusInputNum = 128
+
+            Case M102_ALIAS, M103_ALIAS
+                GetModelModbusInputNum = 128
+
+            Case VIRTUAL_ALIAS
+                GetModelModbusInputNum = 128
+
+        End Select
+
+    End Function
+
+    Public Function GetModelOWInputNum(ByVal Modelo As String) As Short
+        Select Case Modelo
+
+            Case NEMOS_ALIAS
+                GetModelOWInputNum = 4
+
+            Case NEMOS_LQ_ALIAS
+                GetModelOWInputNum = 0
+
+            Case NEMOS_LP_PLUS_ALIAS
+                GetModelOWInputNum = 4
+
+            Case NEMOS_N100_ALIAS
+                GetModelOWInputNum = 0
+
+            Case NEMOS_N100_PLUS_ALIAS
+                GetModelOWInputNum = 0
+
+            Case NEMOS_N200_ALIAS
+                GetModelOWInputNum = 4
+
+            Case NEMOS_N200_PLUS_ALIAS
+                GetModelOWInputNum = 4
+
+            Case TCR200_ALIAS
+                GetModelOWInputNum = 0
+
+            Case TCR200_PLUS_ALIAS
+                GetModelOWInputNum = 0
+
+            Case TCR210_ALIAS
+                GetModelOWInputNum = 0
+
+            Case HERMES_LC2_ALIAS
+                GetModelOWInputNum = 4
+
+            Case HERMES_LC2_PLUS_ALIAS
+                GetModelOWInputNum = 8
+
+            Case HERMES_LC1_ALIAS
+                GetModelOWInputNum = 4
+
+            Case TCR120_ALIAS
+                GetModelOWInputNum = 0
+
+            Case M100_ALIAS, M101_ALIAS
+                GetModelOWInputNum = 0
+
+            Case M102_ALIAS
+                GetModelOWInputNum = 4
+
+            Case M103_ALIAS
+                GetModelOWInputNum = 8
+
+            Case VIRTUAL_ALIAS
+                GetModelOWInputNum = 4
+
+        End Select
+    End Function
+
+    Public Function CadenaVacia(ByVal s As String) As Boolean
+        If Not s Is Nothing Then
+            If s.Length = 0 Then
+                Return True
+            Else
+                Return False
+            End If
+        Else
+            Return True
+        End If
+    End Function
+
+    Public Function CSVToStationName(ByRef nombre_archivo_csv As String) As String
+        Dim csvFile As New FileIO.TextFieldParser(nombre_archivo_csv, System.Text.Encoding.GetEncoding("iso-8859-1"))
+
+        Dim CurCulture As CultureInfo = System.Globalization.CultureInfo.CurrentCulture
+
+        Dim listSeparator As String = CurCulture.TextInfo.ListSeparator
+
+        csvFile.TextFieldType = FileIO.FieldType.Delimited
+        csvFile.SetDelimiters(listSeparator)
+
+        Dim cadena As String = csvFile.ReadFields()(0)
+
+        Return cadena
+
+    End Function
+
+    Public Sub ordenarListaEstacionesPorAliasEstacion(ByRef lista_estaciones As List(Of String))
+        Try
+            Dim lista_estaciones_con_alias As New List(Of String)
+
+            Dim lista_alias As New List(Of KeyValuePair(Of String, String))
+
+            ' Obtenemos todos los alias
+            For Each Estacion As String In lista_estaciones
+                Try ' Para los procesos expulsados del servidor
+                    lista_alias.Add(New KeyValuePair(Of String, String)(Nemos(Estacion).nombre_alias, Estacion))
+                Catch ex As Exception
+
+                End Try
+            Next
+
+            Dim alias_ordenados = From entrada In lista_alias
+                                  Order By entrada.Key
+
+            For Each Estacion As KeyValuePair(Of String, String) In alias_ordenados
+                lista_estaciones_con_alias.Add(Estacion.Value)
+            Next
+
+            lista_estaciones = lista_estaciones_con_alias
+
+        Catch ex As Exception
+        End Try
+    End Sub
 
 End Module
