@@ -109,7 +109,7 @@ Public Class General
         Try
             If GetSetting(MANUFACTURER, PNAME, "ZeusExecution", "Application") = "Application" Then
                 Dim rutaZeusServer = My.Application.Info.DirectoryPath & "\ZeusServer.exe"
-                If Process.GetProcessesByName("ZeusServer").Length = 0 Then
+                If BuscarProcesos.ProcesosPorNombre("ZeusServer").Length = 0 Then
                     Try
                         If File.Exists(rutaZeusServer) Then
                             Process.Start(rutaZeusServer)
@@ -1160,18 +1160,18 @@ Public Class General
     Private Sub CerrarToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CerrarToolStripMenuItem.Click
 
         If GetSetting(MANUFACTURER, PNAME, "ZeusExecution", "Application") = "Service" Then
-            If Process.GetProcessesByName("ZeusServer").Length > 0 Then
+            If BuscarProcesos.ProcesosPorNombre("ZeusServer").Length > 0 Then
                 MsgBox(Lang.Translate("Se cerrará únicamente la interfaz de usuario, pero el servicio de comunicaciones seguirá en ejecución", -1))
             End If
         Else
 
             Try
-                If Process.GetProcessesByName("WatchDogZeusServer").Length > 0 Then
-                    Process.GetProcessesByName("WatchDogZeusServer")(0).Kill()
+                If BuscarProcesos.ProcesosPorNombre("WatchDogZeusServer").Length > 0 Then
+                    BuscarProcesos.ProcesosPorNombre("WatchDogZeusServer")(0).Kill()
                 End If
 
-                If Process.GetProcessesByName("ZeusServer").Length > 0 Then
-                    Process.GetProcessesByName("ZeusServer")(0).Kill()
+                If BuscarProcesos.ProcesosPorNombre("ZeusServer").Length > 0 Then
+                    BuscarProcesos.ProcesosPorNombre("ZeusServer")(0).Kill()
                 End If
 
             Catch ex As Exception

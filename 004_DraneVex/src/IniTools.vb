@@ -29,7 +29,7 @@ Module IniTools
     Dim sDefault As String = ""
 
 
-    iChars = GetPrivateProfileString(sSection, sKeyName, sDefault, sTemp, Len(sTemp), sFileName)
+    iChars = LeerClaveINI(sSection, sKeyName, sDefault, sTemp, Len(sTemp), sFileName)
 
     ' A missing key and an empty value both return an empty string.
     If iChars = 0 Then
@@ -38,6 +38,30 @@ Module IniTools
       Return Left(sTemp, iChars)
     End If
 
+  End Function
+
+  ''' <summary>
+  ''' Lectura administrada de una clave de un archivo .ini, con la forma de GetPrivateProfileString
+  ''' (kernel32 no existe fuera de Windows). Sección y clave no distinguen mayúsculas, el valor va
+  ''' sin espacios ni comillas envolventes, y se devuelven como mucho nSize - 1 caracteres.
+  ''' </summary>
+  Private Function LeerClaveINI(ByVal sSection As String, ByVal sKeyName As String, ByVal sDefault As String, ByRef sReturned As String, ByVal nSize As Integer, ByVal sFileName As String) As Integer
+    sReturned = sDefault
+    If IO.File.Exists(sFileName) Then
+      Dim en_seccion As Boolean = False
+      For Each linea As String In IO.File.ReadAllLines(sFileName, Text.Encoding.GetEncoding(1252))
+        linea = linea.Trim
+        If linea.StartsWith("[") AndAlso linea.EndsWith("]") Then
+          en_seccion = String.Equals(linea.Substring(1, linea.Length - 2).Trim, sSection, StringComparison.OrdinalIgnoreCase)
+        ElseIf en_seccion AndAlso linea.Contains("=") AndAlso String.Equals(linea.Split("="c)(0).Trim, sKeyName, StringComparison.OrdinalIgnoreCase) Then
+          sReturned = linea.Substring(linea.IndexOf("="c) + 1).Trim
+          If sReturned.Length > 1 AndAlso (sReturned.StartsWith(ControlChars.Quote) AndAlso sReturned.EndsWith(ControlChars.Quote) OrElse sReturned.StartsWith("'") AndAlso sReturned.EndsWith("'")) Then sReturned = sReturned.Substring(1, sReturned.Length - 2)
+          Exit For
+        End If
+      Next
+    End If
+    If sReturned.Length > nSize - 1 Then sReturned = sReturned.Substring(0, nSize - 1)
+    Return sReturned.Length
   End Function
 
   'Function simple que me leerá todas las claves de una sección de un archivo .ini.

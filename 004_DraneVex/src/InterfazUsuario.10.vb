@@ -10,7 +10,7 @@ Partial Public Class InterfazUsuario
 
     Public WithEvents Serial As System.Windows.Forms.TextBox
 
-    Private Sub BackgroundWorkerMakeTree_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub BackgroundWorkerMakeTree_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerMakeTree.RunWorkerCompleted
         ' Runs on the UI thread once the background rebuild ends, so the controls can be swapped
         ' here. The selection is saved first as a path string, because the old tree and its nodes
         ' are disposed below.
@@ -253,7 +253,7 @@ Partial Public Class InterfazUsuario
         End If
     End Sub
 
-    Private Sub ImportBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ImportBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ImportStationBut.Click
         Dim MyT As TPNemos
 
         CommonDialogOpen.Filter = Translate("Archivo de configuración de Hermes (*.hcf)|*.hcf|Todos los ficheros (*.*)|*.*")
@@ -340,11 +340,11 @@ Partial Public Class InterfazUsuario
         End If
 
     End Sub
-    Private Sub ListCanalesSuma_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ListCanalesSuma_MouseDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ListCanalesSuma.MouseDoubleClick
         ' A double-click always adds the channel as a sum, never a subtraction.
         SumaAddBut_Click(Nothing, Nothing)
     End Sub
-    Private Sub SumaAddBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub SumaAddBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SumaAddBut.Click
         If ListEstacionesSuma.SelectedIndex <> -1 And ListCanalesSuma.SelectedIndex <> -1 Then
             ' Sums and subtractions share this 32-entry limit.
             If CanalesSeleccionadosSumas.Items.Count < 32 Then
@@ -361,7 +361,7 @@ Partial Public Class InterfazUsuario
         End If
     End Sub
 
-    Private Sub RestaAddBut_Click(sender As Object, e As EventArgs)
+    Private Sub RestaAddBut_Click(sender As Object, e As EventArgs) Handles RestaAddBut.Click
         If ListEstacionesSuma.SelectedIndex <> -1 And ListCanalesSuma.SelectedIndex <> -1 Then
             If CanalesSeleccionadosSumas.Items.Count < 32 Then
                 ' Same format and limit as a sum, with a "-" sign.
@@ -375,7 +375,7 @@ Partial Public Class InterfazUsuario
 
     End Sub
 
-    Private Sub SumaDelBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub SumaDelBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SumaDelBut.Click
         If CanalesSeleccionadosSumas.SelectedIndex <> -1 Then
             CanalesSeleccionadosSumas.Items.RemoveAt(CanalesSeleccionadosSumas.SelectedIndex)
         Else

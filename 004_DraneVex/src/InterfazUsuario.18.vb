@@ -218,7 +218,7 @@ Partial Public Class InterfazUsuario
 
     End Function
 
-    Private Sub ComboUserDefinedChannelGroups_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboUserDefinedChannelGroups_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboUserDefinedChannelGroups.SelectedIndexChanged
         Try
             Dim Prueba As New TPNemos
             ButtonRemoveUserChannelGroup.Enabled = True
@@ -249,7 +249,7 @@ Partial Public Class InterfazUsuario
         End Try
     End Sub
 
-    Private Sub ButtonAddUserChannelGroup_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonAddUserChannelGroup_Click(sender As Object, e As EventArgs) Handles ButtonAddUserChannelGroup.Click
         Dim new_group As String = InputBox(Lang.Translate("Introduzca el nombre de la nueva vista de canales", -1), Lang.Translate("Nueva vista de canales", -1))
         ' InputBox returns "" on Cancel as well as on empty input. Both add nothing.
         If new_group = "" Then Return
@@ -270,7 +270,7 @@ Partial Public Class InterfazUsuario
         End If
     End Sub
 
-    Private Sub ButtonRemoveUserChannelGroup_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonRemoveUserChannelGroup_Click(sender As Object, e As EventArgs) Handles ButtonRemoveUserChannelGroup.Click
         ' Index 0, the default view, can never be removed.
         If ComboUserDefinedChannelGroups.SelectedIndex > 0 Then
             If MessageBox.Show(Lang.Translate("¿Seguro que desea eliminar esta vista de canales?", -1), Lang.Translate("Eliminar vista de canales", -1), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then

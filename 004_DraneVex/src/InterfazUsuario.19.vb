@@ -343,7 +343,7 @@ Partial Public Class InterfazUsuario
 
     End Sub
 
-    Private Sub ListaSubusuarios_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs)
+    Private Sub ListaSubusuarios_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles ListaSubusuarios.ItemCheck
         ' This locks the user's own row: a click on an Indeterminate item keeps it Indeterminate.
         ' The marking routine sets the flag to get past this lock.
         If Not marcando_subusuarios_del_usuario AndAlso e.CurrentValue = CheckState.Indeterminate Then

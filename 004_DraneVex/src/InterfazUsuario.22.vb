@@ -326,7 +326,7 @@ Partial Public Class InterfazUsuario
     End Sub
 
 
-    Private Sub LogoZeusServer_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub LogoZeusServer_MouseDown(sender As Object, e As MouseEventArgs) Handles LogoZeusServer.MouseDown
 
         If e.Clicks = 1 AndAlso e.Button = Windows.Forms.MouseButtons.Left Then
 

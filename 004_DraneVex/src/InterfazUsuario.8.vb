@@ -282,7 +282,7 @@ Partial Public Class InterfazUsuario
 
     End Sub
 
-    Private Sub MoreLogButton_Click(sender As Object, e As EventArgs)
+    Private Sub MoreLogButton_Click(sender As Object, e As EventArgs) Handles MoreLogButton.Click
 
         LogComunicacionesAmpliado.Show()
         log_ampliado_visible = True
