@@ -378,6 +378,8 @@ Module APIRest
         Select Case responseCode
             Case "200"
                 String_plano += "200 OK"
+            Case "302"
+                String_plano += "302 Found"
             Case "400"
                 String_plano += "400 Bad Request"
             Case "401"

@@ -116,8 +116,9 @@ Partial Public Class CommsServerClass
     End Sub
 
     ''' <summary>
-    ''' Cuenta la alarma, la reenvía según la máscara de reenvío de cada usuario (destino con "@":
-    ''' correo; si no, SMS) y borra la caché de alarmas de los usuarios con acceso a la estación.
+    ''' Cuenta la alarma, la reenvía a los destinos de reenvio_alarmas de cada usuario (destino con
+    ''' "@": correo; si no, SMS) y borra la caché de alarmas de los usuarios con acceso a la estación.
+    ''' Un destino con máscara de reenvío sólo recibe las estaciones (y canales) de su máscara.
     ''' </summary>
     Private Sub TratarAlarmaNueva(alarma As Datos_alarma_a_guardar_o_modificar_en_BD)
         Dim estacion As String = CStr(ParseSMS(alarma.Dato, "Estacion"))
@@ -135,16 +136,23 @@ Partial Public Class CommsServerClass
         For Each usuario In DatosUsuarios.Values.ToList
             If Not usuario.estaciones_a_las_que_tiene_acceso.Contains(estacion) Then Continue For
             cache_llamadas_obtener_diccionario_num_alarmas_o_no_conexion_usuario_cached.TryRemove(usuario.nombre, Nothing)
-            If Not usuario.ResendAlarmsEn OrElse usuario.mascara_reenvio_alarmas Is Nothing Then Continue For
-            For Each destino In usuario.mascara_reenvio_alarmas
-                Dim canales As List(Of Short) = Nothing
-                If destino.Value Is Nothing OrElse Not destino.Value.TryGetValue(estacion, canales) Then Continue For
-                If canales IsNot Nothing AndAlso canales.Count > 0 AndAlso Not canales.Contains(canal) Then Continue For
+            If Not usuario.ResendAlarmsEn OrElse usuario.reenvio_alarmas Is Nothing Then Continue For
+            'reenvio_alarmas: "destino:alias:True$destino2:alias2:False$..." (el tercer campo activa o desactiva el destino)
+            For Each item In Split(usuario.reenvio_alarmas, "$")
+                Dim partes As String() = Split(item, ":")
+                Dim destino As String = partes(0).Trim
+                If destino = "" OrElse destino.StartsWith("push_") OrElse (partes.Length > 2 AndAlso partes(2).Trim.ToLower = "false") Then Continue For
+                Dim mascara As Dictionary(Of String, List(Of Short)) = Nothing
+                If usuario.mascara_reenvio_alarmas IsNot Nothing AndAlso usuario.mascara_reenvio_alarmas.TryGetValue(destino, mascara) AndAlso mascara IsNot Nothing AndAlso mascara.Count > 0 Then
+                    Dim canales As List(Of Short) = Nothing
+                    If Not mascara.TryGetValue(estacion, canales) Then Continue For
+                    If canales IsNot Nothing AndAlso canales.Count > 0 AndAlso Not canales.Contains(canal) Then Continue For
+                End If
                 Dim texto As String = nombre_estacion & ": " & AlarmDataToText(alarma.Dato, usuario.Idioma)
-                If destino.Key.Contains("@") Then
-                    EnviarEmailsAlarma(New List(Of String)({destino.Key}), texto & vbCrLf & CStr(ParseSMS(alarma.Dato, "Fecha")), Lang.Translate("Alarma", usuario.Idioma) & " " & nombre_estacion, "")
+                If destino.Contains("@") Then
+                    EnviarEmailsAlarma(New List(Of String)({destino}), texto & vbCrLf & CStr(ParseSMS(alarma.Dato, "Fecha")), Lang.Translate("Alarma", usuario.Idioma) & " " & nombre_estacion, "")
                 Else
-                    encolar_sms_rebote_alarma(destino.Key, texto, usuario.nombre)
+                    encolar_sms_rebote_alarma(destino, texto, usuario.nombre)
                 End If
             Next
         Next

@@ -254,6 +254,9 @@ Partial Public Class CommsServerClass
             addtoErrorlog("LoadConf, contadores: " & ex.ToString)
         End Try
 
+        'Comandos que quedaron encolados en la BD
+        cargar_comandos_encolados_estaciones()
+
         'Hebras de volcado a la BD (una sola vez)
         VolcadoBDHistoricosThread = ArrancarHebra(VolcadoBDHistoricosThread, AddressOf HebraVolcadoBDHistoricos, "VolcadoBDHistoricosThread")
         VolcadoBDAlarmasThread = ArrancarHebra(VolcadoBDAlarmasThread, AddressOf HebraVolcadoBDAlarmas, "VolcadoBDAlarmasThread")
@@ -313,18 +316,6 @@ Partial Public Class CommsServerClass
         End SyncLock
 
     End Sub
-
-    Private Function CargarCertificadoSSL() As X509Certificate2
-        'Certificado de clave privada (PKCS#12 sin contraseña) junto al ejecutable
-        Dim ruta As String = My.Application.Info.DirectoryPath & "\certificate.pfx"
-        Try
-            If File.Exists(ruta) Then Return New X509Certificate2(ruta)
-            addtoErrorlog("No se encuentra el certificado SSL " & ruta & ", no se abre la escucha SSL")
-        Catch ex As Exception
-            addtoErrorlog("No se puede abrir el certificado SSL: " & ex.Message)
-        End Try
-        Return Nothing
-    End Function
 
     Private Function AbrirEscucha(puerto As Integer, ssl As Boolean) As TcpListener
         Try
@@ -487,7 +478,7 @@ Partial Public Class CommsServerClass
             If cabecera.Key.Trim.Equals("Cookie", StringComparison.OrdinalIgnoreCase) Then
                 For Each trozo In cabecera.Value.Split(";"c)
                     Dim igual = trozo.IndexOf("=")
-                    If igual > 0 Then cookies(trozo.Substring(0, igual).Trim) = trozo.Substring(igual + 1).Trim
+                    If igual > 0 Then cookies(trozo.Substring(0, igual).Trim) = System.Web.HttpUtility.UrlDecode(trozo.Substring(igual + 1).Trim, Encoding.UTF8)
                 Next
             End If
         Next
@@ -502,7 +493,8 @@ Partial Public Class CommsServerClass
             ConnectedWebClients(ip) = ahora
         End If
 
-        Return DespacharURLZeusWeb(linea.method, ruta, parametros_get, parametros_post, cookies, ip)
+        Dim cuerpo As String = If(peticion.Contains(vbCrLf & vbCrLf), peticion.Substring(peticion.IndexOf(vbCrLf & vbCrLf) + 4), "")
+        Return DespacharURLZeusWeb(linea.method, ruta, parametros_get, parametros_post, cookies, ip, estructura.headers, cuerpo)
 
     End Function
 
@@ -513,34 +505,6 @@ Partial Public Class CommsServerClass
             If clave IsNot Nothing Then resultado(clave) = coleccion(clave)
         Next
         Return resultado
-    End Function
-
-    ''' <summary>
-    ''' Reparto de las URL de ZeusWeb. Por ahora: la página de login ("/", index.html, login.html) y
-    ''' los contenidos estáticos guardados con anadir_cache_contenidos_estaticos_zeusweb.
-    ''' </summary>
-    Public Function DespacharURLZeusWeb(metodo As String, ruta As String, parametros_get As Dictionary(Of String, String), parametros_post As Dictionary(Of String, String), cookies As Dictionary(Of String, String), ip As String) As RespuestaWeb
-
-        Dim respuesta As New RespuestaWeb
-
-        Select Case ruta.ToLower
-            Case "", "index.html", "login.html"
-                respuesta.contenido = Encoding.UTF8.GetBytes(ZeusWeb.DevolverPaginaLogin(parametros_get, cookies))
-            Case Else
-                Dim contenido_estatico As ContenidoEstaticoZeusWeb = Nothing
-                If cache_contenidos_estaticos_zeusweb.TryGetValue(ruta, contenido_estatico) OrElse cache_contenidos_estaticos_zeusweb.TryGetValue(Uri.EscapeUriString(ruta), contenido_estatico) Then
-                    respuesta.contenido = contenido_estatico.contenido
-                    respuesta.cabeceras("Content-Type") = System.Web.MimeMapping.GetMimeMapping(ruta)
-                    respuesta.cabeceras("ETag") = """" & contenido_estatico.md5 & """"
-                    respuesta.cabeceras("Last-Modified") = contenido_estatico.fecha_modificacion
-                Else
-                    respuesta.codigo = "404"
-                    respuesta.contenido = Encoding.UTF8.GetBytes("Not Found")
-                End If
-        End Select
-
-        Return respuesta
-
     End Function
 
     ''' <summary>

@@ -202,6 +202,7 @@ Partial Public Module GeneralConsole
                     usuario.email = texto_bd(base_datos, "email")
                     usuario.nombre_personal = texto_bd(base_datos, "NombrePersonal")
                     usuario.apellidos = texto_bd(base_datos, "Apellidos")
+                    If bd.comprobar_campo_existe(base_datos, "AuthEncrypted2") Then usuario.contraseña = If(DecryptStringFromRegistry(texto_bd(base_datos, "AuthEncrypted2")), "")
                     usuario.ReportsEn = entero_bd(base_datos, "ReportsEn") <> 0
                     usuario.ResendAlarmsEn = entero_bd(base_datos, "ResendAlarmsEn") <> 0
                     usuario.DataCallEn = entero_bd(base_datos, "DataCallEn") <> 0

@@ -315,7 +315,7 @@ Public Class RaltefenGSMClass
 
             ' Nothing happens when the number is unchanged. A change resets the state, signal
             ' level and data-call flag, and the port is reopened only if it was open before.
-            If nValue <> CShort(Mid(GsmCom.PortName, 4)) Then
+            If nValue <> Val(Mid(GsmCom.PortName, 4)) Then
                 portstatus = GsmCom.IsOpen()
                 'Para el puerto si esta abierto
                 If GsmCom.IsOpen() Then
@@ -776,9 +776,10 @@ bad:
                 ' starts at character 55.
                 PDUTPDULength = 1 + PDUSMSCLength + 3 + PDUAddresLength \ 2 + PDUAddresLength Mod 2 + 10
                 PDUMessageLength = (PDUTPDULength) * 2 + 1
-                ' Everything after the user-data length is decoded as packed 7-bit text; the
-                ' length octet itself is not used.
-                Texto = PDUToString(Mid(RxBuf, PDUMessageLength))
+                ' Everything after the user-data length is decoded as packed 7-bit text, cut to
+                ' the number of characters in the length octet: the padding bits of the last
+                ' octet are no character.
+                Texto = Left(PDUToString(Mid(RxBuf, PDUMessageLength)), Val("&H" & Mid(RxBuf, PDUMessageLength - 2, 2)))
                 ' Handlers run on the modem thread before any message is deleted, so a handler
                 ' that blocks holds up the whole poll loop.
                 RaiseEvent RxSMSEvent(Texto, Addres)

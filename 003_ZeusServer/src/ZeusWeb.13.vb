@@ -42,14 +42,14 @@ Partial Module ZeusWeb
         End If
 
         Try
-            hashtocheck = APIRest.DecryptStringFromBytes_Aes(Convert.FromBase64String(pseudohash), APIRest.GetAESKey("<AES_KEY_PART_1>", EncryptStringLegacy("<AES_KEY_PART_2>")).Key, Convert.FromBase64String(creation_time_str))
+            hashtocheck = APIRest.DecryptStringFromBytes_Aes(Convert.FromBase64String(pseudohash), APIRest.GetAESKey("AES_KEY_ID_PLACEHOLDER", EncryptStringLegacy("AES_SECRET_PLACEHOLDER")).Key, Convert.FromBase64String(creation_time_str))
         Catch ex As Exception
             'no es un token válido
             Return Nothing
         End Try
 
         Try
-            If APIRest.ValidateToken(passFirmaTokensWeb, hashtocheck) = False Then
+            If hashtocheck.Split("."c).Length <> 3 OrElse Base64Encode(HMAC_SHA256(passFirmaTokensWeb, hashtocheck.Substring(0, hashtocheck.LastIndexOf(".")))) <> hashtocheck.Substring(hashtocheck.LastIndexOf(".") + 1) Then
                 'no es un token válido, datos corruptos.
                 Return Nothing
             End If

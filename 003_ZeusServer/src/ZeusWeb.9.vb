@@ -238,7 +238,7 @@ Partial Module ZeusWeb
                 color = Nemos(estacion_canal).Channels_configuration(id_canal).GraphCOLOR
                 If modo_oscuro = False Then color = color.Replace("#FFFF00", "#FFC800").Replace("#ffff00", "#FFC800")
             Else
-                color = colores_por_defecto(indice_color_por_defecto)
+                color = colores_por_defecto(indice_color_por_defecto Mod colores_por_defecto.Length)
                 indice_color_por_defecto = indice_color_por_defecto + 1
             End If
         End If

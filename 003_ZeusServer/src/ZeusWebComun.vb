@@ -15,10 +15,13 @@ Partial Module ZeusWeb
         sb.AppendLine("<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8"" />")
         sb.AppendLine("<meta name=""viewport"" content=""width=device-width, initial-scale=1, minimum-scale=1, maximum-scale=1, viewport-fit=cover"" />")
         sb.AppendLine("<title>" & HttpUtility.HtmlEncode(If(titulo <> "", titulo & " - ", "") & PNAME) & "</title>")
-        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/bootstrap.css"">")
-        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/style.css"">")
-        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""fonts/css/fontawesome-all.min.css"">")
-        sb.AppendLine("<link rel=""icon"" type=""image/png"" href=""images/favicon.png"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/bootstrap.min.css"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""fonts/css/all.min.css"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/jstree/style.min.css"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/dataTables.bootstrap5.min.css"">")
+        sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/splide.min.css"">")
+        ' Los menús y popups (class "menu") se muestran con la clase menu-active, como hacen los scripts de las páginas
+        sb.AppendLine("<style>#preloader, .menu {display:none;} .menu.menu-active {display:block; position:fixed; z-index:1000; top:10%; left:50%; transform:translateX(-50%); max-width:95%; max-height:80%; overflow:auto; background:#fff; padding:10px; box-shadow:0 0 20px rgba(0,0,0,.3);}</style>")
         If ocultar_menu Then sb.AppendLine("<style>#footer-bar, .header-bar {display:none !important;}</style>")
         sb.AppendLine("</head>")
         Return sb.ToString
@@ -27,8 +30,16 @@ Partial Module ZeusWeb
     ' Scripts comunes al final de todas las páginas
     Public Function DevolverPie() As String
         Dim sb As New StringBuilder
-        sb.AppendLine("<script type=""text/javascript"" src=""scripts/bootstrap.min.js""></script>")
-        sb.AppendLine("<script type=""text/javascript"" src=""scripts/custom.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/jquery.min.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/bootstrap.bundle.min.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/jstree.min.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/dataTables.min.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/dataTables.bootstrap5.min.js""></script>")
+        sb.AppendLine("<script type=""text/javascript"" src=""scripts/splide.min.js""></script>")
+        ' Los enlaces data-menu="id" abren el popup de ese id y los close-menu lo cierran
+        sb.AppendLine("<script type=""text/javascript"">document.addEventListener('click',function(e){var a=e.target.closest('[data-menu]');if(a){var m=document.getElementById(a.getAttribute('data-menu'));if(m){m.classList.add('menu-active');e.preventDefault();}}var c=e.target.closest('.close-menu');if(c&&c.closest('.menu')){c.closest('.menu').classList.remove('menu-active');e.preventDefault();}});</script>")
+        ' Los iframes del mapa llevan su URL en data-url-mapa; se carga al abrir la página
+        sb.AppendLine("<script type=""text/javascript"">document.querySelectorAll('iframe[data-url-mapa]').forEach(function(f){f.src=f.getAttribute('data-url-mapa');});</script>")
         Return sb.ToString
     End Function
 
@@ -98,6 +109,29 @@ Partial Module ZeusWeb
         Dim dominios_temporales As String() = {"mailinator.com", "guerrillamail.com", "10minutemail.com", "yopmail.com", "tempmail.com", "trashmail.com", "sharklasers.com"}
         Dim dominio As String = Mid(email, email.LastIndexOf("@") + 2).ToLowerInvariant
         Return Not dominios_temporales.Contains(dominio)
+    End Function
+
+    ' Usuario de la cookie de login usrzeus: token válido y sin caducar, usuario existente, misma contraseña
+    ' y sesión abierta (CreateSession); "" si no
+    Public Function UsuarioSesionWeb(ByVal cookies As Dictionary(Of String, String)) As String
+        Dim usuario As String = "", pass As String = "", sesion As String = ""
+        If Not cookiesTryGetLoginValue(cookies, "usrzeus", usuario) OrElse Not cookiesTryGetLoginValue(cookies, "p", pass) OrElse Not cookiesTryGetLoginValue(cookies, "sessionID", sesion) Then Return ""
+        If Not DatosUsuarios.ContainsKey(usuario) OrElse DatosUsuarios(usuario).contraseña = "" OrElse DatosUsuarios(usuario).contraseña <> pass Then Return ""
+        If Not InstanciaCommsServer.sesiones.ContainsKey(usuario) OrElse Not InstanciaCommsServer.sesiones(usuario).ContainsKey(sesion) Then Return ""
+        Return usuario
+    End Function
+
+    ' Token JWT de la API REST (guid: el usuario), válido una hora
+    Public Function GenerarTokenAPI(ByVal usuario As String) As String
+        Return APIRest.GenerateToken(passFirmaTokensWeb, usuario, 3600)
+    End Function
+
+    ' Usuario del token de la API REST, o "" si el token no es válido o ha caducado
+    Public Function UsuarioTokenAPI(ByVal token As String) As String
+        If Not APIRest.ValidateToken(passFirmaTokensWeb, token) Then Return ""
+        Dim datos = APIRest.GetPayloadFromToken(token)
+        If datos Is Nothing OrElse Not DatosUsuarios.ContainsKey(datos.guid) Then Return ""
+        Return datos.guid
     End Function
 
 End Module

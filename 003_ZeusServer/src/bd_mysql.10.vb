@@ -200,7 +200,7 @@ Partial Module bd_mysql
 
         Dim resultado_ As New bd.valores_devueltos_funcion_bd
         ' The result always reports success, whatever the ALTER statements did.
-        resultado_.base_datos.SQLconnect = SQLconnect
+        resultado_.base_datos = New BaseDatos_MySQL With {.SQLconnect = SQLconnect}
         resultado_.hay_resultados = True
         resultado_.acceso_bd_correcto = True
         Return resultado_
