@@ -302,7 +302,7 @@ Partial Public Class CommsServerClass
     Private Sub escribir_consulta_add_informe(usuario As String, informe As String, consulta As StringBuilder)
         If Not DatosUsuarios.ContainsKey(usuario) OrElse Not DatosUsuarios(usuario).Reports.ContainsKey(informe) Then Exit Sub
         With DatosUsuarios(usuario).Reports(informe)
-            bd.escribir_cadena_consulta_add_informe_usuario_en_stringbuilder_bd(usuario, informe, "", "", "", False, If(.canales_informe, New List(Of String)), .id_resolucion_informe, .id_color_informe, New List(Of String), 0, consulta)
+            bd.escribir_cadena_consulta_add_informe_usuario_en_stringbuilder_bd(usuario, informe, .grupo, "", "", .agrupar_por_columnas, If(.canales_informe, New List(Of String)), .id_resolucion_informe, .id_color_informe, If(.nombres_columnas_informe, New List(Of String)), .id_plantilla_informe, consulta)
         End With
     End Sub
 
@@ -362,13 +362,15 @@ Partial Public Class CommsServerClass
     End Sub
 
     ''' <summary>
-    ''' Canales con nombre de la estación, con su último valor conocido.
+    ''' Canales con nombre o unidad de la estación, con su configuración y su último valor conocido.
     ''' </summary>
     Private Sub escribir_consulta_canales(estacion As String, consulta As StringBuilder)
         bd.escribir_cadena_consulta_delete_todos_canales_estacion_en_stringbuilder_bd(estacion, consulta)
         With Nemos(estacion)
+            If .canales_que_estan_en_la_BD Is Nothing Then .canales_que_estan_en_la_BD = New HashSet(Of Short)
+            .canales_que_estan_en_la_BD.Clear()
             For Each canal In .Channels_configuration
-                If canal Is Nothing OrElse canal.name_aux Is Nothing OrElse canal.name_aux = "" Then Continue For
+                If canal Is Nothing OrElse (String.IsNullOrEmpty(canal.name_aux) AndAlso String.IsNullOrEmpty(canal.unit)) Then Continue For
                 Dim ultimo_valor As Single = 0
                 Dim ultimo_valor_es_valido As Boolean = False
                 Try
@@ -376,7 +378,9 @@ Partial Public Class CommsServerClass
                     ultimo_valor_es_valido = .Channels_last_known_values.ValueIsValid(canal.id)
                 Catch ex As Exception
                 End Try
-                bd.escribir_cadena_consulta_add_canal_estacion_en_stringbuilder_bd(estacion, canal.id, canal.name_aux, "", "", ultimo_valor, ultimo_valor_es_valido, "", "", "", "", "", "", "", "", "", consulta)
+                bd.escribir_cadena_consulta_add_canal_estacion_en_stringbuilder_bd(estacion, canal.id, If(canal.name_aux, ""), If(canal.type, ""), If(canal.unit, ""), ultimo_valor, ultimo_valor_es_valido, canal.GraphSEL, canal.GraphMIN, canal.GraphMAX, If(canal.GraphLEFT_AXIS = "True", "Left", "Right"),
+                                                                    canal.GraphLOW_THRESHOLD, canal.GraphHIGH_THRESHOLD, canal.GraphSCALE, canal.GraphOFFSET, canal.GraphCOLOR, consulta)
+                .canales_que_estan_en_la_BD.Add(canal.id)
             Next
         End With
     End Sub

@@ -1,0 +1,166 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports Xunit
+
+''' <summary>
+''' ZeusWeb y la API REST de ZeusServer: bin/ZeusServer.exe bajo Mono con HOME en una carpeta
+''' temporal y TCPIPPort en un puerto libre; la estación y el usuario se dan de alta como lo hace
+''' DraneVex, por su enlace con el servidor (puerto 65000).
+''' </summary>
+<Collection("Procesos Zeus")>
+Public Class ZeusWebTests
+
+    Private Shared Function CarpetaBin() As String
+        Dim carpeta As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While carpeta IsNot Nothing AndAlso Not File.Exists(Path.Combine(carpeta.FullName, "bin", "ZeusServer.exe"))
+            carpeta = carpeta.Parent
+        End While
+        Return Path.Combine(carpeta.FullName, "bin")
+    End Function
+
+    ' Petición HTTP sin seguir redirecciones: código, cabeceras y cuerpo
+    Private Shared Function Pedir(url As String, Optional cookie As String = "", Optional formulario As String = Nothing, Optional token As String = "") As (codigo As Integer, cabeceras As WebHeaderCollection, cuerpo As String)
+        Dim peticion = CType(WebRequest.Create(url), HttpWebRequest)
+        peticion.AllowAutoRedirect = False
+        If cookie <> "" Then peticion.Headers("Cookie") = cookie
+        If token <> "" Then peticion.Headers("Authorization") = "Bearer " & token
+        If formulario IsNot Nothing Then
+            peticion.Method = "POST"
+            peticion.ContentType = "application/x-www-form-urlencoded"
+            Dim datos = Encoding.UTF8.GetBytes(formulario)
+            peticion.GetRequestStream().Write(datos, 0, datos.Length)
+        End If
+        Dim respuesta As HttpWebResponse
+        Try
+            respuesta = CType(peticion.GetResponse(), HttpWebResponse)
+        Catch ex As WebException When ex.Response IsNot Nothing
+            respuesta = CType(ex.Response, HttpWebResponse)
+        End Try
+        Using lector As New StreamReader(respuesta.GetResponseStream())
+            Return (CInt(respuesta.StatusCode), respuesta.Headers, lector.ReadToEnd())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub LoginPaginasYAPIREST_ConUnUsuarioDadoDeAltaPorDraneVex()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Dim libre As New TcpListener(IPAddress.Loopback, 0)
+        libre.Start()
+        Dim puerto As Integer = CType(libre.LocalEndpoint, IPEndPoint).Port
+        libre.Stop()
+        Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {{"TCPIPPort", puerto.ToString()}})
+        Dim web As String = "http://127.0.0.1:" & puerto & "/"
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(CarpetaBin(), "ZeusServer.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = CarpetaBin()}
+        info.EnvironmentVariables("HOME") = carpeta
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim servidor As Process = Process.Start(info)
+        Try
+            Dim limite As Date = Now.AddSeconds(40)
+            Dim login As String = ""
+            While login = "" AndAlso Now < limite
+                Try
+                    login = Pedir(web).cuerpo
+                Catch ex As WebException
+                    Threading.Thread.Sleep(500)
+                End Try
+            End While
+            Assert.Contains("chklogin.html", login)
+            Dim enlace_ui As Boolean = False
+            While Not enlace_ui AndAlso Now < limite
+                Try
+                    Using prueba As New TcpClient("127.0.0.1", 65000)
+                        enlace_ui = True
+                    End Using
+                Catch ex As SocketException
+                    Threading.Thread.Sleep(500)
+                End Try
+            End While
+
+            ' Alta como la hace DraneVex: la estación, el usuario y después su acceso a la estación
+            Dim estacion = DraneVex.comunicaciones_con_server.NewEmptyNemos()
+            estacion.ZeusID = "EST1" : estacion.nombre_alias = "Deposito norte" : estacion.Model = "HERMES_M100" : estacion.Group = "Pruebas" : estacion.GEO_LAT = "40.41" : estacion.GEO_LNG = "-3.70"
+            DraneVex.comunicaciones_con_server.CheckNemos(estacion)
+            estacion.Sumas = estacion.Sumas.Select(Function(suma) If(suma, "")).ToArray
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
+            Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True}
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
+            usuario.estaciones_a_las_que_tiene_acceso.Add("EST1")
+            Threading.Thread.Sleep(1000)
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
+
+            ' Contraseña errónea: vuelta a la página de login con el aviso
+            Dim fallo = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=otra&csrf-token=x")
+            Assert.Equal(302, fallo.codigo)
+            Assert.Equal("index.html?error=1", fallo.cabeceras("Location"))
+            Assert.Equal(302, Pedir(web & "general.html").codigo)
+
+            Dim entrada = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
+            limite = Now.AddSeconds(20)
+            Do
+                Threading.Thread.Sleep(500)
+                entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x")
+            Loop While entrada.cabeceras("Location") <> "general.html" AndAlso Now < limite
+            Assert.Equal("general.html", entrada.cabeceras("Location"))
+            Dim cookie As String = entrada.cabeceras("Set-Cookie").Split(";"c)(0)
+
+            Dim panel = Pedir(web & "general.html", cookie)
+            Assert.Equal(200, panel.codigo)
+            Assert.Contains("Deposito norte", panel.cuerpo)
+            Assert.Contains("EST1", Pedir(web & "mapa.html", cookie).cuerpo)
+            Assert.Contains("sinoptico.html?e=EST1", Pedir(web & "synoptics.html?estacion=EST1", cookie).cuerpo)
+            Assert.Contains("Deposito norte", Pedir(web & "administracion-estaciones.html?estacion=EST1", cookie).cuerpo)
+            Assert.Contains("EST1", Pedir(web & "datos_html_tree_estaciones.html", cookie).cuerpo)
+            Assert.Equal(200, Pedir(web & "scripts/jquery.min.js").codigo)
+
+            ' Cerrar la sesión deja la cookie sin valor
+            Assert.Equal(302, Pedir(web & "logout.html", cookie).codigo)
+            Assert.Equal("index.html", Pedir(web & "general.html", cookie).cabeceras("Location"))
+
+            ' API REST: token, estaciones y últimos valores; un token malo no pasa
+            Dim token = Pedir(web & "api/v1/token", formulario:="user=ana&password=clave-de-ana-1")
+            Assert.Equal(200, token.codigo)
+            Dim jwt As String = CStr(New Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(token.cuerpo)("message"))
+            Dim estaciones = Pedir(web & "api/v1/myStations", token:=jwt)
+            Assert.Equal(200, estaciones.codigo)
+            Assert.Contains("EST1", estaciones.cuerpo)
+            Assert.Equal(200, Pedir(web & "api/v1/LastKnownValues?stationID=EST1", token:=jwt).codigo)
+            Assert.Equal(401, Pedir(web & "api/v1/myStations", token:=jwt.Substring(0, jwt.Length - 4) & "AAA=").codigo)
+            Assert.Equal(401, Pedir(web & "api/v1/token", formulario:="user=ana&password=otra").codigo)
+        Finally
+            ' El servidor arranca también el watchdog con el mismo HOME: se paran todos los de la carpeta
+            For vuelta As Integer = 1 To 2
+                For Each proceso_proc As String In Directory.GetDirectories("/proc")
+                    Try
+                        If File.ReadAllText(proceso_proc & "/environ").Split(ChrW(0)).Contains("HOME=" & carpeta) Then Process.GetProcessById(CInt(Path.GetFileName(proceso_proc))).Kill()
+                    Catch ex As Exception
+                    End Try
+                Next
+                Threading.Thread.Sleep(500)
+            Next
+            Try
+                Directory.Delete(carpeta, True)
+            Catch ex As Exception
+            End Try
+        End Try
+    End Sub
+
+    ' El token que el servidor escribe en la cookie usrzeus es el que lee; uno alterado no vale
+    <Fact>
+    Public Sub TokenDeLaCookieWeb_SeLeeElQueSeEscribe()
+        Dim token As String = ZeusServer.ZeusWeb.CreateTokenForWeb("ana", "clave", "127.0.0.1", Now.AddHours(1).ToString("ddMMyyyyHHmmss"))
+        Dim cookies As New Dictionary(Of String, String) From {{"usrzeus", WebUtility.UrlDecode(token)}}
+        Dim usuario As String = ""
+        Assert.True(ZeusServer.ZeusWeb.cookiesTryGetLoginValue(cookies, "usrzeus", usuario))
+        Assert.Equal("ana", usuario)
+        Assert.NotEqual("", ZeusServer.ZeusWeb.cookiesTryGetSessionID(token))
+        Dim alterado As String = WebUtility.UrlDecode(token)
+        cookies("usrzeus") = alterado.Substring(0, 30) & If(alterado(30) = "A"c, "B", "A") & alterado.Substring(31)
+        Assert.False(ZeusServer.ZeusWeb.cookiesTryGetLoginValue(cookies, "usrzeus", usuario))
+        ' Caducado
+        cookies("usrzeus") = WebUtility.UrlDecode(ZeusServer.ZeusWeb.CreateTokenForWeb("ana", "clave", "127.0.0.1", Now.AddHours(-1).ToString("ddMMyyyyHHmmss")))
+        Assert.False(ZeusServer.ZeusWeb.cookiesTryGetLoginValue(cookies, "usrzeus", usuario))
+    End Sub
+
+End Class
