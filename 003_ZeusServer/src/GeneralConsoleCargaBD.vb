@@ -134,7 +134,24 @@ Partial Public Module GeneralConsole
                     Dim estacion As String = texto_bd(base_datos, "estacion")
                     Dim id_canal As Integer = entero_bd(base_datos, "id_canal")
                     If estaciones.ContainsKey(estacion) AndAlso id_canal >= 0 AndAlso id_canal < estaciones(estacion).Channels_configuration.Length Then
-                        estaciones(estacion).Channels_configuration(id_canal).name_aux = texto_bd(base_datos, "nombre_canal")
+                        With estaciones(estacion).Channels_configuration(id_canal)
+                            .name_aux = texto_bd(base_datos, "nombre_canal")
+                            .type = texto_bd(base_datos, "tipo_canal")
+                            .unit = texto_bd(base_datos, "unidad_canal")
+                            If texto_bd(base_datos, "grafica_posicion_escala") <> "" Then
+                                .GraphSEL = texto_bd(base_datos, "grafica_mostrar_este_canal")
+                                .GraphMIN = texto_bd(base_datos, "grafica_valor_minimo_escala")
+                                .GraphMAX = texto_bd(base_datos, "grafica_valor_maximo_escala")
+                                .GraphLEFT_AXIS = (texto_bd(base_datos, "grafica_posicion_escala") = "Left").ToString
+                                .GraphRIGHT_AXIS = (texto_bd(base_datos, "grafica_posicion_escala") <> "Left").ToString
+                                .GraphLOW_THRESHOLD = texto_bd(base_datos, "grafica_umbral_inferior_escala")
+                                .GraphHIGH_THRESHOLD = texto_bd(base_datos, "grafica_umbral_superior_escala")
+                                .GraphSCALE = texto_bd(base_datos, "grafica_factor_multiplicacion_valores")
+                                .GraphOFFSET = texto_bd(base_datos, "grafica_offset_valores")
+                                .GraphCOLOR = texto_bd(base_datos, "grafica_color")
+                            End If
+                        End With
+                        estaciones(estacion).canales_que_estan_en_la_BD.Add(CShort(id_canal))
                         Dim ultimo_valor = bd.obtener_dato_BD(base_datos, "ultimo_valor", False)
                         If ultimo_valor IsNot Nothing AndAlso Not IsDBNull(ultimo_valor) Then estaciones(estacion).Channels_last_known_values.Value(id_canal) = CSng(ultimo_valor)
                         estaciones(estacion).Channels_last_known_values.ValueIsValid(id_canal) = entero_bd(base_datos, "ultimo_valor_es_valido") <> 0
@@ -146,6 +163,15 @@ Partial Public Module GeneralConsole
                     Dim estacion As String = texto_bd(base_datos, "estacion")
                     If estaciones.ContainsKey(estacion) Then
                         estaciones(estacion).Views(texto_bd(base_datos, "nombre_vista")) = texto_bd(base_datos, "canales_vista").Split({";"c}, StringSplitOptions.RemoveEmptyEntries).ToList
+                    End If
+                End Sub).ConfigureAwait(False)
+
+            Await recorrer_tabla_estaciones("tags_sinopticos_estaciones",
+                Sub(base_datos)
+                    Dim estacion As String = texto_bd(base_datos, "estacion")
+                    If estaciones.ContainsKey(estacion) Then
+                        estaciones(estacion).Sinoptic_configuration.TagsSinoptic(texto_bd(base_datos, "nombre_tag")) = texto_bd(base_datos, "valor")
+                        estaciones(estacion).Sinoptic_configuration.TipoTagsSinoptic(texto_bd(base_datos, "nombre_tag")) = texto_bd(base_datos, "tipo_tag")
                     End If
                 End Sub).ConfigureAwait(False)
 
@@ -203,6 +229,14 @@ Partial Public Module GeneralConsole
                     usuario.nombre_personal = texto_bd(base_datos, "NombrePersonal")
                     usuario.apellidos = texto_bd(base_datos, "Apellidos")
                     If bd.comprobar_campo_existe(base_datos, "AuthEncrypted2") Then usuario.contraseña = If(DecryptStringFromRegistry(texto_bd(base_datos, "AuthEncrypted2")), "")
+                    usuario.limite_dias_visualizacion_alarmas = entero_bd(base_datos, "limite_dias_visualizacion_alarmas")
+                    usuario.Idioma = entero_bd(base_datos, "Idioma")
+                    usuario.AlarmBeep = entero_bd(base_datos, "AlarmBeep") <> 0
+                    usuario.HistorEn = entero_bd(base_datos, "HistorEn") <> 0
+                    usuario.GraphEn = entero_bd(base_datos, "GraphEn") <> 0
+                    usuario.ModifyGraphs = entero_bd(base_datos, "ModifyGraphs") <> 0
+                    usuario.RealTEn = entero_bd(base_datos, "RealTEn") <> 0
+                    usuario.SendCommandsEn = entero_bd(base_datos, "SendSMSEn") <> 0
                     usuario.ReportsEn = entero_bd(base_datos, "ReportsEn") <> 0
                     usuario.ResendAlarmsEn = entero_bd(base_datos, "ResendAlarmsEn") <> 0
                     usuario.DataCallEn = entero_bd(base_datos, "DataCallEn") <> 0
@@ -216,6 +250,7 @@ Partial Public Module GeneralConsole
                     usuario.MapType = entero_bd(base_datos, "MapType")
                     usuario.sinopticos_en_dashboard = entero_bd(base_datos, "SynopticsOnDashboard") <> 0
                     usuario.mapa_en_vez_dashboard_apps = entero_bd(base_datos, "MapAsStartScreenApp") <> 0
+                    usuario.reenvio_alarmas = texto_bd(base_datos, "ReenvioAlarmas")
                     For i As Integer = 0 To usuario.TBOT.Length - 1
                         If bd.comprobar_campo_existe(base_datos, "TBOT" & i) Then usuario.TBOT(i) = texto_bd(base_datos, "TBOT" & i)
                         If bd.comprobar_campo_existe(base_datos, "MBOT" & i) Then usuario.MBOT(i) = texto_bd(base_datos, "MBOT" & i)
@@ -239,6 +274,34 @@ Partial Public Module GeneralConsole
                     If usuarios.ContainsKey(usuario) Then usuarios(usuario).sub_usuarios.Add(texto_bd(base_datos, "sub_usuario"))
                 End Sub).ConfigureAwait(False)
 
+            ' Máscaras de reenvío de alarmas: por destino y estación, los canales unidos con ";"
+            Await recorrer_tabla_usuarios("mascara_reenvio_alarmas_cliente",
+                Sub(base_datos)
+                    Dim usuario As String = texto_bd(base_datos, "nombre_de_usuario")
+                    If Not usuarios.ContainsKey(usuario) Then Exit Sub
+                    Dim destino As String = texto_bd(base_datos, "destino")
+                    If Not usuarios(usuario).mascara_reenvio_alarmas.ContainsKey(destino) Then usuarios(usuario).mascara_reenvio_alarmas(destino) = New Dictionary(Of String, List(Of Short))(StringComparer.OrdinalIgnoreCase)
+                    usuarios(usuario).mascara_reenvio_alarmas(destino)(texto_bd(base_datos, "estacion")) = texto_bd(base_datos, "canales_estacion").Split({";"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(c) CShort(c)).ToList
+                End Sub).ConfigureAwait(False)
+
+            ' Informes de cada usuario: las listas se guardan unidas con ";"
+            Await recorrer_tabla_usuarios("informes_cliente",
+                Sub(base_datos)
+                    Dim usuario As String = texto_bd(base_datos, "nombre_de_usuario")
+                    If Not usuarios.ContainsKey(usuario) Then Exit Sub
+                    Dim informe As New Reports With {
+                        .nombre_informe = texto_bd(base_datos, "nombre_informe"),
+                        .grupo = texto_bd(base_datos, "grupo"),
+                        .agrupar_por_columnas = entero_bd(base_datos, "agrupar_por_columnas") <> 0,
+                        .canales_informe = texto_bd(base_datos, "canales_informe").Split({";"c}, StringSplitOptions.RemoveEmptyEntries).ToList,
+                        .id_resolucion_informe = entero_bd(base_datos, "resolucion_id"),
+                        .id_color_informe = entero_bd(base_datos, "color_id"),
+                        .id_plantilla_informe = entero_bd(base_datos, "plantilla_id")}
+                    Dim nombres_columnas As String = texto_bd(base_datos, "nombres_columnas_informe")
+                    If nombres_columnas <> "" Then informe.nombres_columnas_informe = nombres_columnas.Split(";"c).ToList
+                    usuarios(usuario).Reports(informe.nombre_informe) = informe
+                End Sub).ConfigureAwait(False)
+
             DatosUsuarios.Clear()
             emailsUsuarios.Clear()
             estaciones_relacionadas_con_usuarios.Clear()
@@ -251,6 +314,14 @@ Partial Public Module GeneralConsole
                 Next
                 For Each subusuario As String In usuario.Value.sub_usuarios
                     subusuarios_relacionados_con_padres.GetOrAdd(subusuario, New List(Of String)).Add(usuario.Key)
+                Next
+            Next
+            ' Las dos cuentas OPC UA no se guardan en la BD: tienen acceso a todas las estaciones, y
+            ' su presencia indica que la carga de usuarios ha terminado
+            For Each usuario_opc As String In {"OPC UA Data Access", "OPC UA Historical Data Access"}
+                DatosUsuarios(usuario_opc) = New PropiedadesUsuarios With {.nombre = usuario_opc, .contraseña = GenerarStringSeguro(32), .estaciones_a_las_que_tiene_acceso = Nemos.Keys.ToList()}
+                For Each estacion As String In Nemos.Keys
+                    estaciones_relacionadas_con_usuarios.GetOrAdd(estacion, New List(Of String)).Add(usuario_opc)
                 Next
             Next
             Return True

@@ -736,9 +736,10 @@ Partial Public Module Globales
 
 #Region "Hebras"
 
-    ' Envío por email de los informes personalizados automáticos.
-    ' PENDIENTE: ni Reports ni TPNemos guardan todavía la programación del envío (columna email_auto de
-    ' informes_cliente, columnas informes_automaticos_* de estaciones), así que la hebra no tiene nada que enviar.
+    ' Envío por email de los informes personalizados automáticos. De ese envío sólo queda la columna
+    ' email_auto de informes_cliente: Reports no tiene campo para ella, se guarda siempre vacía y ninguna
+    ' columna ni ajuste dice cuándo enviar, así que la hebra no tiene nada que enviar. Los RPAuto_* de las
+    ' estaciones son los informes de las descargas automáticas por llamada de datos GSM, no de esta hebra.
     Public Sub HebraEmailsInformesPersonalizadosAutomaticos()
         While True
             Thread.Sleep(60000)

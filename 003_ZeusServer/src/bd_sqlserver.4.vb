@@ -28,9 +28,10 @@ Partial Module bd_sqlserver
         usuario_sqlserver = If(DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Username", "")) Is Nothing, "", DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Username", ""))).Replace("'", "''")
         contraseña_sqlserver = If(DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Pass", "")) Is Nothing, "", DecryptStringFromRegistry(GetSetting(MANUFACTURER, PNAME, "SQLServer_Pass", ""))).Replace("'", "''")
         trusted_connection = GetSetting(MANUFACTURER, PNAME, "SQLServer_Trusted_Connection", "False")
-        ' The port is appended as "host,port" only for TCP/IP, so "srv" with port 1433 gives "Data
-        ' Source=srv,1433". Shared Memory and Named Pipes get the bare host.
-        cadena_conexion_sqlserver = "Database=" & nombre_base_datos_sqlserver & ";Data Source=" & direccion_base_datos_sqlserver & If(protocolo_sqlserver = "dbmssocn", "," & puerto_sqlserver, "") & ";MultipleActiveResultSets=True;Network Library=" & protocolo_sqlserver & ";Trusted_Connection=" & trusted_connection & ";application name=ZeusServer;Connection Timeout=40;max pool size=500;User Id=" & usuario_sqlserver & ";Password=" & contraseña_sqlserver
+        ' The protocol goes as a prefix of the host (Mono's SqlClient takes no "Network Library"), and
+        ' the port is appended as "host,port" only for TCP/IP, so "srv" with port 1433 gives "Data
+        ' Source=tcp:srv,1433". Shared Memory and Named Pipes get the bare host after lpc: or np:.
+        cadena_conexion_sqlserver = "Database=" & nombre_base_datos_sqlserver & ";Data Source=" & If(protocolo_sqlserver = "dbmssocn", "tcp:", If(protocolo_sqlserver = "dbnmpntw", "np:", If(protocolo_sqlserver = "dbmslpcn", "lpc:", ""))) & direccion_base_datos_sqlserver & If(protocolo_sqlserver = "dbmssocn", "," & puerto_sqlserver, "") & ";MultipleActiveResultSets=True;Trusted_Connection=" & trusted_connection & ";application name=ZeusServer;Connection Timeout=40;max pool size=500;User Id=" & usuario_sqlserver & ";Password=" & contraseña_sqlserver
 
         Dim SQLconnect As New SqlConnection(cadena_conexion_sqlserver)
         Dim cadena_sql = ""

@@ -1,0 +1,171 @@
+Imports System.IO
+Imports Xunit
+Imports ZeusServer
+
+''' <summary>
+''' Motores de BD de ZeusServer, mantenimiento e importación de registros, dentro de la prueba con
+''' sus ajustes bajo otro nombre de programa. SQLite en una carpeta temporal; MariaDB (por MySQL) en
+''' 127.0.0.1:3306, usuario zeus/zeus, BD zeus, como la deja .ci/run.
+''' </summary>
+Public Class BaseDatosTests
+
+    Private Const PROGRAMA_PRUEBAS As String = "ZeusPruebasBD"
+
+    Private Shared Async Function PrepararServidor() As Task(Of String)
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-bd-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(carpeta)
+        Globales.MANUFACTURER = "Raltefen"
+        Globales.PNAME = PROGRAMA_PRUEBAS
+        Globales.ApplicationDataPath = "\Raltefen\" & PROGRAMA_PRUEBAS
+        ' Claves de la instalación con las que se cifran los ajustes de usuario y contraseña
+        criptografia.UIDEncrypt = "pruebas1"
+        criptografia.PassEncrypt = "pruebasBD1234567"
+        criptografia.keyHMACEncrypt = "pruebasHMAC12345"
+        Dim puerto_libre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        puerto_libre.Start()
+        Dim puerto As Integer = CType(puerto_libre.LocalEndpoint, Net.IPEndPoint).Port
+        puerto_libre.Stop()
+        For Each ajuste In {({"BD_Path", carpeta}), ({"TCPIPPort", CStr(puerto)}), ({"HistExpire", "1"}), ({"AlarmExpire", "1"}),
+                            ({"MySQL_Host", "127.0.0.1"}), ({"MySQL_BD", "zeus"}),
+                            ({"MySQL_Username", criptografia.EncryptStringToRegistry("zeus")}), ({"MySQL_Pass", criptografia.EncryptStringToRegistry("zeus")})}
+            SaveSetting(Globales.MANUFACTURER, Globales.PNAME, ajuste(0), ajuste(1))
+        Next
+        Assert.Equal("", Await bd.inicializar_base_datos(bd.tipo_DBMS.SQLite))
+        Globales.InstanciaCommsServer = New CommsServerClass
+        Return carpeta
+    End Function
+
+    Private Shared Sub Limpiar(carpeta As String)
+        Try
+            DeleteSetting("Raltefen", PROGRAMA_PRUEBAS)
+        Catch ex As Exception
+        End Try
+        Try
+            Directory.Delete(carpeta, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Shared Async Function Escribir(estacion As String, ParamArray fechas As Date()) As Task
+        Dim base_datos As Object = bd.nueva_variable_bd()
+        base_datos = (Await bd.abrir_historicos(base_datos, bd.LecturaEscritura.Escritura)).base_datos
+        For Each fecha In fechas
+            base_datos = (Await bd.add_historico_bd(base_datos, estacion, fecha, 0, 3, 7.5)).base_datos
+        Next
+        bd.cerrar_base_datos_historicos(base_datos)
+    End Function
+
+    Private Shared Async Function Leer(estacion As String) As Task(Of List(Of Date))
+        Dim fechas As New List(Of Date)
+        Dim base_datos As Object = bd.nueva_variable_bd()
+        Dim resultado = Await bd.abrir_historicos(base_datos, bd.LecturaEscritura.Lectura, estacion)
+        base_datos = resultado.base_datos
+        While resultado.hay_resultados
+            fechas.Add(CDate(bd.obtener_dato_BD(base_datos, "Fecha")))
+            resultado = Await bd.fila_siguiente_bd(base_datos)
+            base_datos = resultado.base_datos
+        End While
+        bd.cerrar_base_datos_historicos(base_datos)
+        Return fechas
+    End Function
+
+    Private Shared Function Esperar(condicion As Func(Of Boolean), segundos As Integer) As Boolean
+        Dim limite As Date = Now.AddSeconds(segundos)
+        While Not condicion()
+            If Now > limite Then Return False
+            Threading.Thread.Sleep(200)
+        End While
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' La configuración de BD que manda DraneVex ("MySQL,True") pasa el servidor a MariaDB e importa
+    ''' los registros de la BD SQLite anterior; "SQLite,False" lo devuelve a SQLite sin importar.
+    ''' </summary>
+    <Fact>
+    Public Async Function CambioDeMotorDesdeDraneVex_ImportaLaBDAntiguaYLeeEnCadaMotor() As Task
+        Dim carpeta As String = Await PrepararServidor()
+        Dim estacion As String = "PRB" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Try
+            Await Escribir(estacion, New Date(2026, 1, 2, 3, 4, 5), New Date(2026, 1, 2, 3, 5, 5))
+            Assert.Equal(2, (Await Leer(estacion)).Count)
+
+            comunicaciones_con_ui.mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = ""
+            Await Task.Run(Sub() comunicaciones_con_ui.aplicar_configuracion_bd_desde_UI("MySQL,True"))
+            Assert.Equal(bd.tipo_DBMS.MySQL, bd.MyDBMS)
+            Assert.True(Esperar(Function() comunicaciones_con_ui.mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = "CLOSE", 60))
+            Assert.Equal({New Date(2026, 1, 2, 3, 4, 5), New Date(2026, 1, 2, 3, 5, 5)}, (Await Leer(estacion)).ToArray)
+            Assert.Equal("MySQL", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", ""))
+
+            Await Task.Run(Sub() comunicaciones_con_ui.aplicar_configuracion_bd_desde_UI("SQLite,False"))
+            Assert.Equal(bd.tipo_DBMS.SQLite, bd.MyDBMS)
+            Assert.Equal(Lang.Translate("Configuración aplicada con éxito"), comunicaciones_con_ui.mensaje_inicializacion_bd)
+        Finally
+            bd.inicializar_base_datos(bd.tipo_DBMS.SQLite).Wait()
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Un MySQL que no responde deja el servidor en el motor que tenía y avisa a DraneVex.
+    ''' </summary>
+    <Fact>
+    Public Async Function CambioAUnMySQLQueNoResponde_NoCambiaElAjusteYAvisa() As Task
+        Dim carpeta As String = Await PrepararServidor()
+        Try
+            SaveSetting(Globales.MANUFACTURER, Globales.PNAME, "MySQL_Port", "1")
+            Await Task.Run(Sub() comunicaciones_con_ui.aplicar_configuracion_bd_desde_UI("MySQL,True"))
+            Assert.StartsWith(Lang.Translate("Ha ocurrido un error al inicializar la nueva Base de Datos:"), comunicaciones_con_ui.mensaje_inicializacion_bd)
+            Assert.Equal("SQLite", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", "SQLite"))
+        Finally
+            bd.inicializar_base_datos(bd.tipo_DBMS.SQLite).Wait()
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Borrado diario de caducados (HistExpire 1 mes), optimización manual pedida por DraneVex y
+    ''' renombrado de los registros de una estación.
+    ''' </summary>
+    <Fact>
+    Public Async Function PurgaOptimizacionYRenombrado_SobreSQLite() As Task
+        Dim carpeta As String = Await PrepararServidor()
+        Try
+            Await Escribir("VIEJA", Now.AddMonths(-3), Now.AddMinutes(-5))
+            Await Task.Run(Sub() Globales.mantenimiento_registros_caducados_BBDD())
+            Assert.Single(Await Leer("VIEJA"))
+
+            comunicaciones_con_ui.logMantenimiento = New Concurrent.ConcurrentQueue(Of String)
+            comunicaciones_con_ui.OptimizarBDManual_desde_UI()
+            Assert.True(Esperar(Function() comunicaciones_con_ui.logMantenimiento.Contains(Lang.Translate("MANTENIMIENTO TERMINADO")), 60))
+
+            comunicaciones_con_ui.logMantenimiento = New Concurrent.ConcurrentQueue(Of String)
+            comunicaciones_con_ui.renombrar_historicos_por_parte_UI("VIEJA", "NUEVA")
+            Assert.True(Esperar(Function() comunicaciones_con_ui.logMantenimiento.Contains(Lang.Translate("MANTENIMIENTO TERMINADO")), 60))
+            Assert.Empty(Await Leer("VIEJA"))
+            Assert.Single(Await Leer("NUEVA"))
+        Finally
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Históricos de un CSV que manda DraneVex: cada canal de la cabecera ("nombre:canal") a su canal.
+    ''' </summary>
+    <Fact>
+    Public Async Function ImportacionDeCSV_GuardaCadaCanalYConfirma() As Task
+        Dim carpeta As String = Await PrepararServidor()
+        Try
+            Dim archivo As String = Path.Combine(carpeta, "historico.csv")
+            File.WriteAllText(archivo, "CSV1" & vbCrLf & "Fecha,Motivo,Temp:0,Hum:1" & vbCrLf & "01/12/2026 10:00:00,EVENT_NORMAL,21.5,40" & vbCrLf & "01/12/2026 11:00:00,EVENT_NORMAL,22.5," & vbCrLf)
+            comunicaciones_con_ui.confirmacion_importacion_desde_csv_terminada_por_server = False
+            Assert.True(Await comunicaciones_con_ui.importar_historicos_desde_path_archivo_csv_mandado_desde_ui(archivo))
+            Assert.True(comunicaciones_con_ui.confirmacion_importacion_desde_csv_terminada_por_server)
+            ' Tres valores: la celda vacía de Hum no se guarda
+            Assert.Equal({New Date(2026, 12, 1, 10, 0, 0), New Date(2026, 12, 1, 10, 0, 0), New Date(2026, 12, 1, 11, 0, 0)}, (Await Leer("CSV1")).ToArray)
+        Finally
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+End Class

@@ -1,0 +1,145 @@
+Imports System.IO
+Imports Xunit
+Imports ZeusServer
+
+''' <summary>
+''' Informes de ZeusServer sobre una BD SQLite en una carpeta temporal, con sus ajustes bajo otro
+''' nombre de programa.
+''' </summary>
+Public Class InformesTests
+
+    Private Const PROGRAMA_PRUEBAS As String = "ZeusPruebasInformes"
+
+    Private Shared Async Function PrepararBD() As Task(Of String)
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-informes-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(carpeta)
+        Globales.MANUFACTURER = "Raltefen"
+        Globales.PNAME = PROGRAMA_PRUEBAS
+        Globales.ApplicationDataPath = "\Raltefen\" & PROGRAMA_PRUEBAS
+        SaveSetting(Globales.MANUFACTURER, Globales.PNAME, "BD_Path", carpeta)
+        Assert.Equal("", Await bd.inicializar_base_datos(bd.tipo_DBMS.SQLite))
+        Return carpeta
+    End Function
+
+    Private Shared Sub Limpiar(carpeta As String)
+        Try
+            DeleteSetting("Raltefen", PROGRAMA_PRUEBAS)
+        Catch ex As Exception
+        End Try
+        Try
+            Directory.Delete(carpeta, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>Históricos de EST1 (canales 0 y 1) y un usuario con un informe diario de los dos canales.</summary>
+    Private Shared Async Function DatosDelInforme() As Task
+        Dim base_datos As Object = bd.nueva_variable_bd()
+        base_datos = (Await bd.abrir_historicos(base_datos, bd.LecturaEscritura.Escritura)).base_datos
+        For hora As Integer = 10 To 12
+            base_datos = (Await bd.add_historico_bd(base_datos, "EST1", New Date(2026, 12, 1, hora, 0, 0), 0, 0, 20 + hora)).base_datos
+            base_datos = (Await bd.add_historico_bd(base_datos, "EST1", New Date(2026, 12, 1, hora, 0, 0), 0, 1, 40 + hora)).base_datos
+        Next
+        bd.cerrar_base_datos_historicos(base_datos)
+        Dim usuario As New Globales.PropiedadesUsuarios With {.nombre = "ana"}
+        usuario.estaciones_a_las_que_tiene_acceso.Add("EST1")
+        usuario.Reports("diario") = New Globales.Reports With {.nombre_informe = "diario", .canales_informe = New List(Of String) From {"EST1:0", "EST1:1"}, .id_resolucion_informe = 1}
+        Globales.DatosUsuarios("ana") = usuario
+    End Function
+
+    <Fact>
+    Public Async Function InformeDeUnUsuario_SaleEnCSVYEnPDF() As Task
+        Dim carpeta As String = Await PrepararBD()
+        Try
+            Await DatosDelInforme()
+            Dim csv As String = CStr(Await Informes.InformeUsuarioToCSV(bd.crear_nueva_conexion_bd(), "ana", "diario", 1, New Date(2026, 12, 1), New Date(2026, 12, 1, 23, 59, 59)))
+            Dim lineas As String() = csv.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+            ' El id del informe, la cabecera, una fila por canal del día, los globales y el total
+            Assert.Equal("""diario""", lineas(0))
+            Assert.Equal(7, lineas.Length)
+            Assert.StartsWith("""01/12/2026"",""01/12/2026"",""""", lineas(2))
+            Assert.Contains("""30"",""10:00:00"",""32"",""12:00:00"",""31""", lineas(2))
+            Assert.Contains("""50"",""10:00:00"",""52"",""12:00:00"",""51""", lineas(3))
+
+            ' El PDF se hace con el cuerpo del CSV, sin la línea del id del informe
+            Dim cuerpo As String = csv.Substring(csv.IndexOf(vbCrLf) + 2)
+            Dim pdf As String = Informes.InformeUsuarioToPDF("diario", cuerpo, "Cabecera del informe", {}, 0, True, False, -1, New List(Of String))
+            Dim lector As New iTextSharp.text.pdf.PdfReader(pdf)
+            Dim texto As String = Text.Encoding.ASCII.GetString(lector.GetPageContent(1))
+            lector.Close()
+            File.Delete(pdf)
+            ' Las celdas de la tabla llevan los valores de las filas del CSV
+            Assert.Contains("(52)", texto)
+            Assert.Contains("(12:00:00)", texto)
+        Finally
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Un informe guardado por la hebra de escritura de usuarios vuelve con todos sus campos al cargar
+    ''' los usuarios de la BD, como al arrancar el servidor.
+    ''' </summary>
+    <Fact>
+    Public Async Function InformeDeUnUsuario_SeGuardaYSeCargaDeLaBD() As Task
+        Dim carpeta As String = Await PrepararBD()
+        Try
+            Globales.InstanciaCommsServer = New CommsServerClass
+            Globales.InstanciaCommsServer.LoadConf()
+            Dim usuario As New Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave"}
+            Dim nombres_columnas As New List(Of String)(Enumerable.Repeat("DEFAULT", 10))
+            nombres_columnas(1) = ""
+            usuario.Reports("mensual") = New Globales.Reports With {.nombre_informe = "mensual", .grupo = "zona", .agrupar_por_columnas = True, .canales_informe = New List(Of String) From {"EST1:0", "EST1:1"},
+                                                                   .id_resolucion_informe = 3, .id_color_informe = 2, .id_plantilla_informe = 4, .nombres_columnas_informe = nombres_columnas}
+            Globales.DatosUsuarios("luis") = usuario
+            Globales.InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("anadir_usuario_login;luis")
+            Globales.InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("guardar_usuario_entero;luis")
+            Dim cargado As Globales.Reports = Nothing
+            Dim limite As Date = Now.AddSeconds(30)
+            While cargado Is Nothing AndAlso Now < limite
+                Await Task.Delay(300)
+                Globales.DatosUsuarios.Clear()
+                If Await GeneralConsole.LoadUsersFromBD() AndAlso Globales.DatosUsuarios.ContainsKey("luis") Then Globales.DatosUsuarios("luis").Reports.TryGetValue("mensual", cargado)
+            End While
+            Assert.NotNull(cargado)
+            Assert.Equal({"zona", "True", "EST1:0;EST1:1", "3", "2", "4", String.Join(";", nombres_columnas)},
+                         {cargado.grupo, CStr(cargado.agrupar_por_columnas), String.Join(";", cargado.canales_informe), CStr(cargado.id_resolucion_informe), CStr(cargado.id_color_informe), CStr(cargado.id_plantilla_informe), String.Join(";", cargado.nombres_columnas_informe)})
+        Finally
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Informe de alarmas del API (todas las estaciones del usuario) y DataSets de estadísticas que
+    ''' pide DraneVex: uno por registro y otro sumado por días.
+    ''' </summary>
+    <Fact>
+    Public Async Function InformeDeAlarmasYEstadisticas_SalenDeLaBD() As Task
+        Dim carpeta As String = Await PrepararBD()
+        Try
+            Await DatosDelInforme()
+            Dim base_datos As Object = bd.nueva_variable_bd()
+            base_datos = (Await bd.abrir_sms(base_datos, bd.LecturaEscritura.Escritura)).base_datos
+            base_datos = (Await bd.add_sms_bd(base_datos, "600000001", "#FF261201103000,0,5,EST1,alarma,prueba")).base_datos
+            base_datos = (Await bd.add_sms_bd(base_datos, "600000001", "#FF261201103000,0,5,OTRA,alarma,prueba")).base_datos
+            bd.cerrar_base_datos_sms(base_datos)
+            Globales.InstanciaCommsServer = New CommsServerClass
+            Dim alarmas As DataSet = Await Informes.GenerarDatasetInformeAlarmas(Nothing, "", New Date(2026, 12, 1), New Date(2026, 12, 2), "ana")
+            ' Sólo la alarma de la estación a la que tiene acceso el usuario
+            Assert.Single(alarmas.Tables("Informe").Rows)
+            Assert.Equal({"EST1", "01/12/2026", "10:30:00", "prueba"}, alarmas.Tables("Informe").Rows(0).ItemArray.Take(4).ToArray)
+
+            base_datos = bd.nueva_variable_bd()
+            base_datos = (Await bd.abrir_estadisticas(base_datos, bd.LecturaEscritura.Escritura)).base_datos
+            base_datos = (Await bd.add_estadistica_bd(base_datos, "EST1", New Date(2026, 12, 1, 10, 0, 0), 3, 1, 100, 50, True, "")).base_datos
+            base_datos = (Await bd.add_estadistica_bd(base_datos, "EST1", New Date(2026, 12, 1, 11, 0, 0), 2, 0, 10, 5, False, "")).base_datos
+            bd.cerrar_base_datos_estadisticas(base_datos)
+            Dim estadisticas = Await Globales.obtener_dataset_estadisticas("EST1", New Date(2026, 12, 1), New Date(2026, 12, 2), Nothing, Nothing, "asc")
+            Assert.Equal(2, estadisticas.DataSetEstadistica.Tables("Estadisticas").Rows.Count)
+            Assert.Equal({New Date(2026, 12, 1), 5, 1, 110, 55, True, 165}, estadisticas.DataSetEstadisticaPorDias.Tables("Estadisticas").Rows(0).ItemArray.Take(7).ToArray)
+        Finally
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+End Class
