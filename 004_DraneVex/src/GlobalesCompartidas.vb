@@ -1160,4 +1160,183 @@ Partial Module Globales
         End Try
     End Sub
 
+    Public Function GetChannelsList(modelo As String) As List(Of Short)
+        ' Count how many of each channel type we have for the model
+        Dim num_digital_inputs = GetModelDigitalInputNum(modelo)
+        Dim num_digital_outputs = GetModelDigitalOutputNum(modelo)
+        Dim num_pulse_accumulators = GetModelFlowMeterInputNum(modelo)
+        Dim num_analog_inputs = GetModelAnalogInputNum(modelo)
+        Dim num_onewire_inputs = GetModelOWInputNum(modelo)
+        Dim num_math_inputs = GetModelMathInputNum(modelo)
+        Dim num_aux_inputs = GetModelAuxInputNum(modelo)
+        Dim num_modbus_inputs = GetModelModbusInputNum(modelo)
+
+        Dim tmp_num_inputs As Short = 0
+        Dim n As List(Of Short) = New List(Of Short)
+
+        ' The "Sumas" model only gets the pseudo connection channel, whatever its counts are.
+        If modelo = "Sumas" Then
+            n.Add(Channel_IDs.CHANNEL_PSEUDO_CNX)
+            Return n
+        End If
+
+        If num_analog_inputs > 0 Then
+            tmp_num_inputs = num_analog_inputs
+            If tmp_num_inputs > 4 Then tmp_num_inputs = 4
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_ANALOG_BASE + scan_index)
+            Next
+        End If
+
+        If num_digital_inputs > 0 Then
+            tmp_num_inputs = num_digital_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_DIGITAL_INPUTS_BASE + scan_index)
+            Next
+        End If
+        ' The second digital bank holds inputs 8 to 15. With exactly 8 inputs the count here is 0
+        ' and nothing is added. With 12 inputs it adds base+8 to base+11.
+        If num_digital_inputs > 7 Then
+            tmp_num_inputs = num_digital_inputs
+            If tmp_num_inputs > 16 Then tmp_num_inputs = 16
+            tmp_num_inputs = tmp_num_inputs - 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_D8 + scan_index)
+            Next
+        End If
+
+        ' Each pulse accumulator adds both a flowmeter channel and a sap flowmeter channel, up to
+        ' 8 of each.
+        If (num_pulse_accumulators > 0) Then
+            tmp_num_inputs = num_pulse_accumulators
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_FLOWMETER_BASE + scan_index)
+            Next
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_SAPFLOWMETER_BASE + scan_index)
+            Next
+        End If
+
+        ' Every model except TCR120_ALIAS gets the fixed range from F0 to DISTANCE_ADD.
+        If modelo <> TCR120_ALIAS Then
+            For num = Channel_IDs.CHANNEL_F0 To Channel_IDs.CHANNEL_DISTANCE_ADD
+                n.Add(CType(num, Short))
+            Next
+        End If
+
+        If num_digital_outputs > 0 Then
+            tmp_num_inputs = num_digital_outputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_DIGITAL_ENABLED_OUTPUT_BASE + scan_index)
+            Next
+        End If
+
+        If num_aux_inputs > 0 Then
+            tmp_num_inputs = num_aux_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_AUX_BASE + scan_index)
+            Next
+        End If
+
+        If num_math_inputs > 0 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 4 Then tmp_num_inputs = 4
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_4_BASE + scan_index)
+            Next
+        End If
+        ' Math channels are split into banks of 4, up to 32. For example, 10 inputs give MATH_4 0
+        ' to 3, MATH_8 0 to 3 and MATH_12 0 to 1.
+        If num_math_inputs > 4 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            tmp_num_inputs = tmp_num_inputs - 4
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_8_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 8 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 12 Then tmp_num_inputs = 12
+            tmp_num_inputs = tmp_num_inputs - 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_12_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 12 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 16 Then tmp_num_inputs = 16
+            tmp_num_inputs = tmp_num_inputs - 12
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_16_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 16 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 20 Then tmp_num_inputs = 20
+            tmp_num_inputs = tmp_num_inputs - 16
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_20_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 20 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 24 Then tmp_num_inputs = 24
+            tmp_num_inputs = tmp_num_inputs - 20
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_24_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 24 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 28 Then tmp_num_inputs = 28
+            tmp_num_inputs = tmp_num_inputs - 24
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_28_BASE + scan_index)
+            Next
+        End If
+        If num_math_inputs > 28 Then
+            tmp_num_inputs = num_math_inputs
+            If tmp_num_inputs > 32 Then tmp_num_inputs = 32
+            tmp_num_inputs = tmp_num_inputs - 28
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MATH_32_BASE + scan_index)
+            Next
+        End If
+
+        If num_onewire_inputs > 0 Then
+            tmp_num_inputs = num_onewire_inputs
+            If tmp_num_inputs > 8 Then tmp_num_inputs = 8
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_ONEWIRE_INPUT_0_BASE + scan_index)
+            Next
+        End If
+
+        If num_modbus_inputs > 0 Then
+            tmp_num_inputs = num_modbus_inputs
+            If tmp_num_inputs > 32 Then tmp_num_inputs = 32
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MODBUS_INPUT_0_BASE + scan_index)
+            Next
+
+        End If
+
+        ' Modbus inputs 33 to 128 go to a second base. For example, 40 inputs give 32 at INPUT_0
+        ' and 8 at INPUT_32.
+        If num_modbus_inputs > 32 Then
+            tmp_num_inputs = num_modbus_inputs
+            If tmp_num_inputs > 128 Then tmp_num_inputs = 128
+            tmp_num_inputs = tmp_num_inputs - 32
+            For scan_index = 0 To tmp_num_inputs - 1
+                n.Add(Channel_IDs.CHANNEL_MODBUS_INPUT_32_BASE + scan_index)
+            Next
+        End If
+
+        Return n
+    End Function
+
 End Module
