@@ -648,6 +648,9 @@ Module comunicaciones_con_ui
 
     Public Function eliminar_usuario_proveniente_de_UI_o_zeusweb(ByVal usuario As String) As Boolean
 
+        ' Un usuario que ya no existe (borrado desde ZeusWeb mientras DraneVex aún lo mostraba) no se borra
+        If Not DatosUsuarios.ContainsKey(usuario) Then Return False
+
         InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("eliminar_usuario_login" & ";" & usuario)
         InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("eliminar_informes_usuario" & ";" & usuario)
         InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("eliminar_usuario_estaciones" & ";" & usuario)

@@ -108,7 +108,8 @@ Public Class General
 
         Try
             If GetSetting(MANUFACTURER, PNAME, "ZeusExecution", "Application") = "Application" Then
-                Dim rutaZeusServer = My.Application.Info.DirectoryPath & "\ZeusServer.exe"
+                ' con "\" en la ruta, Mono no encuentra las dll que están junto al ejecutable
+                Dim rutaZeusServer = Path.Combine(My.Application.Info.DirectoryPath, "ZeusServer.exe")
                 If BuscarProcesos.ProcesosPorNombre("ZeusServer").Length = 0 Then
                     Try
                         If File.Exists(rutaZeusServer) Then

@@ -61,6 +61,14 @@ Partial Public Class InterfazUsuario
         TreeUsuarios = array_trees_a_refrescar(1)
         obj.Controls.add(TreeUsuarios)
 
+        ' An empty tree has no Nodes(0). The exception is caught so the swap still completes.
+        Try
+            Tree.Nodes(0).Expand()
+            TreeUsuarios.Nodes(0).Expand()
+        Catch ex As Exception
+
+        End Try
+
         ' Changing ListEstacionesSuma
         obj = ListEstacionesSuma.Parent
         obj.Controls.Remove(ListEstacionesSuma)
@@ -279,6 +287,10 @@ Partial Public Class InterfazUsuario
                     seleccionar_estacion_en_tree(("Root\" & If(Nemos.Item(MyT.ZeusID).Group IsNot Nothing, Nemos.Item(MyT.ZeusID).Group.TrimEnd("\"c), "") & "\" & MyT.ZeusID).Replace("\\", "\"))
                     Exit Sub
                 End If
+
+                ' Sin seleccionarla antes, la estación solo tiene sus datos reducidos: se piden al
+                ' servidor, como al pulsarla en el árbol
+                If Nemos.Item(MyT.ZeusID).Data Is Nothing Then SendStationComplete(MyT.ZeusID)
 
                 Nemos.Item(MyT.ZeusID).Data.Phone_Num = MyT.Phone_Num
                 Nemos.Item(MyT.ZeusID).Model = MyT.Model

@@ -944,7 +944,7 @@ Partial Class InterfazUsuario
         Me.GridEstadisticaEstacion.RowHeadersDefaultCellStyle = DataGridViewCellStyle14
         Me.GridEstadisticaEstacion.RowHeadersVisible = False
         Me.GridEstadisticaEstacion.RowHeadersWidth = 4
-        Me.GridEstadisticaEstacion.RowTemplate.Height = 15
+        Me.GridEstadisticaEstacion.RowTemplate.Height = 22
         Me.GridEstadisticaEstacion.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.GridEstadisticaEstacion.Size = New System.Drawing.Size(739, 379)
         Me.GridEstadisticaEstacion.TabIndex = 514

@@ -545,7 +545,7 @@ Partial Class InterfazUsuario
         '
         'InterfazUsuario
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(11.0!, 30.0!)
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.LightBlue
         Me.ClientSize = New System.Drawing.Size(1015, 615)

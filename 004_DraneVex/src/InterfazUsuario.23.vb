@@ -104,20 +104,24 @@ Partial Public Class InterfazUsuario
         ' Nothing: el ID de la estación nueva ya existe y el formulario sigue relleno.
         If nemo Is Nothing Then Exit Sub
 
-        Dim nodo_estacion As String
+        ' El árbol se cambia aquí mismo, como al duplicar: el servidor solo manda la lista entera
+        ' de estaciones cada pocos minutos.
+        Dim nodo_estacion As String = ("Root\" & nemo.Group & "\" & nemo.nombre_alias).Replace("\\", "\") & If(nemo.ZeusID <> nemo.nombre_alias, " | " & nemo.ZeusID, "")
         If id_anterior = "" Then
             Nemos.TryAdd(nemo.ZeusID, New TPNemosNew(nemo))
             estaciones_nuevas_por_parte_UI.Enqueue(nemo)
-            nodo_estacion = ("Root\" & nemo.Group & "\" & nemo.nombre_alias).Replace("\\", "\") & If(nemo.ZeusID <> nemo.nombre_alias, " | " & nemo.ZeusID, "")
+            anadir_nodo_en_trees.Enqueue(nodo_estacion)
         Else
             estaciones_modificadas_por_parte_UI.Enqueue(New KeyValuePair(Of String, TPNemos)(id_anterior, nemo))
-            ' El nodo sigue con los datos anteriores hasta que el servidor lo modifica.
-            nodo_estacion = ("Root\" & Nemos(id_anterior).Group & "\" & Nemos(id_anterior).nombre_alias).Replace("\\", "\") & If(Nemos(id_anterior).ZeusID <> Nemos(id_anterior).nombre_alias, " | " & Nemos(id_anterior).ZeusID, "")
+            Dim nodo_anterior As String = ("Root\" & Nemos(id_anterior).Group & "\" & Nemos(id_anterior).nombre_alias).Replace("\\", "\") & If(Nemos(id_anterior).ZeusID <> Nemos(id_anterior).nombre_alias, " | " & Nemos(id_anterior).ZeusID, "")
+            Nemos.TryRemove(id_anterior, Nothing)
+            Nemos(nemo.ZeusID) = New TPNemosNew(nemo)
+            If nodo_anterior <> nodo_estacion Then modificar_nodo_en_trees.Enqueue(nodo_anterior & "myseparator" & nodo_estacion)
         End If
 
         nueva_estacion = False
         ListEstacionesVistas.Items.Remove(Translate("esta estación"))
-        seleccionar_estacion_en_tree(nodo_estacion)
+        seleccionar_nodo_en_trees = nodo_estacion
     End Sub
 
     Private Sub DelStationBut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelStationBut.Click
@@ -125,10 +129,9 @@ Partial Public Class InterfazUsuario
 
         Dim CuadroDialogo As DialogResult = MessageBox.Show(Lang.Translate("¿Seguro que desea eliminar la estación", -1) & " " & Estacion_seleccionada_editar & "?", Lang.Translate("Eliminar estación", -1), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
         If CuadroDialogo = Windows.Forms.DialogResult.Yes Then
-            ' El servidor quita el nodo del árbol cuando confirma el borrado.
             estaciones_eliminadas_por_parte_UI.Enqueue(Estacion_seleccionada_editar)
             Dim estacion_eliminada As TPNemosNew = Nothing
-            Nemos.TryRemove(Estacion_seleccionada_editar, estacion_eliminada)
+            If Nemos.TryRemove(Estacion_seleccionada_editar, estacion_eliminada) Then eliminar_nodo_en_trees.Enqueue(("Root\" & estacion_eliminada.Group & "\" & estacion_eliminada.nombre_alias).Replace("\\", "\") & If(estacion_eliminada.ZeusID <> estacion_eliminada.nombre_alias, " | " & estacion_eliminada.ZeusID, ""))
             Estacion_seleccionada_editar = ""
             ClearForm()
             EnableDisableEditStations(False)

@@ -431,13 +431,8 @@ Partial Public Class InterfazUsuario
         diccionarios_ayuda_trees.Add(res(0))
         diccionarios_ayuda_trees.Add(res(1))
 
-        ' An empty tree has no Nodes(0). The exception is caught so the build still completes.
-        Try
-            array_trees_a_refrescar(0).Nodes(0).Expand()
-            array_trees_a_refrescar(1).Nodes(0).Expand()
-        Catch ex As Exception
-
-        End Try
+        ' Los nodos raíz se despliegan en BackgroundWorkerMakeTree_RunWorkerCompleted: bajo Mono,
+        ' Expand crea la ventana del árbol en la hebra que lo llama, y desde esta no se pinta.
     End Sub
 
 

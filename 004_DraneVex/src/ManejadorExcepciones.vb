@@ -44,8 +44,9 @@ Public Class ManejadorExcepciones
     End Sub
 
     Private Sub ButtonContinuar_Click(sender As Object, e As EventArgs) Handles ButtonContinuar.Click
-        ' Hiding a modal form ends ShowDialog, and the caller then goes on running.
-        Me.Visible = False
+        ' Giving the modal form a result hides it and ends ShowDialog, and the caller then goes on
+        ' running. Under Mono, hiding it with Visible = False left the other windows disabled.
+        Me.DialogResult = DialogResult.OK
     End Sub
 
 
