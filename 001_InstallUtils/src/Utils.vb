@@ -91,7 +91,8 @@ Module Utils
         Dim ResultBool As Boolean = False
 
         Try
-            Process.Start(PathProccessExecutable)
+            ' Mono busca las dll junto al ejecutable solo si la ruta lleva su propio separador
+            Process.Start(PathProccessExecutable.Replace("\"c, IO.Path.DirectorySeparatorChar))
             ResultBool = True
         Catch Ex As Exception
             ResultBool = False

@@ -190,7 +190,8 @@ Module PrincipalConsole
         End If
 
         Try
-            Process.Start(ruta_zeus_Server)
+            ' Mono busca las dll junto al ejecutable solo si la ruta lleva su propio separador
+            Process.Start(ruta_zeus_Server.Replace("\"c, IO.Path.DirectorySeparatorChar))
         Catch ex As Exception
         End Try
     End Sub
