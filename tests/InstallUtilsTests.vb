@@ -23,11 +23,11 @@ Public Class InstallUtilsTests
             Dim run As Dictionary(Of String, String) = Ayudas.LeerValores(carpeta, LlaveRun)
             Assert.Equal(carpeta & "\ZeusServer.exe", run("Zeus Server"))
             Assert.Equal(carpeta & "\DraneVex.exe", run("Zeus UI"))
-            Assert.NotNull(Ayudas.ProcesoDe(carpeta & "\WatchDogZeusServer.exe", 5000))
+            Assert.NotNull(Ayudas.ProcesoDe(carpeta & "/WatchDogZeusServer.exe", 5000))
 
             Assert.True(Ayudas.Ejecutar("InstallUtils.exe", "-u", carpeta).WaitForExit(20000))
             Assert.Empty(Ayudas.LeerValores(carpeta, LlaveRun))
-            Assert.Null(Ayudas.ProcesoDe(carpeta & "\WatchDogZeusServer.exe", 0))
+            Assert.Null(Ayudas.ProcesoDe(carpeta & "/WatchDogZeusServer.exe", 0))
         Finally
             Ayudas.Limpiar(carpeta)
         End Try
@@ -118,7 +118,7 @@ Public Module Ayudas
     End Function
 
     Public Sub Limpiar(carpeta As String)
-        Dim resto As Process = ProcesoDe(carpeta & "\WatchDogZeusServer.exe", 0)
+        Dim resto As Process = ProcesoDe(carpeta & "/WatchDogZeusServer.exe", 0)
         If resto IsNot Nothing Then resto.Kill()
         Try
             Directory.Delete(carpeta, True)
