@@ -266,7 +266,10 @@ Partial Public Class CommsServerClass
         If ZeusWeb.comandos_cifrados_sinopticos.TryGetValue(sinoptico & "_" & comando, huella) AndAlso huella <> ZeusWeb.Sha256OfString("") AndAlso Not String.Equals(huella, sk, StringComparison.OrdinalIgnoreCase) Then
             Return Texto("403", "Forbidden")
         End If
-        Dim id As Integer = encolar_comando_estacion(estacion, usuario, False, comando, Now, -1, control)
+        ' El sinóptico marca como pendientes los controles "<sinóptico>:<control>"; la cola se guarda en la BD como la de la API
+        Dim fecha As Date = Now
+        Dim id As Integer = encolar_comando_estacion(estacion, usuario, False, comando, fecha, -1, sinoptico & ":" & control)
+        ChannelEscrituraBDestaciones.Writer.TryWrite("encolar_comando;" & estacion & ";" & id & ";" & usuario & ";" & comando.Replace(";", "$puntoycoma$") & ";" & fecha.ToString("dd\/MM\/yyyy HH\:mm\:ss"))
         Return Texto("200", CStr(id))
     End Function
 
