@@ -165,7 +165,7 @@ Partial Public Class CommsServerClass
 
     ' Ejecuta una función asíncrona de ZeusWeb con una conexión a la BD del motor configurado (las
     ' funciones abrir_* de bd le ponen su cadena de conexión y la abren ellas)
-    Private Shared Function ConBD(funcion As Func(Of Object, Task(Of String))) As String
+    Private Shared Function ConBD(Of T)(funcion As Func(Of Object, Task(Of T))) As T
         Dim conexion As Object = bd.crear_nueva_conexion_bd()
         Try
             Return funcion(conexion).GetAwaiter.GetResult
@@ -302,7 +302,7 @@ Partial Public Class CommsServerClass
         ZeusWeb.obtener_fechas_desde_parametros_get(parametros_get, inicio, fin)
         Dim resolucion As Integer = informe.id_resolucion_informe
         If parametros_get.ContainsKey("granularidad") AndAlso Val(parametros_get("granularidad")) > 0 Then resolucion = CInt(Val(parametros_get("granularidad")))
-        Dim csv As String = CStr(ConBDObjeto(Function(c) Informes.InformeUsuarioToCSV(c, usuario, id_informe, resolucion, inicio, fin, idioma)))
+        Dim csv As String = CStr(ConBD(Function(c) Informes.InformeUsuarioToCSV(c, usuario, id_informe, resolucion, inicio, fin, idioma)))
         If ruta = "exportar_csv_informe.html" Then Return Fichero(Encoding.UTF8.GetBytes(csv), "text/csv; charset=utf-8", id_informe & ".csv")
         Dim sin_conexion As New List(Of String)
         For Each estacion In DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso
@@ -316,18 +316,6 @@ Partial Public Class CommsServerClass
         Catch ex As Exception
         End Try
         Return Fichero(bytes, "application/pdf", If(ruta = "report.pdf", "", id_informe & ".pdf"))
-    End Function
-
-    Private Shared Function ConBDObjeto(funcion As Func(Of Object, Task(Of Object))) As Object
-        Dim conexion As Object = bd.crear_nueva_conexion_bd()
-        Try
-            Return funcion(conexion).GetAwaiter.GetResult
-        Finally
-            Try
-                conexion.Dispose()
-            Catch ex As Exception
-            End Try
-        End Try
     End Function
 
 #End Region
