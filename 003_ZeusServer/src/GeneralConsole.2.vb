@@ -23,7 +23,8 @@ Partial Public Module GeneralConsole
                 'Lanzo el watchdog
                 Try
                     If File.Exists(watchdog_path) Then
-                        Process.Start(watchdog_path)
+                        ' Mono busca las dll junto al ejecutable solo si la ruta lleva su propio separador
+                        Process.Start(watchdog_path.Replace("\"c, Path.DirectorySeparatorChar))
                     End If
                 Catch ex As Exception
 
@@ -35,7 +36,7 @@ Partial Public Module GeneralConsole
                 'Lanzo la UI
                 Try
                     If File.Exists(ui_path) Then
-                        Process.Start(ui_path)
+                        Process.Start(ui_path.Replace("\"c, Path.DirectorySeparatorChar))
                     End If
                 Catch ex As Exception
 
