@@ -13,13 +13,6 @@ Public Class AlarmasSMSTests
 
     Private Const PROGRAMA_PRUEBAS As String = "ZeusPruebasAlarmas"
 
-    Private Shared Function PuertoLibre() As Integer
-        Dim escucha As New TcpListener(IPAddress.Loopback, 0)
-        escucha.Start()
-        Dim puerto As Integer = CType(escucha.LocalEndpoint, IPEndPoint).Port
-        escucha.Stop()
-        Return puerto
-    End Function
 
     Private Shared Function Arrancar(programa As String, argumentos As String, Optional home As String = Nothing) As Process
         Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
@@ -38,16 +31,6 @@ Public Class AlarmasSMSTests
         For Each proceso In procesos
             Try
                 If proceso IsNot Nothing AndAlso Not proceso.HasExited Then proceso.Kill()
-            Catch ex As Exception
-            End Try
-        Next
-    End Sub
-
-    ' Los procesos con el HOME de la prueba: el servidor y lo que él lanza (el watchdog y DraneVex)
-    Private Shared Sub PararProcesosDe(home As String)
-        For Each carpeta In Directory.GetDirectories("/proc")
-            Try
-                If File.ReadAllText(carpeta & "/environ").Split(ChrW(0)).Contains("HOME=" & home) Then Process.GetProcessById(CInt(Path.GetFileName(carpeta))).Kill()
             Catch ex As Exception
             End Try
         Next
@@ -108,7 +91,7 @@ Public Class AlarmasSMSTests
     Public Sub AlarmaSubidaPorLaAPI_SeGuardaSeEnviaPorCorreoYSeEncolaSuSMS()
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-alarmas-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(carpeta)
-        Dim puerto_smtp As Integer = PuertoLibre()
+        Dim puerto_smtp As Integer = Ayudas.PuertoLibre()
         Dim correo As Process = ServidorCorreo(puerto_smtp, Path.Combine(carpeta, "correo"))
         Try
             PrepararServidor(carpeta, puerto_smtp)
@@ -153,7 +136,7 @@ Public Class AlarmasSMSTests
     Public Sub CorreoDePruebaDeDraneVex_LlegaPorElServidorConfigurado_YSinServidorSoloFalla()
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-alarmas-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(carpeta)
-        Dim puerto_smtp As Integer = PuertoLibre()
+        Dim puerto_smtp As Integer = Ayudas.PuertoLibre()
         Dim correo As Process = ServidorCorreo(puerto_smtp, Path.Combine(carpeta, "correo"))
         Try
             PrepararServidor(carpeta, puerto_smtp)
@@ -186,10 +169,10 @@ Public Class AlarmasSMSTests
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-modem-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(carpeta, ".mono"))
         File.Copy(Path.Combine(raiz, "stubs", "ModemGSM", "mono-config"), Path.Combine(carpeta, ".mono", "config"))
-        Dim puerto_web As Integer = PuertoLibre()
+        Dim puerto_web As Integer = Ayudas.PuertoLibre()
         Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {
             {"TCPIPPort", CStr(puerto_web)}, {"GsmModemEnabled", "1"}, {"GsmModemSMSEnabled", "1"}, {"GsmModemComPort", "1"},
-            {"SMTP_Address", "127.0.0.1"}, {"SMTP_Port", CStr(PuertoLibre())}, {"SMTP_emailFrom", "zeus@localhost"}})
+            {"SMTP_Address", "127.0.0.1"}, {"SMTP_Port", CStr(Ayudas.PuertoLibre())}, {"SMTP_emailFrom", "zeus@localhost"}})
         Dim datos As String = Path.Combine(carpeta, ".config", "Raltefen", "Zeus")
 
         ' Lo que recibiría DraneVex (estado del módem y log de GSMDebug), con su propia lectura de los paquetes
@@ -254,7 +237,7 @@ Public Class AlarmasSMSTests
             Assert.False(servidor.HasExited)
         Finally
             interfaz.Stop()
-            PararProcesosDe(carpeta)
+            Ayudas.PararProcesosDe(carpeta)
             Parar(servidor, modem, socat)
             Try
                 Directory.Delete(carpeta, True)

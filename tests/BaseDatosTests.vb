@@ -21,10 +21,7 @@ Public Class BaseDatosTests
         criptografia.UIDEncrypt = "pruebas1"
         criptografia.PassEncrypt = "pruebasBD1234567"
         criptografia.keyHMACEncrypt = "pruebasHMAC12345"
-        Dim puerto_libre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        puerto_libre.Start()
-        Dim puerto As Integer = CType(puerto_libre.LocalEndpoint, Net.IPEndPoint).Port
-        puerto_libre.Stop()
+        Dim puerto As Integer = Ayudas.PuertoLibre()
         For Each ajuste In {({"BD_Path", carpeta}), ({"TCPIPPort", CStr(puerto)}), ({"HistExpire", "1"}), ({"AlarmExpire", "1"}),
                             ({"MySQL_Host", "127.0.0.1"}), ({"MySQL_BD", "zeus"}),
                             ({"MySQL_Username", criptografia.EncryptStringToRegistry("zeus")}), ({"MySQL_Pass", criptografia.EncryptStringToRegistry("zeus")})}

@@ -114,11 +114,8 @@ Public Class ComandosTests
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-modem-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(carpeta, ".mono"))
         File.Copy(Path.Combine(raiz, "stubs", "ModemGSM", "mono-config"), Path.Combine(carpeta, ".mono", "config"))
-        Dim libre As New TcpListener(IPAddress.Loopback, 0)
-        libre.Start()
         Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {
-            {"TCPIPPort", CStr(CType(libre.LocalEndpoint, IPEndPoint).Port)}, {"GsmModemEnabled", "1"}, {"GsmModemComPort", "1"}})
-        libre.Stop()
+            {"TCPIPPort", CStr(Ayudas.PuertoLibre())}, {"GsmModemEnabled", "1"}, {"GsmModemComPort", "1"}})
         Dim salida As New Concurrent.ConcurrentQueue(Of String)
         Dim Arrancar = Function(programa As String, argumentos As String) As Process
                            Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = carpeta}
@@ -152,12 +149,7 @@ Public Class ComandosTests
             For Each proceso In {zeus, modem, socat}
                 If proceso IsNot Nothing AndAlso Not proceso.HasExited Then proceso.Kill()
             Next
-            For Each directorio In Directory.GetDirectories("/proc")
-                Try
-                    If File.ReadAllText(directorio & "/environ").Split(ChrW(0)).Contains("HOME=" & carpeta) Then Process.GetProcessById(CInt(Path.GetFileName(directorio))).Kill()
-                Catch ex As Exception
-                End Try
-            Next
+            Ayudas.PararProcesosDe(carpeta)
             Directory.Delete(carpeta, True)
         End Try
     End Sub

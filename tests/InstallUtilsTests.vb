@@ -100,6 +100,30 @@ Public Module Ayudas
         Call New XElement("values", valores.Select(Function(v) New XElement("value", New XAttribute("name", v.Key), New XAttribute("type", "string"), v.Value))).Save(archivo)
     End Sub
 
+    ''' <summary>Un puerto TCP libre en loopback.</summary>
+    Public Function PuertoLibre() As Integer
+        Dim libre As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        libre.Start()
+        PuertoLibre = CType(libre.LocalEndpoint, Net.IPEndPoint).Port
+        libre.Stop()
+    End Function
+
+    ''' <summary>
+    ''' Para los procesos con el HOME de la prueba: el servidor y lo que él lanza (el watchdog y
+    ''' DraneVex). Dos pasadas, por lo que se lance mientras tanto.
+    ''' </summary>
+    Public Sub PararProcesosDe(home As String)
+        For vuelta As Integer = 1 To 2
+            For Each carpeta In Directory.GetDirectories("/proc")
+                Try
+                    If File.ReadAllText(carpeta & "/environ").Split(ChrW(0)).Contains("HOME=" & home) Then Process.GetProcessById(CInt(Path.GetFileName(carpeta))).Kill()
+                Catch ex As Exception
+                End Try
+            Next
+            Threading.Thread.Sleep(500)
+        Next
+    End Sub
+
     ''' <summary>
     ''' El proceso cuya línea de órdenes lleva un programa que acaba así, esperando hasta espera ms.
     ''' </summary>

@@ -21,7 +21,7 @@ Public Class IntegracionTests
 
         Public ReadOnly Carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-enlace-" & Guid.NewGuid().ToString("N"))
         Public ReadOnly General As New DraneVex.General
-        Public ReadOnly PuertoWeb As Integer = PuertoLibre()
+        Public ReadOnly PuertoWeb As Integer = Ayudas.PuertoLibre()
         Private ReadOnly escucha As TcpListener
         Private servidor As Process
 
@@ -124,13 +124,6 @@ Public Class IntegracionTests
             End Try
         End Sub
     End Class
-
-    Private Shared Function PuertoLibre() As Integer
-        Dim libre As New TcpListener(IPAddress.Loopback, 0)
-        libre.Start()
-        PuertoLibre = CType(libre.LocalEndpoint, IPEndPoint).Port
-        libre.Stop()
-    End Function
 
     Private Shared Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
         Dim limite As Date = Now.AddSeconds(segundos)
@@ -349,7 +342,7 @@ Public Class IntegracionTests
     Public Sub Configuracion_AplicarHaceQueElServidorVuelvaALeerSusAjustes()
         Using enlace As New Enlace
             Assert.True(Esperar(Function() enlace.Web("/") = 200))
-            Dim puerto As Integer = PuertoLibre()
+            Dim puerto As Integer = Ayudas.PuertoLibre()
             ' Lo que AplicarConfiguracion guarda con SaveSetting, en el registro que lee el servidor
             Ayudas.EscribirValores(enlace.Carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {{"TCPIPPort", puerto.ToString()}})
             Assert.True(enlace.Mandar(CMD_NOTIFY_cambiar_confirguracion, Nothing))

@@ -14,10 +14,7 @@ Public Class WatchdogTests
     <Fact>
     Public Sub ArranqueBajoMono_EscribeElLogYCompruebaLaWebDeZeus()
         Dim carpeta As String = Ayudas.CarpetaConProgramas()
-        Dim libre As New TcpListener(IPAddress.Loopback, 0)
-        libre.Start()
-        Dim puerto As Integer = CType(libre.LocalEndpoint, IPEndPoint).Port
-        libre.Stop()
+        Dim puerto As Integer = Ayudas.PuertoLibre()
         Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {
             {"CustomLocalIP", "1"}, {"TCPIPLocalIP", "localhost"}, {"TCPIPPort", puerto.ToString()}})
         Dim carpetaLog As String = Path.Combine(carpeta, ".config", "Raltefen", "Zeus")

@@ -46,10 +46,7 @@ Public Class ZeusWebTests
     <Fact>
     Public Sub LoginPaginasYAPIREST_ConUnUsuarioDadoDeAltaPorDraneVex()
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
-        Dim libre As New TcpListener(IPAddress.Loopback, 0)
-        libre.Start()
-        Dim puerto As Integer = CType(libre.LocalEndpoint, IPEndPoint).Port
-        libre.Stop()
+        Dim puerto As Integer = Ayudas.PuertoLibre()
         Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {{"TCPIPPort", puerto.ToString()}})
         Dim web As String = "http://127.0.0.1:" & puerto & "/"
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(CarpetaBin(), "ZeusServer.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = CarpetaBin()}
@@ -129,16 +126,7 @@ Public Class ZeusWebTests
             Assert.Equal(401, Pedir(web & "api/v1/myStations", token:=jwt.Substring(0, jwt.Length - 4) & "AAA=").codigo)
             Assert.Equal(401, Pedir(web & "api/v1/token", formulario:="user=ana&password=otra").codigo)
         Finally
-            ' El servidor arranca también el watchdog con el mismo HOME: se paran todos los de la carpeta
-            For vuelta As Integer = 1 To 2
-                For Each proceso_proc As String In Directory.GetDirectories("/proc")
-                    Try
-                        If File.ReadAllText(proceso_proc & "/environ").Split(ChrW(0)).Contains("HOME=" & carpeta) Then Process.GetProcessById(CInt(Path.GetFileName(proceso_proc))).Kill()
-                    Catch ex As Exception
-                    End Try
-                Next
-                Threading.Thread.Sleep(500)
-            Next
+            Ayudas.PararProcesosDe(carpeta)
             Try
                 Directory.Delete(carpeta, True)
             Catch ex As Exception
