@@ -41,11 +41,9 @@ Partial Public Module GeneralConsole
         Return Nothing
     End Function
 
-    ' Lee una tabla entera de la BD de estaciones y llama a leer_fila por cada registro
-    Private Async Function recorrer_tabla_estaciones(tabla As String, leer_fila As Action(Of Object)) As Task(Of Boolean)
-        Dim base_datos = bd.nueva_variable_bd(Nothing)
-        Dim resultado = Await bd.abrir_estaciones(base_datos, bd.LecturaEscritura.Lectura, tabla).ConfigureAwait(False)
-        base_datos = resultado.base_datos
+    ' Pasa cada fila de una tabla ya abierta a leer_fila; devuelve la variable de BD para cerrarla
+    Private Async Function recorrer_filas(resultado As bd.valores_devueltos_funcion_bd, leer_fila As Action(Of Object)) As Task(Of Object)
+        Dim base_datos As Object = resultado.base_datos
         If resultado.hay_resultados Then
             Do
                 leer_fila(base_datos)
@@ -54,6 +52,14 @@ Partial Public Module GeneralConsole
                 If Not siguiente.hay_resultados Then Exit Do
             Loop
         End If
+        Return base_datos
+    End Function
+
+    ' Lee una tabla entera de la BD de estaciones y llama a leer_fila por cada registro
+    Private Async Function recorrer_tabla_estaciones(tabla As String, leer_fila As Action(Of Object)) As Task(Of Boolean)
+        Dim base_datos = bd.nueva_variable_bd(Nothing)
+        Dim resultado = Await bd.abrir_estaciones(base_datos, bd.LecturaEscritura.Lectura, tabla).ConfigureAwait(False)
+        base_datos = Await recorrer_filas(resultado, leer_fila).ConfigureAwait(False)
         bd.cerrar_base_datos_estaciones(base_datos)
         Return resultado.acceso_bd_correcto
     End Function
@@ -203,15 +209,7 @@ Partial Public Module GeneralConsole
             Case Else
                 resultado = Await bd_sqlite.abrir_usuarios_SQLite(base_datos, bd.LecturaEscritura.Lectura, tabla).ConfigureAwait(False)
         End Select
-        base_datos = resultado.base_datos
-        If resultado.hay_resultados Then
-            Do
-                leer_fila(base_datos)
-                Dim siguiente = Await bd.fila_siguiente_bd(base_datos).ConfigureAwait(False)
-                base_datos = siguiente.base_datos
-                If Not siguiente.hay_resultados Then Exit Do
-            Loop
-        End If
+        base_datos = Await recorrer_filas(resultado, leer_fila).ConfigureAwait(False)
         bd.cerrar_base_datos_usuarios(base_datos)
         Return resultado.acceso_bd_correcto
     End Function
