@@ -15,25 +15,17 @@ Partial Public Class CommsServerClass
         If comandos_encolados_cargados_de_BD Then Exit Sub
         comandos_encolados_cargados_de_BD = True
         Try
-            Dim base_datos = bd.nueva_variable_bd(Nothing)
-            Dim resultado = bd.abrir_estaciones(base_datos, bd.LecturaEscritura.Lectura, "comandos_encolados_estaciones").Result
-            base_datos = resultado.base_datos
-            Dim hay_filas As Boolean = resultado.hay_resultados
-            While hay_filas
-                Dim estacion As String = CStr(bd.obtener_dato_BD(base_datos, "estacion"))
-                Dim fecha As Object = bd.obtener_dato_BD(base_datos, "fecha")
-                Dim fecha_peticion As Date = Now
-                If TypeOf fecha Is Date Then
-                    fecha_peticion = CDate(fecha)
-                Else
-                    Date.TryParse(CStr(fecha), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, fecha_peticion)
-                End If
-                encolar_comando_estacion(estacion, CStr(bd.obtener_dato_BD(base_datos, "usuario")), False, CStr(bd.obtener_dato_BD(base_datos, "comando")), fecha_peticion, CInt(bd.obtener_dato_BD(base_datos, "MsgID")), "")
-                Dim siguiente = bd.fila_siguiente_bd(base_datos).Result
-                base_datos = siguiente.base_datos
-                hay_filas = siguiente.hay_resultados
-            End While
-            bd.cerrar_base_datos_estaciones(base_datos)
+            recorrer_tabla_estaciones("comandos_encolados_estaciones",
+                Sub(base_datos)
+                    Dim fecha As Object = bd.obtener_dato_BD(base_datos, "fecha")
+                    Dim fecha_peticion As Date = Now
+                    If TypeOf fecha Is Date Then
+                        fecha_peticion = CDate(fecha)
+                    Else
+                        Date.TryParse(CStr(fecha), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, fecha_peticion)
+                    End If
+                    encolar_comando_estacion(CStr(bd.obtener_dato_BD(base_datos, "estacion")), CStr(bd.obtener_dato_BD(base_datos, "usuario")), False, CStr(bd.obtener_dato_BD(base_datos, "comando")), fecha_peticion, CInt(bd.obtener_dato_BD(base_datos, "MsgID")), "")
+                End Sub).Wait()
         Catch ex As Exception
             addtoErrorlog("cargar_comandos_encolados_estaciones: " & ex.Message)
         End Try

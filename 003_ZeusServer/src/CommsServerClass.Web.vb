@@ -483,16 +483,16 @@ Partial Public Class CommsServerClass
             Case "uploadalarms"
                 resultado = APIRest.RecibirPayloadAPIrest_UploadAlarms_V1(usuario, serializador.Deserialize(Of List(Of APIRest.AlarmsAPI))(CampoJSON(serializador, cuerpo, "alarms")), Parametro("RawMode").ToLower = "true")
             Case "historical"
-                resultado = ConBDAPI(Function(c) APIRest.DevolverPayloadAPIrest_historical_V1(c, usuario, estacion, Fecha("startDate"), Fecha("endDate"), If(Parametro("channelView") = "", "DEFAULT", Parametro("channelView"))))
+                resultado = ConBD(Function(c) APIRest.DevolverPayloadAPIrest_historical_V1(c, usuario, estacion, Fecha("startDate"), Fecha("endDate"), If(Parametro("channelView") = "", "DEFAULT", Parametro("channelView"))))
             Case "alarms"
                 If Parametro("AlarmRawData") <> "" Then
-                    resultado = ConBDAPI(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, Parametro("AlarmRawData")))
+                    resultado = ConBD(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, Parametro("AlarmRawData")))
                 ElseIf estacion <> "" Then
-                    resultado = ConBDAPI(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, estacion, Fecha("startDate"), Fecha("endDate")))
+                    resultado = ConBD(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, estacion, Fecha("startDate"), Fecha("endDate")))
                 ElseIf Parametro("endDate") <> "" Then
-                    resultado = ConBDAPI(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, Fecha("startDate"), Fecha("endDate")))
+                    resultado = ConBD(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, Fecha("startDate"), Fecha("endDate")))
                 Else
-                    resultado = ConBDAPI(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, Fecha("startDate")))
+                    resultado = ConBD(Function(c) APIRest.DevolverPayloadAPIrest_alarms_V1(c, usuario, Fecha("startDate")))
                 End If
             Case Else
                 resultado = New APIRest.APIResultRespond("404", "Unknown function.")
@@ -508,18 +508,6 @@ Partial Public Class CommsServerClass
         Catch ex As Exception
         End Try
         Return cuerpo
-    End Function
-
-    Private Shared Function ConBDAPI(funcion As Func(Of Object, Task(Of APIRest.APIResultRespond))) As APIRest.APIResultRespond
-        Dim conexion As Object = bd.crear_nueva_conexion_bd()
-        Try
-            Return funcion(conexion).GetAwaiter.GetResult
-        Finally
-            Try
-                conexion.Dispose()
-            Catch ex As Exception
-            End Try
-        End Try
     End Function
 
     Private Shared Function RespuestaAPI(resultado As APIRest.APIResultRespond) As RespuestaWeb

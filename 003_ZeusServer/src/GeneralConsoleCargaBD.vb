@@ -56,7 +56,7 @@ Partial Public Module GeneralConsole
     End Function
 
     ' Lee una tabla entera de la BD de estaciones y llama a leer_fila por cada registro
-    Private Async Function recorrer_tabla_estaciones(tabla As String, leer_fila As Action(Of Object)) As Task(Of Boolean)
+    Friend Async Function recorrer_tabla_estaciones(tabla As String, leer_fila As Action(Of Object)) As Task(Of Boolean)
         Dim base_datos = bd.nueva_variable_bd(Nothing)
         Dim resultado = Await bd.abrir_estaciones(base_datos, bd.LecturaEscritura.Lectura, tabla).ConfigureAwait(False)
         base_datos = Await recorrer_filas(resultado, leer_fila).ConfigureAwait(False)
