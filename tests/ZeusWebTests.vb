@@ -81,9 +81,11 @@ Public Class ZeusWebTests
             DraneVex.comunicaciones_con_server.CheckNemos(estacion)
             estacion.Sumas = estacion.Sumas.Select(Function(suma) If(suma, "")).ToArray
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
+            estacion.ZeusID = "EST2" : estacion.nombre_alias = "Deposito sur"
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
             Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True}
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
-            usuario.estaciones_a_las_que_tiene_acceso.Add("EST1")
+            usuario.estaciones_a_las_que_tiene_acceso.AddRange({"EST1", "EST2"})
             Threading.Thread.Sleep(1000)
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
 
@@ -125,6 +127,19 @@ Public Class ZeusWebTests
             Assert.Equal(200, Pedir(web & "api/v1/LastKnownValues?stationID=EST1", token:=jwt).codigo)
             Assert.Equal(401, Pedir(web & "api/v1/myStations", token:=jwt.Substring(0, jwt.Length - 4) & "AAA=").codigo)
             Assert.Equal(401, Pedir(web & "api/v1/token", formulario:="user=ana&password=otra").codigo)
+
+            ' Dos alarmas subidas por la API: las tablas de alarmas y de estaciones de la web reciben JSON
+            Assert.Equal(200, Pedir(web & "api/v1/UploadAlarms", formulario:="{""alarms"":[{""StationID"":""EST1"",""DateOfRecord"":""04-03-2026;05:06:07.000"",""Reason"":1,""ChannelID"":3,""AlarmText"":""Nivel alto""},{""StationID"":""EST2"",""DateOfRecord"":""04-03-2026;05:07:07.000"",""Reason"":1,""ChannelID"":3,""AlarmText"":""Nivel bajo""}]}", token:=jwt).codigo)
+            cookie = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x").cabeceras("Set-Cookie").Split(";"c)(0)
+            Dim json As New Web.Script.Serialization.JavaScriptSerializer
+            Dim alarmas As Object() = {}
+            limite = Now.AddSeconds(20)
+            Do
+                Threading.Thread.Sleep(500)
+                alarmas = json.Deserialize(Of Dictionary(Of String, Object()))(Pedir(web & "datos_json_alarmas.html", cookie).cuerpo)("data")
+            Loop While alarmas.Length < 2 AndAlso Now < limite
+            Assert.Equal(2, alarmas.Length)
+            Assert.Equal(2, json.Deserialize(Of Object())(Pedir(web & "datos_json_estaciones_admin.html", cookie).cuerpo).Length)
         Finally
             Ayudas.PararProcesosDe(carpeta)
             Try

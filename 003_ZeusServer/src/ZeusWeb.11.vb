@@ -70,7 +70,7 @@ Partial Module ZeusWeb
                         End If
                       Next
                       If DatosUsuarios(usuario).mascara_reenvio_alarmas(sub_items(0)).Keys.Count > 0 Then
-                        salida = salida.Remove(salida.Length - 3, 3)
+                        salida = salida.Remove(salida.Length - 1 - Environment.NewLine.Length, 1 + Environment.NewLine.Length)
                       End If
                     End If
                   End If
@@ -82,7 +82,7 @@ Partial Module ZeusWeb
             Next
 
             If hay_algo Then
-              salida = salida.Remove(salida.Length - 3, 3) 'Quito la ultima ","
+              salida = salida.Remove(salida.Length - 1 - Environment.NewLine.Length, 1 + Environment.NewLine.Length) 'Quito la ultima ","
             End If
 
           End If
@@ -153,7 +153,7 @@ Partial Module ZeusWeb
                         End If
                       Next
                       If DatosUsuarios(usuario).mascara_reenvio_alarmas(sub_items(0)).Keys.Count > 0 Then
-                        salida = salida.Remove(salida.Length - 3, 3)
+                        salida = salida.Remove(salida.Length - 1 - Environment.NewLine.Length, 1 + Environment.NewLine.Length)
                       End If
                     End If
                   End If
@@ -165,7 +165,7 @@ Partial Module ZeusWeb
             Next
 
             If hay_algo Then
-              salida = salida.Remove(salida.Length - 3, 3) 'Quito la ultima ","
+              salida = salida.Remove(salida.Length - 1 - Environment.NewLine.Length, 1 + Environment.NewLine.Length) 'Quito la ultima ","
             End If
 
           End If
@@ -229,7 +229,7 @@ Partial Module ZeusWeb
           Next
 
           If DatosUsuarios(usuario).sub_usuarios.Count > 0 Then
-            salida = salida.Remove(salida.Length - 4, 2) 'Quito la ultima ","
+            salida = salida.Remove(salida.Length - 2 - Environment.NewLine.Length, 2) 'Quito la ultima ","
           End If
 
         End If
@@ -331,7 +331,7 @@ Partial Module ZeusWeb
       Next
 
       If DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.Count > 0 Then
-        salida = salida.Remove(salida.Length - 4, 2)
+        salida = salida.Remove(salida.Length - 2 - Environment.NewLine.Length, 2)
       End If
       salida.AppendLine("]")
     End If

@@ -195,10 +195,10 @@ Partial Module ZeusWeb
             End If
 
 
-            ' AppendLine ends every row with ",\r\n", so this turns the trailing ",\r\n]" after
-            ' the last row into "]". With no rows the result is {"data":[ then a line break, then
+            ' AppendLine ends every row with "," and Environment.NewLine, so this turns them and the
+            ' "]" after the last row into "]". With no rows the result is {"data":[ then a line break, then
             ' ]}.
-            html_respuesta.Append("]}").Replace("," & vbCrLf & "]", "]")
+            html_respuesta.Append("]}").Replace("," & Environment.NewLine & "]", "]")
         Catch ex As Exception
             addtoErrorlog("ERROR JsonAlarmas usuario" & LoginUsuario & ":" & ex.ToString)
         End Try
