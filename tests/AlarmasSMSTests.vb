@@ -219,8 +219,11 @@ Public Class AlarmasSMSTests
             Assert.Contains(recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageListString).Where(Function(p) p.cmd = "CMD_SET_logDebugGSM").SelectMany(Function(p) p.data), Function(l) l = "RxGsm: +CSQ: 20,99")
 
             ' Un SMS de la API (SendMsg con sendBySMS) de un usuario dado de alta desde DraneVex: la respuesta espera al envío del módem
-            Dim nuevo As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "ClaveDePrueba123", .email = "ana@example.com"}
+            Dim nuevo As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "ClaveDePrueba123", .email = "ana@example.com", .SuperUserEn = True}
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {nuevo}, GeneralConsole.Host, GeneralConsole.PortRead))
+            ' El uso de ZeusAPI se marca después del alta, como en DraneVex
+            Threading.Thread.Sleep(1000)
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {nuevo}, GeneralConsole.Host, GeneralConsole.PortRead))
             Dim web As New WebClient
             Dim token As String = ""
             Assert.True(Esperar(Function()

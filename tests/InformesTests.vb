@@ -41,10 +41,21 @@ Public Class InformesTests
             base_datos = (Await bd.add_historico_bd(base_datos, "EST1", New Date(2026, 12, 1, hora, 0, 0), 0, 1, 40 + hora)).base_datos
         Next
         bd.cerrar_base_datos_historicos(base_datos)
-        Dim usuario As New Globales.PropiedadesUsuarios With {.nombre = "ana"}
+        Dim usuario As New Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave", .ReportsEn = True}
         usuario.estaciones_a_las_que_tiene_acceso.Add("EST1")
         usuario.Reports("diario") = New Globales.Reports With {.nombre_informe = "diario", .canales_informe = New List(Of String) From {"EST1:0", "EST1:1"}, .id_resolucion_informe = 1}
         Globales.DatosUsuarios("ana") = usuario
+    End Function
+
+    ''' <summary>Una URL de ZeusWeb por el reparto del servidor con la sesión que abre chklogin.html a "ana", fuera del contexto de xunit como en el servidor.</summary>
+    Private Shared Function PedirConSesion(ruta As String, parametros As Dictionary(Of String, String), Optional cookies As Dictionary(Of String, String) = Nothing) As Task(Of CommsServerClass.RespuestaWeb)
+        Return Task.Run(Function()
+                            Dim servidor As CommsServerClass = Globales.InstanciaCommsServer
+                            Dim entrada = servidor.DespacharURLZeusWeb("POST", "chklogin.html", New Dictionary(Of String, String), New Dictionary(Of String, String) From {{"usrzeus", "ana"}, {"p", "clave"}}, New Dictionary(Of String, String), "127.0.0.1")
+                            If cookies Is Nothing Then cookies = New Dictionary(Of String, String)
+                            cookies("usrzeus") = Net.WebUtility.UrlDecode(entrada.cabeceras("Set-Cookie").Split(";"c)(0).Substring("usrzeus=".Length))
+                            Return servidor.DespacharURLZeusWeb("GET", ruta, parametros, New Dictionary(Of String, String), cookies, "127.0.0.1")
+                        End Function)
     End Function
 
     <Fact>
@@ -52,7 +63,9 @@ Public Class InformesTests
         Dim carpeta As String = Await PrepararBD()
         Try
             Await DatosDelInforme()
-            Dim csv As String = CStr(Await Informes.InformeUsuarioToCSV(bd.crear_nueva_conexion_bd(), "ana", "diario", 1, New Date(2026, 12, 1), New Date(2026, 12, 1, 23, 59, 59)))
+            Globales.InstanciaCommsServer = New CommsServerClass
+            Dim dia As New Dictionary(Of String, String) From {{"id", "diario"}, {"today", "2026-12-01"}}
+            Dim csv As String = Text.Encoding.UTF8.GetString((Await PedirConSesion("exportar_csv_informe.html", dia)).contenido)
             Dim lineas As String() = csv.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
             ' El id del informe, la cabecera, una fila por canal del día, los globales y el total
             Assert.Equal("""diario""", lineas(0))
@@ -61,14 +74,10 @@ Public Class InformesTests
             Assert.Contains("""30"",""10:00:00"",""32"",""12:00:00"",""31""", lineas(2))
             Assert.Contains("""50"",""10:00:00"",""52"",""12:00:00"",""51""", lineas(3))
 
-            ' El PDF se hace con el cuerpo del CSV, sin la línea del id del informe
-            Dim cuerpo As String = csv.Substring(csv.IndexOf(vbCrLf) + 2)
-            Dim pdf As String = Informes.InformeUsuarioToPDF("diario", cuerpo, "Cabecera del informe", {}, 0, True, False, -1, New List(Of String))
-            Dim lector As New iTextSharp.text.pdf.PdfReader(pdf)
+            ' El PDF del mismo informe y día lleva en las celdas de su tabla los valores de las filas del CSV
+            Dim lector As New iTextSharp.text.pdf.PdfReader((Await PedirConSesion("exportar_pdf_informe.html", dia)).contenido)
             Dim texto As String = Text.Encoding.ASCII.GetString(lector.GetPageContent(1))
             lector.Close()
-            File.Delete(pdf)
-            ' Las celdas de la tabla llevan los valores de las filas del CSV
             Assert.Contains("(52)", texto)
             Assert.Contains("(12:00:00)", texto)
         Finally
@@ -138,6 +147,32 @@ Public Class InformesTests
             Assert.Equal(2, estadisticas.DataSetEstadistica.Tables("Estadisticas").Rows.Count)
             Assert.Equal({New Date(2026, 12, 1), 5, 1, 110, 55, True, 165}, estadisticas.DataSetEstadisticaPorDias.Tables("Estadisticas").Rows(0).ItemArray.Take(7).ToArray)
         Finally
+            Limpiar(carpeta)
+        End Try
+    End Function
+
+    ' Los menús inferiores de la app (en la página del informe) enlazan a páginas que el servidor sirve: la del informe y la de la estación
+    <Fact>
+    Public Async Function MenusInferioresDeLaApp_EnlazanAPaginasQueSeSirven() As Task
+        Dim carpeta As String = Await PrepararBD()
+        Try
+            Await DatosDelInforme()
+            Dim estacion As New Globales.TPNemos With {.ZeusID = "EST1"}
+            comunicaciones_con_ui.CheckNemos(estacion)
+            estacion.Sinoptic_configuration.Sinoptic = "deposito"
+            Globales.Nemos("EST1") = estacion
+            Globales.InstanciaCommsServer = New CommsServerClass
+            Dim app As New Dictionary(Of String, String) From {{"app", "true"}}
+            Dim pagina As String = Text.Encoding.UTF8.GetString((Await PedirConSesion("report.html", New Dictionary(Of String, String) From {{"id", "diario"}}, app)).contenido)
+            Dim enlaces = Text.RegularExpressions.Regex.Matches(pagina, "<a href=""([^""?]+)\?([^=]+)=([^""]+)""[^>]*><span>").Cast(Of Text.RegularExpressions.Match).ToList
+            Assert.Equal({"synoptics.html", "report.html"}, enlaces.Select(Function(e) e.Groups(1).Value))
+            For Each enlace In enlaces
+                Dim respuesta = Await PedirConSesion(enlace.Groups(1).Value, New Dictionary(Of String, String) From {{enlace.Groups(2).Value, Net.WebUtility.UrlDecode(enlace.Groups(3).Value)}}, app)
+                Assert.Equal("200", respuesta.codigo)
+                Assert.Contains(If(enlace.Groups(1).Value = "report.html", "value=""diario""", "sinoptico.html?e=EST1"), Text.Encoding.UTF8.GetString(respuesta.contenido))
+            Next
+        Finally
+            Globales.Nemos.TryRemove("EST1", Nothing)
             Limpiar(carpeta)
         End Try
     End Function

@@ -46,34 +46,8 @@ Public Class ZeusWebTests
     <Fact>
     Public Sub LoginPaginasYAPIREST_ConUnUsuarioDadoDeAltaPorDraneVex()
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
-        Dim puerto As Integer = Ayudas.PuertoLibre()
-        Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {{"TCPIPPort", puerto.ToString()}})
-        Dim web As String = "http://127.0.0.1:" & puerto & "/"
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(CarpetaBin(), "ZeusServer.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = CarpetaBin()}
-        info.EnvironmentVariables("HOME") = carpeta
-        info.EnvironmentVariables("MONO_IOMAP") = "all"
-        Dim servidor As Process = Process.Start(info)
         Try
-            Dim limite As Date = Now.AddSeconds(40)
-            Dim login As String = ""
-            While login = "" AndAlso Now < limite
-                Try
-                    login = Pedir(web).cuerpo
-                Catch ex As WebException
-                    Threading.Thread.Sleep(500)
-                End Try
-            End While
-            Assert.Contains("chklogin.html", login)
-            Dim enlace_ui As Boolean = False
-            While Not enlace_ui AndAlso Now < limite
-                Try
-                    Using prueba As New TcpClient("127.0.0.1", 65000)
-                        enlace_ui = True
-                    End Using
-                Catch ex As SocketException
-                    Threading.Thread.Sleep(500)
-                End Try
-            End While
+            Dim web As String = ArrancarServidor(carpeta)
 
             ' Alta como la hace DraneVex: la estación, el usuario y después su acceso a la estación
             Dim estacion = DraneVex.comunicaciones_con_server.NewEmptyNemos()
@@ -83,7 +57,7 @@ Public Class ZeusWebTests
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
             estacion.ZeusID = "EST2" : estacion.nombre_alias = "Deposito sur"
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
-            Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True}
+            Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True, .SuperUserEn = True}
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
             usuario.estaciones_a_las_que_tiene_acceso.AddRange({"EST1", "EST2"})
             Threading.Thread.Sleep(1000)
@@ -96,7 +70,7 @@ Public Class ZeusWebTests
             Assert.Equal(302, Pedir(web & "general.html").codigo)
 
             Dim entrada = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
-            limite = Now.AddSeconds(20)
+            Dim limite As Date = Now.AddSeconds(20)
             Do
                 Threading.Thread.Sleep(500)
                 entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x")
@@ -164,6 +138,85 @@ Public Class ZeusWebTests
         ' Caducado
         cookies("usrzeus") = WebUtility.UrlDecode(ZeusServer.ZeusWeb.CreateTokenForWeb("ana", "clave", "127.0.0.1", Now.AddHours(-1).ToString("ddMMyyyyHHmmss")))
         Assert.False(ZeusServer.ZeusWeb.cookiesTryGetLoginValue(cookies, "usrzeus", usuario))
+    End Sub
+
+    ' ZeusServer.exe bajo Mono con HOME en carpeta y TCPIPPort en un puerto libre: la URL de su web cuando ya sirve el login y el enlace con DraneVex
+    Private Shared Function ArrancarServidor(carpeta As String) As String
+        Dim puerto As Integer = Ayudas.PuertoLibre()
+        Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {{"TCPIPPort", puerto.ToString()}})
+        Dim web As String = "http://127.0.0.1:" & puerto & "/"
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(CarpetaBin(), "ZeusServer.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = CarpetaBin()}
+        info.EnvironmentVariables("HOME") = carpeta
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Process.Start(info)
+        Dim limite As Date = Now.AddSeconds(40)
+        Dim login As String = ""
+        While login = "" AndAlso Now < limite
+            Try
+                login = Pedir(web).cuerpo
+            Catch ex As WebException
+                Threading.Thread.Sleep(500)
+            End Try
+        End While
+        Assert.Contains("chklogin.html", login)
+        Dim enlace_ui As Boolean = False
+        While Not enlace_ui AndAlso Now < limite
+            Try
+                Using prueba As New TcpClient("127.0.0.1", 65000)
+                    enlace_ui = True
+                End Using
+            Catch ex As SocketException
+                Threading.Thread.Sleep(500)
+            End Try
+        End While
+        Return web
+    End Function
+
+    ' API REST: sólo el usuario con el uso de ZeusAPI (SuperUserEn) recibe un token, y los históricos que sube con el formato de fecha del API se leen después
+    <Fact>
+    Public Sub APIREST_TokenSoloConZeusAPIEHistoricosConSuFormatoDeFecha()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim web As String = ArrancarServidor(carpeta)
+            Dim estacion = DraneVex.comunicaciones_con_server.NewEmptyNemos()
+            estacion.ZeusID = "EST1" : estacion.nombre_alias = "Deposito norte" : estacion.Model = "HERMES_M100"
+            DraneVex.comunicaciones_con_server.CheckNemos(estacion)
+            estacion.Sumas = estacion.Sumas.Select(Function(suma) If(suma, "")).ToArray
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
+            Dim ana As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .SuperUserEn = True}
+            Dim luis As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave-de-luis-1"}
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {ana, luis}, "127.0.0.1", 65000))
+            ana.estaciones_a_las_que_tiene_acceso.Add("EST1")
+            Threading.Thread.Sleep(1000)
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {ana}, "127.0.0.1", 65000))
+
+            Dim token = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
+            Dim limite As Date = Now.AddSeconds(20)
+            Do
+                Threading.Thread.Sleep(500)
+                token = Pedir(web & "api/v1/token", formulario:="user=ana&password=clave-de-ana-1")
+            Loop While token.codigo <> 200 AndAlso Now < limite
+            Assert.Equal(200, token.codigo)
+            Assert.Equal(401, Pedir(web & "api/v1/token", formulario:="user=luis&password=clave-de-luis-1").codigo)
+
+            Dim jwt As String = CStr(New Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(token.cuerpo)("message"))
+            Dim subida = Pedir(web & "api/v1/UploadHistorical", token:=jwt, formulario:="{""stationID"": ""EST1"", ""historical"": [{""DateOfRecord"": ""01-12-2026;10:00:00.000"", ""ChannelID"": 0, ""Reason"": ""0"", ""Value"": 21.5}, {""DateOfRecord"": ""01-12-2026;11:00:00.000"", ""ChannelID"": 0, ""Reason"": ""0"", ""Value"": 22.5}]}")
+            Assert.Equal(200, subida.codigo)
+            Dim historicos As String = ""
+            limite = Now.AddSeconds(20)
+            Do
+                Threading.Thread.Sleep(500)
+                historicos = Pedir(web & "api/v1/historical?stationID=EST1&startDate=2026-12-01T00:00:00&endDate=2026-12-02T00:00:00", token:=jwt).cuerpo
+            Loop While Not historicos.Contains("22.5") AndAlso Now < limite
+            Assert.Contains("21.5", historicos)
+            Assert.Contains("22.5", historicos)
+        Finally
+            Ayudas.PararProcesosDe(carpeta)
+            Try
+                Directory.Delete(carpeta, True)
+            Catch ex As Exception
+            End Try
+        End Try
     End Sub
 
 End Class

@@ -309,7 +309,7 @@ Partial Public Class CommsServerClass
             If Nemos.ContainsKey(estacion) AndAlso estacion_ha_pasado_limite_horas_sin_conectarse(estacion) Then sin_conexion.Add(estacion)
         Next
         Dim cabecera As String = id_informe & vbCrLf & inicio.ToString("dd/MM/yyyy HH:mm") & " - " & fin.ToString("dd/MM/yyyy HH:mm")
-        Dim fichero_pdf As String = Informes.InformeUsuarioToPDF(id_informe, csv, cabecera, New Byte() {}, CShort(informe.id_color_informe), True, informe.agrupar_por_columnas, idioma, sin_conexion)
+        Dim fichero_pdf As String = Informes.InformeUsuarioToPDF(id_informe, Mid(csv, InStr(csv, vbCrLf) + 2), cabecera, New Byte() {}, CShort(informe.id_color_informe), True, informe.agrupar_por_columnas, idioma, sin_conexion)
         Dim bytes As Byte() = File.ReadAllBytes(fichero_pdf)
         Try
             File.Delete(fichero_pdf)
@@ -407,7 +407,7 @@ Partial Public Class CommsServerClass
 
     ''' <summary>
     ''' API REST en api/v1/&lt;función&gt;, con el nombre de cada DevolverPayloadAPIrest_* / RecibirPayloadAPIrest_*.
-    ''' api/v1/token (user, password) da el JWT (APIRest.GenerateToken, guid: el usuario); las demás lo piden
+    ''' api/v1/token (user, password) da el JWT (APIRest.GenerateToken, guid: el usuario) al usuario con el uso de ZeusAPI (SuperUserEn); las demás lo piden
     ''' en "Authorization: Bearer" o en el parámetro token. Los parámetros van por GET, POST o, en las
     ''' subidas, como JSON en el cuerpo. La respuesta es el APIResultRespond en JSON.
     ''' </summary>
@@ -417,7 +417,7 @@ Partial Public Class CommsServerClass
             If p.Value IsNot Nothing Then parametros(p.Key) = p.Value
         Next
         Dim serializador As New JavaScriptSerializer With {.MaxJsonLength = Integer.MaxValue}
-        serializador.RegisterConverters({New APIRest.AlarmConverter, New APIRest.LastKnownValuesConverter})
+        serializador.RegisterConverters({New APIRest.AlarmConverter, New APIRest.LastKnownValuesConverter, New APIRest.HistoricalConverter})
         If cuerpo IsNot Nothing AndAlso cuerpo.TrimStart.StartsWith("{") Then
             Try
                 For Each p In serializador.Deserialize(Of Dictionary(Of String, Object))(cuerpo)
@@ -431,7 +431,7 @@ Partial Public Class CommsServerClass
 
         If funcion.Equals("token", StringComparison.OrdinalIgnoreCase) Then
             Dim usuario_api As String = If(parametros.ContainsKey("user"), parametros("user"), "")
-            If usuario_api <> "" AndAlso DatosUsuarios.ContainsKey(usuario_api) AndAlso DatosUsuarios(usuario_api).contraseña <> "" AndAlso parametros.ContainsKey("password") AndAlso DatosUsuarios(usuario_api).contraseña = parametros("password") Then
+            If usuario_api <> "" AndAlso DatosUsuarios.ContainsKey(usuario_api) AndAlso DatosUsuarios(usuario_api).contraseña <> "" AndAlso parametros.ContainsKey("password") AndAlso DatosUsuarios(usuario_api).contraseña = parametros("password") AndAlso DatosUsuarios(usuario_api).SuperUserEn Then
                 resultado = New APIRest.APIResultRespond("200", ZeusWeb.GenerarTokenAPI(DatosUsuarios(usuario_api).nombre))
             Else
                 resultado = New APIRest.APIResultRespond("401", "Invalid user or password.")

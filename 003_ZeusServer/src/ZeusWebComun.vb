@@ -69,7 +69,7 @@ Partial Module ZeusWeb
         sb.AppendLine("        <div class=""content""><h4 class=""font-700"">" & HttpUtility.HtmlEncode(Lang.Translate("Estaciones", idioma)) & "</h4><div class=""list-group list-custom-small"">")
         For Each estacion As String In DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.ToList
             If Nemos.ContainsKey(estacion) Then
-                sb.AppendLine("            <a href=""station.html?estacion=" & HttpUtility.UrlEncode(estacion, Encoding.UTF8) & """" & If(estacion = id_seleccionado, " class=""color-highlight""", "") & "><span>" & HttpUtility.HtmlEncode(Nemos(estacion).nombre_alias) & "</span></a>")
+                sb.AppendLine("            <a href=""synoptics.html?estacion=" & HttpUtility.UrlEncode(estacion, Encoding.UTF8) & """" & If(estacion = id_seleccionado, " class=""color-highlight""", "") & "><span>" & HttpUtility.HtmlEncode(Nemos(estacion).nombre_alias) & "</span></a>")
             End If
         Next
         sb.AppendLine("        </div></div>")
@@ -77,7 +77,7 @@ Partial Module ZeusWeb
         sb.AppendLine("    <div id=""menu-arbol-informes"" class=""menu menu-box-bottom rounded-m"" data-menu-height=""400"">")
         sb.AppendLine("        <div class=""content""><h4 class=""font-700"">" & HttpUtility.HtmlEncode(Lang.Translate("Informes", idioma)) & "</h4><div class=""list-group list-custom-small"">")
         For Each informe As String In DatosUsuarios(usuario).Reports.Keys.ToList
-            sb.AppendLine("            <a href=""report.html?informe=" & HttpUtility.UrlEncode(informe, Encoding.UTF8) & """" & If(informe = id_seleccionado, " class=""color-highlight""", "") & "><span>" & HttpUtility.HtmlEncode(informe) & "</span></a>")
+            sb.AppendLine("            <a href=""report.html?id=" & HttpUtility.UrlEncode(informe, Encoding.UTF8) & """" & If(informe = id_seleccionado, " class=""color-highlight""", "") & "><span>" & HttpUtility.HtmlEncode(informe) & "</span></a>")
         Next
         sb.AppendLine("        </div></div>")
         sb.AppendLine("    </div>")
