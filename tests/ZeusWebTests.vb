@@ -43,6 +43,14 @@ Public Class ZeusWebTests
         End Using
     End Function
 
+    Private Shared Sub Parar(carpeta As String)
+        Ayudas.PararProcesosDe(carpeta)
+        Try
+            Directory.Delete(carpeta, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LoginPaginasYAPIREST_ConUnUsuarioDadoDeAltaPorDraneVex()
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
@@ -115,11 +123,7 @@ Public Class ZeusWebTests
             Assert.Equal(2, alarmas.Length)
             Assert.Equal(2, json.Deserialize(Of Object())(Pedir(web & "datos_json_estaciones_admin.html", cookie).cuerpo).Length)
         Finally
-            Ayudas.PararProcesosDe(carpeta)
-            Try
-                Directory.Delete(carpeta, True)
-            Catch ex As Exception
-            End Try
+            Parar(carpeta)
         End Try
     End Sub
 
@@ -211,11 +215,7 @@ Public Class ZeusWebTests
             Assert.Contains("21.5", historicos)
             Assert.Contains("22.5", historicos)
         Finally
-            Ayudas.PararProcesosDe(carpeta)
-            Try
-                Directory.Delete(carpeta, True)
-            Catch ex As Exception
-            End Try
+            Parar(carpeta)
         End Try
     End Sub
 
