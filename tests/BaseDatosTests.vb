@@ -77,22 +77,33 @@ Public Class BaseDatosTests
 
     ''' <summary>
     ''' La configuración de BD que manda DraneVex ("MySQL,True") pasa el servidor a MariaDB e importa
-    ''' los registros de la BD SQLite anterior; "SQLite,False" lo devuelve a SQLite sin importar.
+    ''' los registros y los usuarios de la BD SQLite anterior, que entran por la web con su contraseña,
+    ''' también tras recargarlos de MariaDB como al arrancar; "SQLite,False" lo devuelve a SQLite sin importar.
     ''' </summary>
     <Fact>
     Public Async Function CambioDeMotorDesdeDraneVex_ImportaLaBDAntiguaYLeeEnCadaMotor() As Task
         Dim carpeta As String = Await PrepararServidor()
         Dim estacion As String = "PRB" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim Entrar = Function(usuario As String, clave As String) Globales.InstanciaCommsServer.DespacharURLZeusWeb("POST", "chklogin.html", New Dictionary(Of String, String), New Dictionary(Of String, String) From {{"usrzeus", usuario}, {"p", clave}}, New Dictionary(Of String, String), "127.0.0.1").cabeceras("Location")
         Try
+            Globales.InstanciaCommsServer.LoadConf()
+            comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("ana" & estacion, "Ana", "", "", "clave1")
             Await Escribir(estacion, New Date(2026, 1, 2, 3, 4, 5), New Date(2026, 1, 2, 3, 5, 5))
             Assert.Equal(2, (Await Leer(estacion)).Count)
 
             comunicaciones_con_ui.mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = ""
             Await Task.Run(Sub() comunicaciones_con_ui.aplicar_configuracion_bd_desde_UI("MySQL,True"))
             Assert.Equal(bd.tipo_DBMS.MySQL, bd.MyDBMS)
-            Assert.True(Esperar(Function() comunicaciones_con_ui.mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = "CLOSE", 60))
+            ' La importación acaba cuando el servidor vuelve a admitir clientes
+            Assert.True(Esperar(Function() comunicaciones_con_ui.mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = "CLOSE" AndAlso Not Globales.InstanciaCommsServer.RefuseSoftwareClients.valor, 60))
             Assert.Equal({New Date(2026, 1, 2, 3, 4, 5), New Date(2026, 1, 2, 3, 5, 5)}, (Await Leer(estacion)).ToArray)
             Assert.Equal("MySQL", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", ""))
+            Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
+            comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("luis" & estacion, "Luis", "", "", "clave2")
+            ' Como al arrancar: los usuarios se vuelven a leer de MariaDB cuando se han escrito
+            Assert.True(Esperar(Function() Globales.InstanciaCommsServer.ChannelEscrituraBDusuarios.Reader.Count = 0 AndAlso GeneralConsole.LoadUsersFromBD().Result AndAlso Entrar("luis" & estacion, "clave2") = "general.html", 30))
+            Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
+            Assert.Equal("index.html?error=1", Entrar("ana" & estacion, "clave2"))
 
             Await Task.Run(Sub() comunicaciones_con_ui.aplicar_configuracion_bd_desde_UI("SQLite,False"))
             Assert.Equal(bd.tipo_DBMS.SQLite, bd.MyDBMS)

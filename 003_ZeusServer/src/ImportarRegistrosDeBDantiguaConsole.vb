@@ -172,16 +172,14 @@ Public Module ImportarRegistrosDeBDantiguaConsole
 
     Private Sub salir_de_importacion_registros_de_bd_antigua()
         mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = "CLOSE"
-        ' Result blocks until both loads finish, so the commands sent afterwards use the reloaded
-        ' stations and users.
-        Dim stations_loaded = LoadStationsFromBD().Result
-        Dim users_loaded = LoadUsersFromBD().Result
+        ' The stations and users in memory are the ones the import queued for the new database; they
+        ' are not reloaded from it, since those queued writes only run after ReanudarAccesoEscrituraBD.
         Call SendCommandCMD_SET_NEMOS_Reduced(True)
         If SendCommand("CMD_SET_Users_At_Start", DatosUsuarios, Host, PortWrite) = False Then
             Console.WriteLine("ERROR: No se pudo enviar el comando -> CMD_SET_Users_At_Start")
         End If
 
-        ' Writes and clients are allowed again only after the reload and the hardware commands.
+        ' Writes and clients are allowed again only after the commands.
         Call ReanudarAccesoEscrituraBD()
         InstanciaCommsServer.RefuseSoftwareClients.valor = False
         InstanciaCommsServer.RefuseHardwareClients.valor = False
