@@ -254,4 +254,23 @@ Public Class DraneVexTests
         Assert.False(interfaz.UserNameIntouch.Enabled OrElse interfaz.IntouchExportPathText.Enabled OrElse interfaz.RutaIntouchCambiarBut.Enabled OrElse interfaz.IntouchCheckFastLoad.Enabled)
     End Sub
 
+    <Fact>
+    Public Sub TagEscritoEnLaFilaNuevaTomaTipoEstacionYCanales()
+        Dim interfaz As New DraneVex.InterfazUsuario
+        interfaz.nombre_alias.Text = "Pozo"
+        interfaz.ZeusID.Text = "Pozo"
+        Dim canales As New ListBox
+        canales.Items.Add("0 - Nivel")
+        GetType(DraneVex.InterfazUsuario).GetField("listbox_aux_con_canales_disponibles_propios_estacion", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(interfaz, canales)
+
+        ' Como el usuario: entra en la fila nueva y escribe el nombre del tag
+        interfaz.GridTags.CurrentCell = interfaz.GridTags.Rows(interfaz.GridTags.NewRowIndex).Cells(0)
+        interfaz.GridTags.BeginEdit(True)
+        interfaz.GridTags.EditingControl.Text = "T9"
+        interfaz.GridTags.EndEdit()
+        Dim fila As DataGridViewRow = interfaz.GridTags.Rows(0)
+        Assert.Equal({"T9", DraneVex.Lang.Translate("Identificador de Canal"), "Pozo"}, {fila.Cells(0).Value, fila.Cells(1).Value, fila.Cells(2).Value})
+        Assert.Equal({"0 - Nivel"}, CType(fila.Cells(3), DataGridViewComboBoxCell).Items.Cast(Of String))
+    End Sub
+
 End Class

@@ -22,6 +22,8 @@ Public Class IntegracionTests
         Public ReadOnly Carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-enlace-" & Guid.NewGuid().ToString("N"))
         Public ReadOnly General As New DraneVex.General
         Public ReadOnly PuertoWeb As Integer = Ayudas.PuertoLibre()
+        ' La carpeta de bin/ZeusServer.exe
+        Public Programas As String
         Private ReadOnly escucha As TcpListener
         Private servidor As Process
 
@@ -64,6 +66,7 @@ Public Class IntegracionTests
                 bin = bin.Parent
             End While
             bin = New DirectoryInfo(Path.Combine(bin.FullName, "bin"))
+            Programas = bin.FullName
             Dim info As New ProcessStartInfo("mono", """" & Path.Combine(bin.FullName, "ZeusServer.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = bin.FullName}
             info.EnvironmentVariables("HOME") = Carpeta
             info.EnvironmentVariables("MONO_IOMAP") = "all"
@@ -355,6 +358,23 @@ Public Class IntegracionTests
                                         Return False
                                     End Try
                                 End Function))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Sinopticos_LaListaDeSuCarpetaLlegaADraneVexCuandoPideSusDatos()
+        Using enlace As New Enlace
+            Dim archivos = {"planta", "depuradora"}.Select(Function(nombre) Path.Combine(enlace.Programas, "sinoptics", nombre & ".syn")).ToList()
+            Directory.CreateDirectory(Path.GetDirectoryName(archivos(0)))
+            Try
+                archivos.ForEach(Sub(archivo) File.WriteAllText(archivo, ""))
+                ' Como un DraneVex arrancado después que el servidor
+                nuevo_listado_sinopticos = New List(Of String)
+                Assert.True(enlace.Pedir(CMD_GET_Nemos_Reduced_At_Start, Nothing, Function() nuevo_listado_sinopticos.Count = 2))
+                Assert.Equal({"depuradora", "planta"}, nuevo_listado_sinopticos.OrderBy(Function(n) n))
+            Finally
+                archivos.ForEach(AddressOf File.Delete)
+            End Try
         End Using
     End Sub
 

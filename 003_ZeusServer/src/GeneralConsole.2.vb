@@ -638,6 +638,7 @@ Partial Public Module GeneralConsole
 
         'Enviamos por UDP al UI los datos de las estaciones, ajustes, grupos, alarmas y sus destinatarios, etc..
         comunicaciones_con_ui.SendCommandCMD_SET_NEMOS_Reduced(True)
+        comunicaciones_con_ui.listar_sinopticos()
 
         Dim last_value_ui_status = GetSetting(MANUFACTURER, PNAME, "UIStatus", "")
         If last_value_ui_status = "" Then last_value_ui_status = "ServiceMarkedAsEnabled"

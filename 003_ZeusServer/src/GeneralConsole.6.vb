@@ -34,7 +34,7 @@ Partial Public Module GeneralConsole
             Case "CMD_GET_Users_At_Start" : If Not (SendCommand("CMD_SET_Users_At_Start", DatosUsuarios, Host, PortWrite)) Then
                 End If
             Case "CMD_GET_Nemos_Reduced" : SendCommandCMD_SET_NEMOS_Reduced(False)
-            Case "CMD_GET_Nemos_Reduced_At_Start" : SendCommandCMD_SET_NEMOS_Reduced(True)
+            Case "CMD_GET_Nemos_Reduced_At_Start" : SendCommandCMD_SET_NEMOS_Reduced(True) : listar_sinopticos()
             Case "CMD_GET_SingleNemos"
                 'recibo el comando con el nemo
                 Dim reader = New CommandPackageString

@@ -1410,6 +1410,13 @@ Module comunicaciones_con_ui
 
     End Sub
 
+    ' Los nombres de los sinópticos (.syn) de la carpeta sinoptics, que CheckVariables manda a la UI
+    Public Sub listar_sinopticos()
+        If Directory.Exists(My.Application.Info.DirectoryPath & "\sinoptics") Then
+            nuevo_listado_sinopticos = Directory.GetFiles(My.Application.Info.DirectoryPath & "\sinoptics", "*.syn").Select(Function(archivo) Path.GetFileNameWithoutExtension(archivo)).ToList
+        End If
+    End Sub
+
 #Disable Warning BC42105 ' Función no devuelve un valor en todas las vías de acceso de código
 #Disable Warning BC42105 ' Función no devuelve un valor en todas las vías de acceso de código
 #Disable Warning BC42105 ' Función no devuelve un valor en todas las vías de acceso de código

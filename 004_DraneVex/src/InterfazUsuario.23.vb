@@ -360,11 +360,9 @@ Partial Public Class InterfazUsuario
         fila.Cells(4).Value = ImagenBorrarFila.Image
     End Sub
 
-    Private Sub GridTags_DefaultValuesNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles GridTags.DefaultValuesNeeded
-        Try
-            rellenar_fila_tag_sinoptico(e.Row)
-        Catch ex As Exception
-        End Try
+    Private Sub GridTags_RowEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GridTags.RowEnter
+        ' Mono no lanza DefaultValuesNeeded: la fila nueva se rellena al entrar en ella.
+        If GridTags.Rows(e.RowIndex).IsNewRow Then rellenar_fila_tag_sinoptico(GridTags.Rows(e.RowIndex))
     End Sub
 
     Private Sub GridTags_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles GridTags.CellPainting
