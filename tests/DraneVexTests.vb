@@ -113,8 +113,14 @@ Public Class DraneVexTests
         End Using
         Dim interfaz As New DraneVex.InterfazUsuario
         interfaz.SinopticComboBox.Items.AddRange({"", "prueba", "no_existe"})
+        ' La tabla a la vista y con el foco, como en su pestaña
+        Dim ventana As New Form
+        interfaz.GridTags.Parent = ventana
+        ventana.Show()
+        interfaz.GridTags.Focus()
 
         interfaz.SinopticComboBox.SelectedItem = "prueba"
+        interfaz.GridTags.CurrentCell = interfaz.GridTags.Rows(1).Cells(0)
         Dim tags = interfaz.GridTags.Rows.Cast(Of DataGridViewRow).Where(Function(f) Not f.IsNewRow).ToList()
         Assert.Equal({"T1", "T2", "T3"}, tags.Select(Function(f) CStr(f.Cells(0).Value)))
         Assert.All(tags, Sub(f) Assert.Equal(DraneVex.Lang.Translate("Identificador de Canal"), f.Cells(1).Value))
@@ -122,6 +128,7 @@ Public Class DraneVexTests
 
         interfaz.SinopticComboBox.SelectedItem = "no_existe"
         Assert.Equal(0, interfaz.GridTags.Rows.Cast(Of DataGridViewRow).Count(Function(f) Not f.IsNewRow))
+        ventana.Close()
     End Sub
 
     Private Shared Function NuevaEstacionRellena(id As String) As DraneVex.InterfazUsuario

@@ -382,6 +382,8 @@ Partial Public Class InterfazUsuario
         If SinopticComboBox.Text <> "" AndAlso File.Exists(ruta_sinoptico) Then
             anadir_lista_tags_sinoptico_a_interfaz(obtener_tagsIDs_sinoptico(ruta_sinoptico))
         End If
+        ' Con EditOnEnter la celda actual ya se editaba vacía al añadir su fila: se le da su nombre de tag.
+        GridTags.RefreshEdit()
     End Sub
 
 #End Region
