@@ -128,6 +128,16 @@ Public Class DraneVexTests
 
         interfaz.SinopticComboBox.SelectedItem = "no_existe"
         Assert.Equal(0, interfaz.GridTags.Rows.Cast(Of DataGridViewRow).Count(Function(f) Not f.IsNewRow))
+
+        ' Al cargar una estación con el sinóptico y un tag guardado salen todos los tags con su nombre
+        Dim estacion = DraneVex.comunicaciones_con_server.NewEmptyNemos()
+        estacion.ZeusID = "EST1" : estacion.Model = "HERMES_M100"
+        DraneVex.comunicaciones_con_server.CheckNemos(estacion)
+        estacion.Sinoptic_configuration.Sinoptic = "prueba"
+        estacion.Sinoptic_configuration.TagsSinoptic("T2") = "1" : estacion.Sinoptic_configuration.TipoTagsSinoptic("T2") = "A"
+        interfaz.GridTags.Focus()
+        GetType(DraneVex.InterfazUsuario).GetMethod("LoadFormWith", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(interfaz, {estacion})
+        Assert.Equal({"T1", "T2", "T3"}, interfaz.GridTags.Rows.Cast(Of DataGridViewRow).Where(Function(f) Not f.IsNewRow).Select(Function(f) CStr(f.Cells(0).Value)))
         ventana.Close()
     End Sub
 

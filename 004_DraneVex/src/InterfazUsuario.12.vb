@@ -1194,6 +1194,9 @@ Partial Public Class InterfazUsuario
             anadir_lista_tags_sinoptico_a_interfaz(lista_tagsID_sinoptico_actual)
         End If
 
+        ' With EditOnEnter the first row's name was being edited while still empty: it takes its tag
+        ' before the sort ends that edit.
+        GridTags.RefreshEdit()
         ' Sorted after the new rows are appended, so saved and new tags are interleaved by ID. The
         ' comparison is by string, so "T10" sorts before "T2".
         GridTags.Sort(GridTags.Columns(0), System.ComponentModel.ListSortDirection.Ascending)

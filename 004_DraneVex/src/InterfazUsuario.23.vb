@@ -360,9 +360,9 @@ Partial Public Class InterfazUsuario
         fila.Cells(4).Value = ImagenBorrarFila.Image
     End Sub
 
-    Private Sub GridTags_RowEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GridTags.RowEnter
-        ' Mono no lanza DefaultValuesNeeded: la fila nueva se rellena al entrar en ella.
-        If GridTags.Rows(e.RowIndex).IsNewRow Then rellenar_fila_tag_sinoptico(GridTags.Rows(e.RowIndex))
+    Private Sub GridTags_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GridTags.CellEndEdit
+        ' Mono no lanza DefaultValuesNeeded: la fila de un tag escrito a mano se rellena al dejar su nombre.
+        If e.ColumnIndex = 0 AndAlso GridTags.Rows(e.RowIndex).Cells(1).Value Is Nothing Then rellenar_fila_tag_sinoptico(GridTags.Rows(e.RowIndex))
     End Sub
 
     Private Sub GridTags_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles GridTags.CellPainting
