@@ -290,4 +290,19 @@ Public Class DraneVexTests
         Assert.Equal({"0 - Nivel"}, CType(fila.Cells(3), DataGridViewComboBoxCell).Items.Cast(Of String))
     End Sub
 
+    ' Mono guarda como fila la nueva de la tabla la primera vez que la tabla toma el foco: sin nombre no se guarda como tag
+    <Fact>
+    Public Sub TablaDeTagsDejadaSinEscribir_NoGuardaUnTagSinNombre()
+        Dim interfaz = NuevaEstacionRellena("Pozo")
+        Dim ventana As New Form
+        interfaz.GridTags.Parent = ventana
+        Dim otro As New TextBox With {.Parent = ventana}
+        ventana.Show()
+        interfaz.GridTags.Focus()
+        otro.Focus()
+        Dim estacion As DraneVex.Globales.TPNemos = GetType(DraneVex.InterfazUsuario).GetMethod("SaveStationForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(interfaz, Nothing)
+        Assert.Empty(estacion.Sinoptic_configuration.TagsSinoptic)
+        ventana.Close()
+    End Sub
+
 End Class

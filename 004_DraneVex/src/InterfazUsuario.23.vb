@@ -361,8 +361,14 @@ Partial Public Class InterfazUsuario
     End Sub
 
     Private Sub GridTags_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GridTags.CellEndEdit
+        If e.ColumnIndex <> 0 OrElse GridTags.Rows(e.RowIndex).Cells(1).Value IsNot Nothing Then Exit Sub
         ' Mono no lanza DefaultValuesNeeded: la fila de un tag escrito a mano se rellena al dejar su nombre.
-        If e.ColumnIndex = 0 AndAlso GridTags.Rows(e.RowIndex).Cells(1).Value Is Nothing Then rellenar_fila_tag_sinoptico(GridTags.Rows(e.RowIndex))
+        ' Mono guarda también como fila la nueva que se deja sin escribir: sin nombre no es un tag y al guardar se salta.
+        If GridTags.Rows(e.RowIndex).IsNewRow OrElse CStr(GridTags.Rows(e.RowIndex).Cells(0).Value) <> "" Then
+            rellenar_fila_tag_sinoptico(GridTags.Rows(e.RowIndex))
+        Else
+            GridTags.Rows(e.RowIndex).Cells(0).Value = Nothing
+        End If
     End Sub
 
     Private Sub GridTags_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles GridTags.CellPainting
