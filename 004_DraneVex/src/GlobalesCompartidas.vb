@@ -1339,4 +1339,54 @@ Partial Module Globales
         Return n
     End Function
 
+    ' El tiempo pasado desde la fecha de los últimos valores conocidos de una estación, en el idioma dado.
+    Public Function LastValElapsedtime(ByVal DateOfValues As Date, ByVal Idioma As Short) As String
+
+        LastValElapsedtime = ""
+
+        If DateOfValues > (Now.AddDays(-20000)) Then
+            LastValElapsedtime = Lang.Translate("Los ultimos datos conocidos son de hace", Idioma) + " "
+
+            Dim dif As TimeSpan = DateTime.UtcNow.Subtract(DateOfValues)
+
+            If dif.CompareTo(TimeSpan.Zero) >= 0 Then
+
+                Select Case dif.Days
+                    Case 1
+                        LastValElapsedtime = LastValElapsedtime + dif.Days.ToString + " " + Lang.Translate("dia", Idioma)
+                        If dif.Hours > 0 Then
+                            LastValElapsedtime = LastValElapsedtime + " " + Lang.Translate("y", Idioma) + " "
+                        End If
+                    Case Is > 1
+                        LastValElapsedtime = LastValElapsedtime + dif.Days.ToString + " " + Lang.Translate("dias", Idioma)
+                        If dif.Hours > 0 Then
+                            LastValElapsedtime = LastValElapsedtime + " " + Lang.Translate("y", Idioma) + " "
+                        End If
+                End Select
+
+                Select Case dif.Hours
+                    Case 0
+                        If dif.Days = 0 Then
+                            If dif.Minutes <> 1 Then
+                                LastValElapsedtime = LastValElapsedtime + dif.Minutes.ToString + " " + Lang.Translate("minutos", Idioma)
+                            Else
+                                LastValElapsedtime = LastValElapsedtime + dif.Minutes.ToString + " " + Lang.Translate("minuto", Idioma)
+                            End If
+                        End If
+                    Case 1
+                        LastValElapsedtime = LastValElapsedtime + dif.Hours.ToString + " " + Lang.Translate("hora", Idioma)
+                    Case Is > 1
+                        LastValElapsedtime = LastValElapsedtime + dif.Hours.ToString + " " + Lang.Translate("horas", Idioma)
+                End Select
+
+            Else
+                LastValElapsedtime = LastValElapsedtime + CStr(0) + " " + Lang.Translate("minutos", Idioma)
+            End If
+
+        Else
+            LastValElapsedtime = Lang.Translate("Los ultimos datos conocidos de esta estacion no tienen fecha conocida", Idioma)
+        End If
+
+    End Function
+
 End Module
