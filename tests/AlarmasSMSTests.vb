@@ -36,22 +36,10 @@ Public Class AlarmasSMSTests
         Next
     End Sub
 
-    Private Shared Function Esperar(condicion As Func(Of Boolean), milisegundos As Integer) As Boolean
-        Dim limite As Date = Now.AddMilliseconds(milisegundos)
-        Do
-            Try
-                If condicion() Then Return True
-            Catch ex As Exception
-            End Try
-            Threading.Thread.Sleep(300)
-        Loop While Now < limite
-        Return False
-    End Function
-
     ' Servidor de correo de Debian: cada correo que recibe queda como un archivo en carpeta/new
     Private Shared Function ServidorCorreo(puerto As Integer, carpeta As String) As Process
         Dim servidor As Process = Arrancar("/usr/bin/python3", "-m aiosmtpd -n -l 127.0.0.1:" & puerto & " -c aiosmtpd.handlers.Mailbox """ & carpeta & """")
-        Assert.True(Esperar(Function() New TcpClient("127.0.0.1", puerto).Connected, 10000), "aiosmtpd no arranca")
+        Assert.True(Esperar(Function() New TcpClient("127.0.0.1", puerto).Connected, 10), "aiosmtpd no arranca")
         Return servidor
     End Function
 
@@ -65,26 +53,10 @@ Public Class AlarmasSMSTests
     ''' carpeta y correo por el puerto dado, como lo deja LoadConf al arrancar.
     ''' </summary>
     Private Shared Sub PrepararServidor(carpeta As String, puerto_smtp As Integer)
-        Globales.MANUFACTURER = "Raltefen"
-        Globales.PNAME = PROGRAMA_PRUEBAS
-        Globales.ApplicationDataPath = "\Raltefen\" & PROGRAMA_PRUEBAS
-        For Each ajuste In {({"BD_Path", carpeta}), ({"SMTP_Address", "127.0.0.1"}), ({"SMTP_Port", CStr(puerto_smtp)}), ({"SMTP_emailFrom", "zeus@localhost"})}
-            SaveSetting(Globales.MANUFACTURER, Globales.PNAME, ajuste(0), ajuste(1))
-        Next
+        ProgramaEnPruebas(PROGRAMA_PRUEBAS, New Dictionary(Of String, String) From {{"BD_Path", carpeta}, {"SMTP_Address", "127.0.0.1"}, {"SMTP_Port", CStr(puerto_smtp)}, {"SMTP_emailFrom", "zeus@localhost"}})
         bd.inicializar_base_datos(bd.tipo_DBMS.SQLite).Wait()
         Globales.InstanciaCommsServer = New CommsServerClass
         Globales.InstanciaCommsServer.LoadConf()
-    End Sub
-
-    Private Shared Sub Limpiar(carpeta As String)
-        Try
-            DeleteSetting("Raltefen", PROGRAMA_PRUEBAS)
-        Catch ex As Exception
-        End Try
-        Try
-            Directory.Delete(carpeta, True)
-        Catch ex As Exception
-        End Try
     End Sub
 
     <Fact>
@@ -107,7 +79,7 @@ Public Class AlarmasSMSTests
             Dim alarma As New APIRest.AlarmsAPI("EST7", New Date(2026, 3, 4, 5, 6, 7), 1, 3, "Nivel alto 5.3", "")
             Assert.Equal("200", APIRest.RecibirPayloadAPIrest_UploadAlarms_V1("ana", New List(Of APIRest.AlarmsAPI) From {alarma}, False).code)
 
-            Assert.True(Esperar(Function() Correos(Path.Combine(carpeta, "correo")).Length > 0, 20000), "No llega el correo de la alarma")
+            Assert.True(Esperar(Function() Correos(Path.Combine(carpeta, "correo")).Length > 0, 20), "No llega el correo de la alarma")
             Dim mensaje As String = Correos(Path.Combine(carpeta, "correo")).Single
             Assert.Contains("To: ana@example.com", mensaje)
             ' Cuerpo en UTF-8 y base64, tras la línea en blanco de las cabeceras
@@ -128,7 +100,7 @@ Public Class AlarmasSMSTests
             Globales.DatosUsuarios.TryRemove("ana", Nothing)
             Globales.Nemos.TryRemove("EST7", Nothing)
             Parar(correo)
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Sub
 
@@ -150,7 +122,7 @@ Public Class AlarmasSMSTests
             Assert.False(Globales.InstanciaCommsServer.EnviarEmailsAlarma(New List(Of String) From {"admin@example.com"}, "texto", "asunto", ""))
         Finally
             Parar(correo)
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Sub
 
@@ -194,7 +166,7 @@ Public Class AlarmasSMSTests
         Dim socat As Process = Arrancar("socat", "pty,raw,echo=0,link=" & carpeta & "/ttyA pty,raw,echo=0,link=" & carpeta & "/ttyB")
         Dim modem As Process = Nothing, servidor As Process = Nothing
         Try
-            Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5000))
+            Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5))
             Process.Start("ln", "-s """ & carpeta & "/ttyB"" """ & carpeta & "/COM1""").WaitForExit()
             modem = Arrancar("mono", """" & Path.Combine(programas, "stubs", "ModemGSM.exe") & """ " & carpeta & "/ttyA " & carpeta & "/enviados.txt " & carpeta & "/entrantes")
             servidor = Arrancar("mono", """" & Path.Combine(programas, "ZeusServer.exe") & """", carpeta)
@@ -212,10 +184,10 @@ Public Class AlarmasSMSTests
                                         End Using
                                     End Using
                                     Return dato <> ""
-                                End Function, 60000), "La alarma del SMS no llega a la BD")
+                                End Function, 60), "La alarma del SMS no llega a la BD")
             Assert.Equal("+34600111222 #FF260304050607,2,1,EST1,ALARMA,Nivel alto 5.3", dato)
             ' Módem registrado (GsmReady) con el nivel de señal del sustituto, y sus comandos AT en el log de GSMDebug
-            Assert.True(Esperar(Function() recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageGSMData).Any(Function(p) p.data.GsmStatus = 8 AndAlso p.data.GsmSignalLevel = 20), 10000))
+            Assert.True(Esperar(Function() recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageGSMData).Any(Function(p) p.data.GsmStatus = 8 AndAlso p.data.GsmSignalLevel = 20), 10))
             Assert.Contains(recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageListString).Where(Function(p) p.cmd = "CMD_SET_logDebugGSM").SelectMany(Function(p) p.data), Function(l) l = "RxGsm: +CSQ: 20,99")
 
             ' Un SMS de la API (SendMsg con sendBySMS) de un usuario dado de alta desde DraneVex: la respuesta espera al envío del módem
@@ -229,14 +201,14 @@ Public Class AlarmasSMSTests
             Assert.True(Esperar(Function()
                                     token = web.UploadString("http://127.0.0.1:" & puerto_web & "/api/v1/token", "user=ana&password=ClaveDePrueba123")
                                     Return token.Contains("""200""")
-                                End Function, 10000))
+                                End Function, 10))
             web.Headers("Authorization") = "Bearer " & token.Split(""""c)(7)
             Assert.Equal("{""code"":""200"",""message"":""""}", web.UploadString("http://127.0.0.1:" & puerto_web & "/api/v1/SendMsg", "destination=%2B34600333444&messageText=PRUEBA&sendBySMS=true"))
             Assert.EndsWith(vbTab & "+34600333444" & vbTab & "PRUEBA" & vbLf, File.ReadAllText(carpeta & "/enviados.txt"))
 
             ' El correo de prueba de DraneVex con el servidor SMTP apuntando a un puerto sin nadie
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SET_envio_email_test", "admin@example.com", GeneralConsole.Host, GeneralConsole.PortRead))
-            Assert.True(Esperar(Function() File.ReadAllText(datos & "/logErrors.txt").Contains("EnviarEmailsAlarma"), 20000), "El fallo de correo no queda en logErrors.txt")
+            Assert.True(Esperar(Function() File.ReadAllText(datos & "/logErrors.txt").Contains("EnviarEmailsAlarma"), 20), "El fallo de correo no queda en logErrors.txt")
             Assert.False(servidor.HasExited)
         Finally
             interfaz.Stop()

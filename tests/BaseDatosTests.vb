@@ -14,34 +14,17 @@ Public Class BaseDatosTests
     Private Shared Async Function PrepararServidor() As Task(Of String)
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-bd-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(carpeta)
-        Globales.MANUFACTURER = "Raltefen"
-        Globales.PNAME = PROGRAMA_PRUEBAS
-        Globales.ApplicationDataPath = "\Raltefen\" & PROGRAMA_PRUEBAS
         ' Claves de la instalación con las que se cifran los ajustes de usuario y contraseña
         criptografia.UIDEncrypt = "pruebas1"
         criptografia.PassEncrypt = "pruebasBD1234567"
         criptografia.keyHMACEncrypt = "pruebasHMAC12345"
-        Dim puerto As Integer = Ayudas.PuertoLibre()
-        For Each ajuste In {({"BD_Path", carpeta}), ({"TCPIPPort", CStr(puerto)}), ({"HistExpire", "1"}), ({"AlarmExpire", "1"}),
-                            ({"MySQL_Host", "127.0.0.1"}), ({"MySQL_BD", "zeus"}),
-                            ({"MySQL_Username", criptografia.EncryptStringToRegistry("zeus")}), ({"MySQL_Pass", criptografia.EncryptStringToRegistry("zeus")})}
-            SaveSetting(Globales.MANUFACTURER, Globales.PNAME, ajuste(0), ajuste(1))
-        Next
+        ProgramaEnPruebas(PROGRAMA_PRUEBAS, New Dictionary(Of String, String) From {{"BD_Path", carpeta}, {"TCPIPPort", CStr(Ayudas.PuertoLibre())}, {"HistExpire", "1"}, {"AlarmExpire", "1"},
+                          {"MySQL_Host", "127.0.0.1"}, {"MySQL_BD", "zeus"},
+                          {"MySQL_Username", criptografia.EncryptStringToRegistry("zeus")}, {"MySQL_Pass", criptografia.EncryptStringToRegistry("zeus")}})
         Assert.Equal("", Await bd.inicializar_base_datos(bd.tipo_DBMS.SQLite))
         Globales.InstanciaCommsServer = New CommsServerClass
         Return carpeta
     End Function
-
-    Private Shared Sub Limpiar(carpeta As String)
-        Try
-            DeleteSetting("Raltefen", PROGRAMA_PRUEBAS)
-        Catch ex As Exception
-        End Try
-        Try
-            Directory.Delete(carpeta, True)
-        Catch ex As Exception
-        End Try
-    End Sub
 
     Private Shared Async Function Escribir(estacion As String, ParamArray fechas As Date()) As Task
         Dim base_datos As Object = bd.nueva_variable_bd()
@@ -64,15 +47,6 @@ Public Class BaseDatosTests
         End While
         bd.cerrar_base_datos_historicos(base_datos)
         Return fechas
-    End Function
-
-    Private Shared Function Esperar(condicion As Func(Of Boolean), segundos As Integer) As Boolean
-        Dim limite As Date = Now.AddSeconds(segundos)
-        While Not condicion()
-            If Now > limite Then Return False
-            Threading.Thread.Sleep(200)
-        End While
-        Return True
     End Function
 
     ''' <summary>
@@ -110,7 +84,7 @@ Public Class BaseDatosTests
             Assert.Equal(Lang.Translate("Configuración aplicada con éxito"), comunicaciones_con_ui.mensaje_inicializacion_bd)
         Finally
             bd.inicializar_base_datos(bd.tipo_DBMS.SQLite).Wait()
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 
@@ -127,7 +101,7 @@ Public Class BaseDatosTests
             Assert.Equal("SQLite", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", "SQLite"))
         Finally
             bd.inicializar_base_datos(bd.tipo_DBMS.SQLite).Wait()
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 
@@ -153,7 +127,7 @@ Public Class BaseDatosTests
             Assert.Empty(Await Leer("VIEJA"))
             Assert.Single(Await Leer("NUEVA"))
         Finally
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 
@@ -172,7 +146,7 @@ Public Class BaseDatosTests
             ' Tres valores: la celda vacía de Hum no se guarda
             Assert.Equal({New Date(2026, 12, 1, 10, 0, 0), New Date(2026, 12, 1, 10, 0, 0), New Date(2026, 12, 1, 11, 0, 0)}, (Await Leer("CSV1")).ToArray)
         Finally
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 

@@ -21,12 +21,7 @@ Public Class ComandosTests
     ''' ella. Las hebras del módem pasan a segundo plano para que no retengan el proceso de pruebas.
     ''' </summary>
     Private Shared Function NuevoServidor(ajustes As Dictionary(Of String, String)) As ZeusServer.CommsServerClass
-        Zeus.MANUFACTURER = "Raltefen"
-        Zeus.PNAME = PNAME_PRUEBAS
-        Zeus.ApplicationDataPath = "\Raltefen\" & PNAME_PRUEBAS
-        For Each ajuste In ajustes
-            SaveSetting(Zeus.MANUFACTURER, PNAME_PRUEBAS, ajuste.Key, ajuste.Value)
-        Next
+        ProgramaEnPruebas(PNAME_PRUEBAS, ajustes)
         Zeus.Nemos.Clear()
         Zeus.DatosUsuarios.Clear()
         Zeus.Nemos("EST9") = New ZeusServer.Globales.TPNemos With {.ZeusID = "EST9", .nombre_alias = "Pozo", .Model = "HERMES_M103", .Phone_Num = "600111222"}
@@ -48,15 +43,6 @@ Public Class ComandosTests
         Catch ex As Exception
         End Try
     End Sub
-
-    Private Shared Function Esperar(condicion As Func(Of Boolean), milisegundos As Integer) As Boolean
-        Dim reloj = Stopwatch.StartNew()
-        While Not condicion()
-            If reloj.ElapsedMilliseconds > milisegundos Then Return False
-            Threading.Thread.Sleep(200)
-        End While
-        Return True
-    End Function
 
     <Fact>
     Public Sub ComandoDeLaWebYDeLaAPI_SeEncolaSeGuardaEnLaBDYQuedaPendiente()
@@ -84,7 +70,7 @@ Public Class ComandosTests
                                         conexion.Open()
                                         Return CLng(New SQLite.SQLiteCommand("SELECT COUNT(*) FROM comandos_encolados_estaciones", conexion).ExecuteScalar()) = 2
                                     End Using
-                                End Function, 15000))
+                                End Function, 15))
             Dim otro = NuevoServidor(New Dictionary(Of String, String))
             Task.Run(AddressOf otro.LoadConf).Wait()
             Dim guardado = otro.colas_comandos_enviar_estaciones("EST9").ToList
@@ -129,7 +115,7 @@ Public Class ComandosTests
         Dim socat As Process = Arrancar("socat", "pty,raw,echo=0,link=" & carpeta & "/ttyA pty,raw,echo=0,link=" & carpeta & "/ttyB")
         Dim modem As Process = Nothing, zeus As Process = Nothing
         Try
-            Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5000))
+            Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5))
             Process.Start("ln", "-s """ & carpeta & "/ttyB"" """ & carpeta & "/COM1""").WaitForExit()
             modem = Arrancar("mono", """" & Path.Combine(raiz, "bin", "stubs", "ModemGSM.exe") & """ " & carpeta & "/ttyA")
             zeus = Arrancar("mono", """" & Path.Combine(raiz, "bin", "ZeusServer.exe") & """")
@@ -140,11 +126,11 @@ Public Class ComandosTests
             For i As Integer = 0 To estacion.Sumas.Length - 1
                 If estacion.Sumas(i) Is Nothing Then estacion.Sumas(i) = ""
             Next
-            Assert.True(Esperar(Function() DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, ZeusServer.GeneralConsole.Host, ZeusServer.GeneralConsole.PortRead), 20000))
+            Assert.True(Esperar(Function() DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, ZeusServer.GeneralConsole.Host, ZeusServer.GeneralConsole.PortRead), 20))
 
-            Assert.True(Esperar(Function() salida.Contains("<< ATD600111222"), 90000), "No hay llamada de datos")
+            Assert.True(Esperar(Function() salida.Contains("<< ATD600111222"), 90), "No hay llamada de datos")
             Dim log_comandos As String = Path.Combine(carpeta, ".config", "Raltefen", "Zeus", "logCommands.txt")
-            Assert.True(Esperar(Function() File.Exists(log_comandos) AndAlso File.ReadAllText(log_comandos).Contains("DATA CALL, STATION: EST9   NUMBER: 600111222   RESULT: 8"), 10000))
+            Assert.True(Esperar(Function() File.Exists(log_comandos) AndAlso File.ReadAllText(log_comandos).Contains("DATA CALL, STATION: EST9   NUMBER: 600111222   RESULT: 8"), 10))
         Finally
             For Each proceso In {zeus, modem, socat}
                 If proceso IsNot Nothing AndAlso Not proceso.HasExited Then proceso.Kill()
@@ -177,7 +163,7 @@ Public Class ComandosTests
         Try
             MensajeDeDraneVex("CMD_SEND_dar_de_alta_estacion_automaticamente", "NUEVA1")
 
-            Assert.True(Esperar(Function() Zeus.Nemos.ContainsKey("NUEVA1"), 5000))
+            Assert.True(Esperar(Function() Zeus.Nemos.ContainsKey("NUEVA1"), 5))
             Assert.Equal("NUEVA1", Zeus.Nemos("NUEVA1").nombre_alias)
             Assert.True(servidor.conexiones_diarias_clientes_hardware.ContainsKey("NUEVA1"))
             Dim mensaje As String = Nothing
@@ -186,7 +172,7 @@ Public Class ComandosTests
 
             MensajeDeDraneVex("CMD_SET_permitir_cambio_num_serie_estacion_aviso", New KeyValuePair(Of String, String)("NUEVA1", "SN-2"))
 
-            Assert.True(Esperar(Function() Zeus.Nemos("NUEVA1").Serial = "SN-2", 5000))
+            Assert.True(Esperar(Function() Zeus.Nemos("NUEVA1").Serial = "SN-2", 5))
             Assert.True(servidor.ChannelEscrituraBDestaciones.Reader.TryRead(mensaje))
             Assert.Equal("guardar_numero_serie;NUEVA1", mensaje)
         Finally

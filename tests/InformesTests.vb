@@ -13,24 +13,10 @@ Public Class InformesTests
     Private Shared Async Function PrepararBD() As Task(Of String)
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-informes-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(carpeta)
-        Globales.MANUFACTURER = "Raltefen"
-        Globales.PNAME = PROGRAMA_PRUEBAS
-        Globales.ApplicationDataPath = "\Raltefen\" & PROGRAMA_PRUEBAS
-        SaveSetting(Globales.MANUFACTURER, Globales.PNAME, "BD_Path", carpeta)
+        ProgramaEnPruebas(PROGRAMA_PRUEBAS, New Dictionary(Of String, String) From {{"BD_Path", carpeta}})
         Assert.Equal("", Await bd.inicializar_base_datos(bd.tipo_DBMS.SQLite))
         Return carpeta
     End Function
-
-    Private Shared Sub Limpiar(carpeta As String)
-        Try
-            DeleteSetting("Raltefen", PROGRAMA_PRUEBAS)
-        Catch ex As Exception
-        End Try
-        Try
-            Directory.Delete(carpeta, True)
-        Catch ex As Exception
-        End Try
-    End Sub
 
     ''' <summary>Históricos de EST1 (canales 0 y 1) y un usuario con un informe diario de los dos canales.</summary>
     Private Shared Async Function DatosDelInforme() As Task
@@ -81,7 +67,7 @@ Public Class InformesTests
             Assert.Contains("(52)", texto)
             Assert.Contains("(12:00:00)", texto)
         Finally
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 
@@ -114,7 +100,7 @@ Public Class InformesTests
             Assert.Equal({"zona", "True", "EST1:0;EST1:1", "3", "2", "4", String.Join(";", nombres_columnas)},
                          {cargado.grupo, CStr(cargado.agrupar_por_columnas), String.Join(";", cargado.canales_informe), CStr(cargado.id_resolucion_informe), CStr(cargado.id_color_informe), CStr(cargado.id_plantilla_informe), String.Join(";", cargado.nombres_columnas_informe)})
         Finally
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 
@@ -147,7 +133,7 @@ Public Class InformesTests
             Assert.Equal(2, estadisticas.DataSetEstadistica.Tables("Estadisticas").Rows.Count)
             Assert.Equal({New Date(2026, 12, 1), 5, 1, 110, 55, True, 165}, estadisticas.DataSetEstadisticaPorDias.Tables("Estadisticas").Rows(0).ItemArray.Take(7).ToArray)
         Finally
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 
@@ -173,7 +159,7 @@ Public Class InformesTests
             Next
         Finally
             Globales.Nemos.TryRemove("EST1", Nothing)
-            Limpiar(carpeta)
+            BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
 

@@ -141,6 +141,42 @@ Public Module Ayudas
         Return Nothing
     End Function
 
+    ''' <summary>Espera hasta que se cumpla la condición (una que falla cuenta como no cumplida), atendiendo los mensajes de las ventanas.</summary>
+    Public Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
+        Dim limite As Date = Now.AddSeconds(segundos)
+        Do
+            Windows.Forms.Application.DoEvents()
+            Try
+                If condicion() Then Return True
+            Catch ex As Exception
+            End Try
+            Threading.Thread.Sleep(200)
+        Loop While Now < limite
+        Return False
+    End Function
+
+    ''' <summary>ZeusServer dentro de la prueba, con sus ajustes bajo otro nombre de programa.</summary>
+    Public Sub ProgramaEnPruebas(programa As String, ajustes As Dictionary(Of String, String))
+        ZeusServer.Globales.MANUFACTURER = "Raltefen"
+        ZeusServer.Globales.PNAME = programa
+        ZeusServer.Globales.ApplicationDataPath = "\Raltefen\" & programa
+        For Each ajuste In ajustes
+            SaveSetting("Raltefen", programa, ajuste.Key, ajuste.Value)
+        Next
+    End Sub
+
+    ''' <summary>Borra los ajustes del programa de la prueba y su carpeta.</summary>
+    Public Sub BorrarPruebas(programa As String, carpeta As String)
+        Try
+            DeleteSetting("Raltefen", programa)
+        Catch ex As Exception
+        End Try
+        Try
+            Directory.Delete(carpeta, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Public Sub Limpiar(carpeta As String)
         Dim resto As Process = ProcesoDe(carpeta & "/WatchDogZeusServer.exe", 0)
         If resto IsNot Nothing Then resto.Kill()

@@ -128,16 +128,6 @@ Public Class IntegracionTests
         End Sub
     End Class
 
-    Private Shared Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
-        Dim limite As Date = Now.AddSeconds(segundos)
-        Do
-            Application.DoEvents()
-            If condicion() Then Return True
-            Thread.Sleep(100)
-        Loop While Now < limite
-        Return False
-    End Function
-
     ' Como la deja InterfazUsuario al guardar: sin Nothing en lo que viaja
     Private Shared Function Estacion(id As String, nombre As String) As Cliente.TPNemos
         Dim nueva As Cliente.TPNemos = NewEmptyNemos()
