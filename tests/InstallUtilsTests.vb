@@ -141,11 +141,10 @@ Public Module Ayudas
         Return Nothing
     End Function
 
-    ''' <summary>Espera hasta que se cumpla la condición (una que falla cuenta como no cumplida), atendiendo los mensajes de las ventanas.</summary>
+    ''' <summary>Espera hasta que se cumpla la condición (una que falla cuenta como no cumplida).</summary>
     Public Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
         Dim limite As Date = Now.AddSeconds(segundos)
         Do
-            Windows.Forms.Application.DoEvents()
             Try
                 If condicion() Then Return True
             Catch ex As Exception

@@ -128,6 +128,14 @@ Public Class IntegracionTests
         End Sub
     End Class
 
+    ' Con los mensajes de las ventanas de la prueba atendidos mientras se espera
+    Private Shared Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
+        Return Ayudas.Esperar(Function()
+                                  Application.DoEvents()
+                                  Return condicion()
+                              End Function, segundos)
+    End Function
+
     ' Como la deja InterfazUsuario al guardar: sin Nothing en lo que viaja
     Private Shared Function Estacion(id As String, nombre As String) As Cliente.TPNemos
         Dim nueva As Cliente.TPNemos = NewEmptyNemos()
@@ -181,12 +189,12 @@ Public Class IntegracionTests
         Using enlace As New Enlace
             Assert.True(Esperar(Function() enlace.Web("/") = 200))
             Assert.True(enlace.Mandar(CMD_NOTIFY_parar_servicio, Nothing))
-            Assert.True(enlace.Pedir(CMD_GET_server_status, Nothing, Function() enlace.General.PararReanudarServicioToolStripMenuItem.Text = DraneVex.Lang.Translate("Reanudar Servicio", -1)), "menu " & enlace.General.PararReanudarServicioToolStripMenuItem.Text)
+            Assert.True(enlace.Pedir(CMD_GET_server_status, Nothing, Function() enlace.General.PararReanudarServicioToolStripMenuItem.Text = DraneVex.Lang.Translate("Reanudar Servicio", -1) AndAlso enlace.General.IconoBandejaZeus.Icon Is enlace.General.IconoStopBandejaZeus.Icon), "menu " & enlace.General.PararReanudarServicioToolStripMenuItem.Text)
             Assert.Same(enlace.General.IconoStopBandejaZeus.Icon, enlace.General.IconoBandejaZeus.Icon)
             Assert.Equal(403, enlace.Web("/"))
 
             Assert.True(enlace.Mandar(CMD_NOTIFY_reanudar_servicio, Nothing))
-            Assert.True(enlace.Pedir(CMD_GET_server_status, Nothing, Function() enlace.General.PararReanudarServicioToolStripMenuItem.Text = DraneVex.Lang.Translate("Parar Servicio", -1)))
+            Assert.True(enlace.Pedir(CMD_GET_server_status, Nothing, Function() enlace.General.PararReanudarServicioToolStripMenuItem.Text = DraneVex.Lang.Translate("Parar Servicio", -1) AndAlso enlace.General.IconoBandejaZeus.Icon Is enlace.General.IconoFuncionandoBandejaZeus.Icon))
             Assert.Same(enlace.General.IconoFuncionandoBandejaZeus.Icon, enlace.General.IconoBandejaZeus.Icon)
             Assert.Equal(200, enlace.Web("/"))
         End Using
