@@ -62,6 +62,8 @@ Public Class BaseDatosTests
         Try
             Globales.InstanciaCommsServer.LoadConf()
             comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("ana" & estacion, "Ana", "", "", "clave1")
+            ' Escrita en SQLite antes del cambio: una escritura pendiente al cambiar va ya a MySQL y espera su reintento (30 s)
+            Assert.True(Esperar(Function() UsuarioEscritoEnBD("acceso_zeus", "ana" & estacion)))
             Await Escribir(estacion, New Date(2026, 1, 2, 3, 4, 5), New Date(2026, 1, 2, 3, 5, 5))
             Assert.Equal(2, (Await Leer(estacion)).Count)
 
@@ -75,7 +77,9 @@ Public Class BaseDatosTests
             Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
             comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("luis" & estacion, "Luis", "", "", "clave2")
             ' Como al arrancar: los usuarios se vuelven a leer de MariaDB cuando se han escrito
-            Assert.True(Esperar(Function() Globales.InstanciaCommsServer.ChannelEscrituraBDusuarios.Reader.Count = 0 AndAlso GeneralConsole.LoadUsersFromBD().Result AndAlso Entrar("luis" & estacion, "clave2") = "general.html", 30))
+            Assert.True(Esperar(Function() UsuarioEscritoEnBD("acceso_zeus", "luis" & estacion), 30))
+            Assert.True(Await GeneralConsole.LoadUsersFromBD())
+            Assert.Equal("general.html", Entrar("luis" & estacion, "clave2"))
             Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
             Assert.Equal("index.html?error=1", Entrar("ana" & estacion, "clave2"))
 

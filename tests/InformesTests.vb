@@ -89,14 +89,11 @@ Public Class InformesTests
             Globales.DatosUsuarios("luis") = usuario
             Globales.InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("anadir_usuario_login;luis")
             Globales.InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("guardar_usuario_entero;luis")
+            Assert.True(Esperar(Function() UsuarioEscritoEnBD("informes_cliente", "luis"), 30))
+            Globales.DatosUsuarios.Clear()
+            Assert.True(Await GeneralConsole.LoadUsersFromBD())
             Dim cargado As Globales.Reports = Nothing
-            Dim limite As Date = Now.AddSeconds(30)
-            While cargado Is Nothing AndAlso Now < limite
-                Await Task.Delay(300)
-                Globales.DatosUsuarios.Clear()
-                If Await GeneralConsole.LoadUsersFromBD() AndAlso Globales.DatosUsuarios.ContainsKey("luis") Then Globales.DatosUsuarios("luis").Reports.TryGetValue("mensual", cargado)
-            End While
-            Assert.NotNull(cargado)
+            Assert.True(Globales.DatosUsuarios("luis").Reports.TryGetValue("mensual", cargado))
             Assert.Equal({"zona", "True", "EST1:0;EST1:1", "3", "2", "4", String.Join(";", nombres_columnas)},
                          {cargado.grupo, CStr(cargado.agrupar_por_columnas), String.Join(";", cargado.canales_informe), CStr(cargado.id_resolucion_informe), CStr(cargado.id_color_informe), CStr(cargado.id_plantilla_informe), String.Join(";", cargado.nombres_columnas_informe)})
         Finally

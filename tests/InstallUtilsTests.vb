@@ -185,4 +185,18 @@ Public Module Ayudas
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Si la hebra de escritura de usuarios del servidor ya ha guardado filas del usuario en esa tabla
+    ''' de la BD en uso. Se consulta sin recargar los usuarios: la hebra solo escribe los que estén
+    ''' en memoria, y una recarga antes de que los escriba los perdería.
+    ''' </summary>
+    Public Function UsuarioEscritoEnBD(tabla As String, usuario As String) As Boolean
+        Dim base_datos As Object = ZeusServer.bd.nueva_variable_bd()
+        Dim resultado = If(ZeusServer.bd.MyDBMS = ZeusServer.bd.tipo_DBMS.MySQL,
+                           ZeusServer.bd_mysql.abrir_usuarios_MySQL(base_datos, ZeusServer.bd.LecturaEscritura.Lectura, tabla, NombreUsuario:=usuario),
+                           ZeusServer.bd_sqlite.abrir_usuarios_SQLite(base_datos, ZeusServer.bd.LecturaEscritura.Lectura, tabla, NombreUsuario:=usuario)).Result
+        ZeusServer.bd.cerrar_base_datos_usuarios(resultado.base_datos)
+        Return resultado.hay_resultados
+    End Function
+
 End Module
