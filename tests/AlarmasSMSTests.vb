@@ -13,29 +13,6 @@ Public Class AlarmasSMSTests
 
     Private Const PROGRAMA_PRUEBAS As String = "ZeusPruebasAlarmas"
 
-
-    Private Shared Function Arrancar(programa As String, argumentos As String, Optional home As String = Nothing) As Process
-        Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        If home IsNot Nothing Then
-            info.WorkingDirectory = home
-            info.EnvironmentVariables("HOME") = home
-            info.EnvironmentVariables("MONO_IOMAP") = "all"
-        End If
-        Dim proceso As Process = Process.Start(info)
-        proceso.BeginOutputReadLine()
-        proceso.BeginErrorReadLine()
-        Return proceso
-    End Function
-
-    Private Shared Sub Parar(ParamArray procesos As Process())
-        For Each proceso In procesos
-            Try
-                If proceso IsNot Nothing AndAlso Not proceso.HasExited Then proceso.Kill()
-            Catch ex As Exception
-            End Try
-        Next
-    End Sub
-
     ' Servidor de correo de Debian: cada correo que recibe queda como un archivo en carpeta/new
     Private Shared Function ServidorCorreo(puerto As Integer, carpeta As String) As Process
         Dim servidor As Process = Arrancar("/usr/bin/python3", "-m aiosmtpd -n -l 127.0.0.1:" & puerto & " -c aiosmtpd.handlers.Mailbox """ & carpeta & """")
@@ -127,22 +104,12 @@ Public Class AlarmasSMSTests
     End Sub
 
     ''' <summary>
-    ''' ZeusServer.exe de verdad con el módem GSM en un puerto "COM1" que es un enlace al
-    ''' pseudoterminal de socat (Mono abre el nombre en la carpeta de trabajo). El HOME de la prueba
-    ''' lleva el ~/.mono/config de stubs/ModemGSM, sin el cual Mono no abre un pseudoterminal.
+    ''' ZeusServer.exe de verdad con el módem GSM sustituto (Ayudas.ArrancarServidorConModem).
     ''' </summary>
     <Fact>
     Public Sub ModemGSM_SMSDeUnaEstacionEsAlarma_SMSDeLaAPISale_SuEstadoLlegaALaUI_YUnSMTPSinServidorQuedaEnElLog()
-        Dim raiz As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(raiz, "stubs", "ModemGSM"))
-            raiz = Path.GetDirectoryName(raiz.TrimEnd("/"c))
-        End While
-        Dim programas As String = Path.Combine(raiz, "bin")
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-modem-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(carpeta, ".mono"))
-        File.Copy(Path.Combine(raiz, "stubs", "ModemGSM", "mono-config"), Path.Combine(carpeta, ".mono", "config"))
         Dim puerto_web As Integer = Ayudas.PuertoLibre()
-        Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {
+        Dim carpeta As String = Ayudas.CarpetaConModem(New Dictionary(Of String, String) From {
             {"TCPIPPort", CStr(puerto_web)}, {"GsmModemEnabled", "1"}, {"GsmModemSMSEnabled", "1"}, {"GsmModemComPort", "1"},
             {"SMTP_Address", "127.0.0.1"}, {"SMTP_Port", CStr(Ayudas.PuertoLibre())}, {"SMTP_emailFrom", "zeus@localhost"}})
         Dim datos As String = Path.Combine(carpeta, ".config", "Raltefen", "Zeus")
@@ -163,13 +130,10 @@ Public Class AlarmasSMSTests
                                       End Try
                                   End Sub) With {.IsBackground = True}.Start()
 
-        Dim socat As Process = Arrancar("socat", "pty,raw,echo=0,link=" & carpeta & "/ttyA pty,raw,echo=0,link=" & carpeta & "/ttyB")
-        Dim modem As Process = Nothing, servidor As Process = Nothing
+        Dim procesos As Process() = {}
         Try
-            Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5))
-            Process.Start("ln", "-s """ & carpeta & "/ttyB"" """ & carpeta & "/COM1""").WaitForExit()
-            modem = Arrancar("mono", """" & Path.Combine(programas, "stubs", "ModemGSM.exe") & """ " & carpeta & "/ttyA " & carpeta & "/enviados.txt " & carpeta & "/entrantes")
-            servidor = Arrancar("mono", """" & Path.Combine(programas, "ZeusServer.exe") & """", carpeta)
+            procesos = Ayudas.ArrancarServidorConModem(carpeta, carpeta & "/enviados.txt " & carpeta & "/entrantes")
+            Dim servidor As Process = procesos(0)
 
             Directory.CreateDirectory(carpeta & "/entrantes")
             File.WriteAllText(carpeta & "/entrantes/1.tmp", "+34600111222" & vbLf & "#FF260304050607,2,1,EST1,ALARMA,Nivel alto 5.3")
@@ -213,7 +177,7 @@ Public Class AlarmasSMSTests
         Finally
             interfaz.Stop()
             Ayudas.PararProcesosDe(carpeta)
-            Parar(servidor, modem, socat)
+            Parar(procesos)
             Try
                 Directory.Delete(carpeta, True)
             Catch ex As Exception

@@ -85,40 +85,18 @@ Public Class ComandosTests
     End Sub
 
     ''' <summary>
-    ''' ZeusServer bajo Mono con HOME en una carpeta temporal (con el ~/.mono/config de
-    ''' stubs/ModemGSM, sin el cual Mono no abre un pseudo-terminal) y el módem simulado en el otro
-    ''' extremo de un par de socat, abierto como COM1 en la carpeta de trabajo. La estación llega
-    ''' desde DraneVex con descargas todos los días a esta hora; HebraDescargasAutomaticas mira
+    ''' ZeusServer bajo Mono con el módem simulado (Ayudas.ArrancarServidorConModem). La estación
+    ''' llega desde DraneVex con descargas todos los días a esta hora; HebraDescargasAutomaticas mira
     ''' las descargas cada minuto.
     ''' </summary>
     <Fact>
     Public Sub DescargaProgramada_LlamaALaEstacionPorElModem()
-        Dim raiz As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(raiz, "stubs", "ModemGSM"))
-            raiz = Path.GetDirectoryName(raiz.TrimEnd("/"c))
-        End While
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-modem-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(carpeta, ".mono"))
-        File.Copy(Path.Combine(raiz, "stubs", "ModemGSM", "mono-config"), Path.Combine(carpeta, ".mono", "config"))
-        Ayudas.EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", New Dictionary(Of String, String) From {
+        Dim carpeta As String = Ayudas.CarpetaConModem(New Dictionary(Of String, String) From {
             {"TCPIPPort", CStr(Ayudas.PuertoLibre())}, {"GsmModemEnabled", "1"}, {"GsmModemComPort", "1"}})
         Dim salida As New Concurrent.ConcurrentQueue(Of String)
-        Dim Arrancar = Function(programa As String, argumentos As String) As Process
-                           Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = carpeta}
-                           info.EnvironmentVariables("HOME") = carpeta
-                           info.EnvironmentVariables("MONO_IOMAP") = "all"
-                           Dim proceso As Process = Process.Start(info)
-                           AddHandler proceso.OutputDataReceived, Sub(s, e) salida.Enqueue(e.Data)
-                           proceso.BeginOutputReadLine()
-                           Return proceso
-                       End Function
-        Dim socat As Process = Arrancar("socat", "pty,raw,echo=0,link=" & carpeta & "/ttyA pty,raw,echo=0,link=" & carpeta & "/ttyB")
-        Dim modem As Process = Nothing, zeus As Process = Nothing
+        Dim procesos As Process() = {}
         Try
-            Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5))
-            Process.Start("ln", "-s """ & carpeta & "/ttyB"" """ & carpeta & "/COM1""").WaitForExit()
-            modem = Arrancar("mono", """" & Path.Combine(raiz, "bin", "stubs", "ModemGSM.exe") & """ " & carpeta & "/ttyA")
-            zeus = Arrancar("mono", """" & Path.Combine(raiz, "bin", "ZeusServer.exe") & """")
+            procesos = Ayudas.ArrancarServidorConModem(carpeta, "", salida)
 
             Dim estacion As New DraneVex.Globales.TPNemos With {.ZeusID = "EST9", .nombre_alias = "Pozo", .Model = "HERMES_M103", .Group = "", .Phone_Num = "600111222", .Week = 127, .DownLoadTime = Now}
             'Como la envía DraneVex (General.vb): CheckNemos y las sumas vacías
@@ -132,9 +110,7 @@ Public Class ComandosTests
             Dim log_comandos As String = Path.Combine(carpeta, ".config", "Raltefen", "Zeus", "logCommands.txt")
             Assert.True(Esperar(Function() File.Exists(log_comandos) AndAlso File.ReadAllText(log_comandos).Contains("DATA CALL, STATION: EST9   NUMBER: 600111222   RESULT: 8"), 10))
         Finally
-            For Each proceso In {zeus, modem, socat}
-                If proceso IsNot Nothing AndAlso Not proceso.HasExited Then proceso.Kill()
-            Next
+            Ayudas.Parar(procesos)
             Ayudas.PararProcesosDe(carpeta)
             Directory.Delete(carpeta, True)
         End Try

@@ -186,6 +186,67 @@ Public Module Ayudas
     End Sub
 
     ''' <summary>
+    ''' Arranca un proceso y lee su salida (a salida, si se da); con home, lo arranca allí, con ese
+    ''' HOME y MONO_IOMAP=all.
+    ''' </summary>
+    Public Function Arrancar(programa As String, argumentos As String, Optional home As String = Nothing, Optional salida As Concurrent.ConcurrentQueue(Of String) = Nothing) As Process
+        Dim info As New ProcessStartInfo(programa, argumentos) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        If home IsNot Nothing Then
+            info.WorkingDirectory = home
+            info.EnvironmentVariables("HOME") = home
+            info.EnvironmentVariables("MONO_IOMAP") = "all"
+        End If
+        Dim proceso As Process = Process.Start(info)
+        If salida IsNot Nothing Then AddHandler proceso.OutputDataReceived, Sub(s, e) salida.Enqueue(e.Data)
+        proceso.BeginOutputReadLine()
+        proceso.BeginErrorReadLine()
+        Return proceso
+    End Function
+
+    Public Sub Parar(ParamArray procesos As Process())
+        For Each proceso In procesos
+            Try
+                If proceso IsNot Nothing AndAlso Not proceso.HasExited Then proceso.Kill()
+            Catch ex As Exception
+            End Try
+        Next
+    End Sub
+
+    Private Function RaizDelRepositorio() As String
+        Dim raiz As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(raiz, "stubs", "ModemGSM"))
+            raiz = Path.GetDirectoryName(raiz.TrimEnd("/"c))
+        End While
+        Return raiz
+    End Function
+
+    ''' <summary>
+    ''' HOME temporal para ZeusServer con el módem GSM: lleva los ajustes dados y el ~/.mono/config
+    ''' de stubs/ModemGSM, sin el cual Mono no abre un pseudoterminal.
+    ''' </summary>
+    Public Function CarpetaConModem(valores As Dictionary(Of String, String)) As String
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeus-modem-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(carpeta, ".mono"))
+        File.Copy(Path.Combine(RaizDelRepositorio(), "stubs", "ModemGSM", "mono-config"), Path.Combine(carpeta, ".mono", "config"))
+        EscribirValores(carpeta, "software/vb and vba program settings/raltefen/zeus", valores)
+        Return carpeta
+    End Function
+
+    ''' <summary>
+    ''' ZeusServer.exe y el módem sustituto (bin/stubs/ModemGSM.exe, en ttyA con sus argumentos y su
+    ''' salida a salida) con HOME en la carpeta: socat une ttyA con ttyB, y el servidor abre ttyB
+    ''' como "COM1", un enlace en su carpeta de trabajo. Devuelve servidor, módem y socat.
+    ''' </summary>
+    Public Function ArrancarServidorConModem(carpeta As String, argumentos_modem As String, Optional salida As Concurrent.ConcurrentQueue(Of String) = Nothing) As Process()
+        Dim programas As String = Path.Combine(RaizDelRepositorio(), "bin")
+        Dim socat As Process = Arrancar("socat", "pty,raw,echo=0,link=" & carpeta & "/ttyA pty,raw,echo=0,link=" & carpeta & "/ttyB", carpeta)
+        Assert.True(Esperar(Function() File.Exists(carpeta & "/ttyB"), 5))
+        Process.Start("ln", "-s """ & carpeta & "/ttyB"" """ & carpeta & "/COM1""").WaitForExit()
+        Dim modem As Process = Arrancar("mono", """" & Path.Combine(programas, "stubs", "ModemGSM.exe") & """ " & carpeta & "/ttyA " & argumentos_modem, carpeta, salida)
+        Return {Arrancar("mono", """" & Path.Combine(programas, "ZeusServer.exe") & """", carpeta), modem, socat}
+    End Function
+
+    ''' <summary>
     ''' Si la hebra de escritura de usuarios del servidor ya ha guardado filas del usuario en esa tabla
     ''' de la BD en uso. Se consulta sin recargar los usuarios: la hebra solo escribe los que estén
     ''' en memoria, y una recarga antes de que los escriba los perdería.
