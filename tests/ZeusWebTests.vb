@@ -55,36 +55,14 @@ Public Class ZeusWebTests
     Public Sub LoginPaginasYAPIREST_ConUnUsuarioDadoDeAltaPorDraneVex()
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
         Try
-            Dim web As String = ArrancarServidor(carpeta)
-
-            ' Alta como la hace DraneVex: la estación, el usuario y después su acceso a la estación
-            Dim estacion = DraneVex.comunicaciones_con_server.NewEmptyNemos()
-            estacion.ZeusID = "EST1" : estacion.nombre_alias = "Deposito norte" : estacion.Model = "HERMES_M100" : estacion.Group = "Pruebas" : estacion.GEO_LAT = "40.41" : estacion.GEO_LNG = "-3.70"
-            DraneVex.comunicaciones_con_server.CheckNemos(estacion)
-            estacion.Sumas = estacion.Sumas.Select(Function(suma) If(suma, "")).ToArray
-            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
-            estacion.ZeusID = "EST2" : estacion.nombre_alias = "Deposito sur"
-            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
-            Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True, .SuperUserEn = True}
-            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
-            usuario.estaciones_a_las_que_tiene_acceso.AddRange({"EST1", "EST2"})
-            Threading.Thread.Sleep(1000)
-            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
+            Dim sesion = ServidorConEstacionesYAna(carpeta)
+            Dim web As String = sesion.web, cookie As String = sesion.cookie
 
             ' Contraseña errónea: vuelta a la página de login con el aviso
             Dim fallo = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=otra&csrf-token=x")
             Assert.Equal(302, fallo.codigo)
             Assert.Equal("index.html?error=1", fallo.cabeceras("Location"))
             Assert.Equal(302, Pedir(web & "general.html").codigo)
-
-            Dim entrada = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
-            Dim limite As Date = Now.AddSeconds(20)
-            Do
-                Threading.Thread.Sleep(500)
-                entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x")
-            Loop While entrada.cabeceras("Location") <> "general.html" AndAlso Now < limite
-            Assert.Equal("general.html", entrada.cabeceras("Location"))
-            Dim cookie As String = entrada.cabeceras("Set-Cookie").Split(";"c)(0)
 
             Dim panel = Pedir(web & "general.html", cookie)
             Assert.Equal(200, panel.codigo)
@@ -115,7 +93,7 @@ Public Class ZeusWebTests
             cookie = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x").cabeceras("Set-Cookie").Split(";"c)(0)
             Dim json As New Web.Script.Serialization.JavaScriptSerializer
             Dim alarmas As Object() = {}
-            limite = Now.AddSeconds(20)
+            Dim limite As Date = Now.AddSeconds(20)
             Do
                 Threading.Thread.Sleep(500)
                 alarmas = json.Deserialize(Of Dictionary(Of String, Object()))(Pedir(web & "datos_json_alarmas.html", cookie).cuerpo)("data")
@@ -143,6 +121,32 @@ Public Class ZeusWebTests
         cookies("usrzeus") = WebUtility.UrlDecode(ZeusServer.ZeusWeb.CreateTokenForWeb("ana", "clave", "127.0.0.1", Now.AddHours(-1).ToString("ddMMyyyyHHmmss")))
         Assert.False(ZeusServer.ZeusWeb.cookiesTryGetLoginValue(cookies, "usrzeus", usuario))
     End Sub
+
+    ' Servidor arrancado con las estaciones EST1 ("Deposito norte") y EST2 ("Deposito sur") y la usuaria
+    ' ana con todas las casillas y acceso a las dos, dadas de alta como lo hace DraneVex; la cookie de su sesión
+    Private Shared Function ServidorConEstacionesYAna(carpeta As String) As (web As String, cookie As String)
+        Dim web As String = ArrancarServidor(carpeta)
+        Dim estacion = DraneVex.comunicaciones_con_server.NewEmptyNemos()
+        estacion.ZeusID = "EST1" : estacion.nombre_alias = "Deposito norte" : estacion.Model = "HERMES_M100" : estacion.Group = "Pruebas" : estacion.GEO_LAT = "40.41" : estacion.GEO_LNG = "-3.70"
+        DraneVex.comunicaciones_con_server.CheckNemos(estacion)
+        estacion.Sumas = estacion.Sumas.Select(Function(suma) If(suma, "")).ToArray
+        Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
+        estacion.ZeusID = "EST2" : estacion.nombre_alias = "Deposito sur"
+        Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
+        Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True, .SuperUserEn = True}
+        Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
+        usuario.estaciones_a_las_que_tiene_acceso.AddRange({"EST1", "EST2"})
+        Threading.Thread.Sleep(1000)
+        Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
+        Dim entrada = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
+        Dim limite As Date = Now.AddSeconds(20)
+        Do
+            Threading.Thread.Sleep(500)
+            entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x")
+        Loop While entrada.cabeceras("Location") <> "general.html" AndAlso Now < limite
+        Assert.Equal("general.html", entrada.cabeceras("Location"))
+        Return (web, entrada.cabeceras("Set-Cookie").Split(";"c)(0))
+    End Function
 
     ' ZeusServer.exe bajo Mono con HOME en carpeta y TCPIPPort en un puerto libre: la URL de su web cuando ya sirve el login y el enlace con DraneVex
     Private Shared Function ArrancarServidor(carpeta As String) As String

@@ -360,9 +360,14 @@ Partial Public Class InterfazUsuario
         fila.Cells(4).Value = ImagenBorrarFila.Image
     End Sub
 
+    Private Sub GridTags_DefaultValuesNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles GridTags.DefaultValuesNeeded
+        rellenar_fila_tag_sinoptico(e.Row)
+    End Sub
+
     Private Sub GridTags_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GridTags.CellEndEdit
         If e.ColumnIndex <> 0 OrElse GridTags.Rows(e.RowIndex).Cells(1).Value IsNot Nothing Then Exit Sub
-        ' Mono no lanza DefaultValuesNeeded: la fila de un tag escrito a mano se rellena al dejar su nombre.
+        ' Windows rellena la fila nueva en DefaultValuesNeeded, pero Mono no lanza ese evento: la fila de un tag
+        ' escrito a mano que sigue sin rellenar se rellena aquí, al dejar su nombre.
         ' Mono guarda también como fila la nueva que se deja sin escribir: sin nombre no es un tag y al guardar se salta.
         If GridTags.Rows(e.RowIndex).IsNewRow OrElse CStr(GridTags.Rows(e.RowIndex).Cells(0).Value) <> "" Then
             rellenar_fila_tag_sinoptico(GridTags.Rows(e.RowIndex))
