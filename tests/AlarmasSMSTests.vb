@@ -139,9 +139,10 @@ Public Class AlarmasSMSTests
             File.WriteAllText(carpeta & "/entrantes/1.tmp", "+34600111222" & vbLf & "#FF260304050607,2,1,EST1,ALARMA,Nivel alto 5.3")
             File.Move(carpeta & "/entrantes/1.tmp", carpeta & "/entrantes/1.txt")
 
+            ' FailIfMissing: abrirla antes que el servidor la crearía vacía, y el servidor ya no le pondría sus tablas
             Dim dato As String = ""
             Assert.True(Esperar(Function()
-                                    Using conexion As New System.Data.SQLite.SQLiteConnection("Data Source=" & datos & "/sms.db3")
+                                    Using conexion As New System.Data.SQLite.SQLiteConnection("Data Source=" & datos & "/sms.db3;FailIfMissing=True")
                                         conexion.Open()
                                         Using consulta As New System.Data.SQLite.SQLiteCommand("SELECT Numero || ' ' || Dato FROM SMS WHERE Estacion = 'EST1'", conexion)
                                             dato = CStr(consulta.ExecuteScalar())
