@@ -138,14 +138,17 @@ Public Class ZeusWebTests
         usuario.estaciones_a_las_que_tiene_acceso.AddRange({"EST1", "EST2"})
         Threading.Thread.Sleep(1000)
         Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
+        Return (web, CookieDeSesion(web, "ana", "clave-de-ana-1"))
+    End Function
+
+    ' La cookie de la sesión que abre chklogin.html, en cuanto el servidor tiene al usuario
+    Private Shared Function CookieDeSesion(web As String, usuario As String, clave As String) As String
         Dim entrada = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
-        Dim limite As Date = Now.AddSeconds(20)
-        Do
-            Threading.Thread.Sleep(500)
-            entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x")
-        Loop While entrada.cabeceras("Location") <> "general.html" AndAlso Now < limite
-        Assert.Equal("general.html", entrada.cabeceras("Location"))
-        Return (web, entrada.cabeceras("Set-Cookie").Split(";"c)(0))
+        Assert.True(Ayudas.Esperar(Function()
+                                       entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=" & usuario & "&p=" & clave & "&csrf-token=x")
+                                       Return entrada.cabeceras("Location") = "general.html"
+                                   End Function))
+        Return entrada.cabeceras("Set-Cookie").Split(";"c)(0)
     End Function
 
     ' ZeusServer.exe bajo Mono con HOME en carpeta y TCPIPPort en un puerto libre: la URL de su web cuando ya sirve el login y el enlace con DraneVex
@@ -221,6 +224,89 @@ Public Class ZeusWebTests
         Finally
             Parar(carpeta)
         End Try
+    End Sub
+
+    ' El JWT de la API REST para ana
+    Private Shared Function TokenDeAna(web As String) As String
+        Dim token = Pedir(web & "api/v1/token", formulario:="user=ana&password=clave-de-ana-1")
+        Return CStr(New Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(token.cuerpo)("message"))
+    End Function
+
+    ' La primera URL de datos (datos_json_*.html o csv_*.html) que escribe una página para su script o sus enlaces
+    Private Shared Function UrlDeDatos(pagina As String, Optional prefijo As String = "datos_json_") As String
+        Dim url = RegularExpressions.Regex.Match(pagina, "['""](" & prefijo & "[a-z_]+\.html\?[^'""]*)['""]")
+        Assert.True(url.Success)
+        Return WebUtility.HtmlDecode(url.Groups(1).Value)
+    End Function
+
+    ' La prueba con el servidor de ServidorConEstacionesYAna (su web y la cookie de ana), que después se para
+    Private Shared Sub ConServidorYAna(prueba As Action(Of String, String))
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim sesion = ServidorConEstacionesYAna(carpeta)
+            prueba(sesion.web, sesion.cookie)
+        Finally
+            Parar(carpeta)
+        End Try
+    End Sub
+
+    ' alarms.html: la tabla de la página lee las dos alarmas subidas por la API y, con estacion, sólo las de esa estación; una estación que no es de ana no se abre
+    <Fact>
+    Public Sub PaginaAlarmas_LasSubidasYConEstacionSoloLasSuyas()
+        ConServidorYAna(Sub(web, cookie)
+            Assert.Equal(200, Pedir(web & "api/v1/UploadAlarms", formulario:="{""alarms"":[{""StationID"":""EST1"",""DateOfRecord"":""04-03-2026;05:06:07.000"",""Reason"":1,""ChannelID"":3,""AlarmText"":""Nivel alto""},{""StationID"":""EST2"",""DateOfRecord"":""04-03-2026;05:07:07.000"",""Reason"":1,""ChannelID"":3,""AlarmText"":""Nivel bajo""}]}", token:=TokenDeAna(web)).codigo)
+
+            Dim todas = Pedir(web & "alarms.html", cookie)
+            Assert.Equal(200, todas.codigo)
+            Dim datos As String = web & UrlDeDatos(todas.cuerpo)
+            Assert.True(Ayudas.Esperar(Function() Pedir(datos, cookie).cuerpo.Contains("Nivel bajo")))
+            Assert.Contains("Nivel alto", Pedir(datos, cookie).cuerpo)
+
+            Dim de_est1 As String = Pedir(web & UrlDeDatos(Pedir(web & "alarms.html?estacion=EST1", cookie).cuerpo), cookie).cuerpo
+            Assert.Contains("Nivel alto", de_est1)
+            Assert.DoesNotContain("Nivel bajo", de_est1)
+            Assert.Equal(403, Pedir(web & "alarms.html?estacion=EST9", cookie).codigo)
+        End Sub)
+    End Sub
+
+    ' graph-fullscreen.html y grafica.html (el iframe de las gráficas del panel): su tabla lee los históricos de EST1 subidos por la API, y la
+    ' página completa los exporta en CSV; una estación que no es de ana no se abre
+    <Fact>
+    Public Sub PaginasGrafica_LosHistoricosSubidosDeLaEstacion()
+        ConServidorYAna(Sub(web, cookie)
+            Dim fecha As String = Now.AddHours(-1).ToString("dd-MM-yyyy;HH\:mm\:ss") & ".000"
+            Assert.Equal(200, Pedir(web & "api/v1/UploadHistorical", token:=TokenDeAna(web), formulario:="{""stationID"": ""EST1"", ""historical"": [{""DateOfRecord"": """ & fecha & """, ""ChannelID"": 0, ""Reason"": ""0"", ""Value"": 21.5}]}").codigo)
+
+            Dim pagina = Pedir(web & "graph-fullscreen.html?estacion=EST1", cookie)
+            Assert.Equal(200, pagina.codigo)
+            Dim historicos As String = web & UrlDeDatos(pagina.cuerpo) & "&draw=1&start=0&length=10"
+            Assert.True(Ayudas.Esperar(Function() Pedir(historicos, cookie).cuerpo.Contains("21.5")))
+            Assert.Matches("21[.,]5", Pedir(web & UrlDeDatos(pagina.cuerpo, "csv_"), cookie).cuerpo)
+            Assert.Contains("21.5", Pedir(web & UrlDeDatos(Pedir(web & "grafica.html?estacion=EST1", cookie).cuerpo) & "&draw=1&start=0&length=5", cookie).cuerpo)
+            Assert.Equal(403, Pedir(web & "graph-fullscreen.html?estacion=EST9", cookie).codigo)
+        End Sub)
+    End Sub
+
+    ' administracion.html: el menú de administración y las estaciones de ana, con el enlace a sus propiedades (también el de Estaciones del menú
+    ' lleva a ella); api_credentials.html sólo para el usuario con ZeusAPI, no para luis, que no tiene la casilla
+    <Fact>
+    Public Sub PaginasAdministracionYCredencialesAPI_SoloConZeusAPI()
+        ConServidorYAna(Sub(web, cookie)
+            Dim admin = Pedir(web & "administracion.html?estacion=EST1", cookie)
+            Assert.Equal(200, admin.codigo)
+            Assert.Contains("administracion-usuarios.html", admin.cuerpo)
+            Assert.Contains("administracion-estaciones.html?estacion=EST2", admin.cuerpo)
+            Assert.Equal("administracion.html", Pedir(web & "administracion-estaciones.html", cookie).cabeceras("Location"))
+            Dim api = Pedir(web & "api_credentials.html", cookie)
+            Assert.Equal(200, api.codigo)
+            Assert.Contains("user=ana", api.cuerpo)
+
+            Dim luis As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave-de-luis-1", .email = "luis@example.com"}
+            Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {luis}, "127.0.0.1", 65000))
+            Dim cookie_luis As String = CookieDeSesion(web, "luis", "clave-de-luis-1")
+            Assert.Equal(403, Pedir(web & "api_credentials.html", cookie_luis).codigo)
+            Assert.DoesNotContain("api_credentials.html", Pedir(web & "administracion.html", cookie_luis).cuerpo)
+        End Sub)
     End Sub
 
 End Class

@@ -19,7 +19,7 @@ Partial Public Class CommsServerClass
         "general.html", "map-fullscreen.html", "mapa.html", "synoptics.html", "report.html", "embeber-iframe.html",
         "administracion-estaciones.html", "administracion-comandos.html", "administracion-usuarios.html",
         "administracion-reenvio-alarmas.html", "administracion-configurar-notificaciones-push.html",
-        "administracion-vista-general.html", "mis-sesiones.html", "envio_comando_sinoptico.html", "guardar_cambios_mapa.html",
+        "administracion-vista-general.html", "mis-sesiones.html", "alarms.html", "graph-fullscreen.html", "grafica.html", "administracion.html", "api_credentials.html", "envio_comando_sinoptico.html", "guardar_cambios_mapa.html",
         "descargar_syn.html", "poner_por_defecto_syn.html", "report.pdf", "exportar_csv_informe.html", "exportar_pdf_informe.html",
         "datos_json_alarmas.html", "datos_json_estadisticas.html", "datos_json_historicos.html", "csv_historicos_estadisticas.html",
         "datos_json_perfiles_notificaciones_push.html", "datos_json_destinatarios_reenvio_alarmas.html", "datos_json_usuarios_propios.html",
@@ -73,6 +73,8 @@ Partial Public Class CommsServerClass
                 Case "embeber-iframe.html"
                     Return Html(ZeusWeb.DevolverPaginaContenidoIframeUrlExternaOpdfInforme(parametros_get, cookies))
                 Case "administracion-estaciones.html"
+                    ' El enlace Estaciones del menú de administración va sin estación: se elige en administracion.html
+                    If Not parametros_get.ContainsKey("estacion") Then Return Redireccion("administracion.html")
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionPropiedadesEstacion(c, parametros_get, cookies)))
                 Case "administracion-comandos.html"
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionComandos(c, parametros_get, cookies)))
@@ -86,6 +88,14 @@ Partial Public Class CommsServerClass
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionConfigurarDashboard(c, parametros_get, cookies)))
                 Case "mis-sesiones.html"
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionMisSesiones(c, parametros_get, cookies)))
+                Case "alarms.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaAlarmas(c, parametros_get, cookies)))
+                Case "graph-fullscreen.html", "grafica.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaGrafica(c, parametros_get, cookies, ruta_min = "graph-fullscreen.html")))
+                Case "administracion.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracion(c, parametros_get, cookies)))
+                Case "api_credentials.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaCredencialesAPI(c, parametros_get, cookies)))
 
                 Case "envio_comando_sinoptico.html"
                     Return EnviarComandoSinoptico(usuario, parametros_post)
@@ -142,6 +152,12 @@ Partial Public Class CommsServerClass
         Dim salida = Html(contenido)
         salida.cabeceras("Content-Type") = tipo
         Return salida
+    End Function
+
+    ' Las páginas devuelven "" al usuario sin el permiso o sin acceso a la estación que piden
+    Private Shared Function HtmlOProhibido(contenido As String) As RespuestaWeb
+        If contenido = "" Then Return Texto("403", "Forbidden")
+        Return Html(contenido)
     End Function
 
     Private Shared Function Texto(codigo As String, contenido As String) As RespuestaWeb

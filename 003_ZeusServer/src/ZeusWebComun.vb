@@ -38,8 +38,8 @@ Partial Module ZeusWeb
         sb.AppendLine("<script type=""text/javascript"" src=""scripts/splide.min.js""></script>")
         ' Los enlaces data-menu="id" abren el popup de ese id y los close-menu lo cierran
         sb.AppendLine("<script type=""text/javascript"">document.addEventListener('click',function(e){var a=e.target.closest('[data-menu]');if(a){var m=document.getElementById(a.getAttribute('data-menu'));if(m){m.classList.add('menu-active');e.preventDefault();}}var c=e.target.closest('.close-menu');if(c&&c.closest('.menu')){c.closest('.menu').classList.remove('menu-active');e.preventDefault();}});</script>")
-        ' Los iframes del mapa llevan su URL en data-url-mapa; se carga al abrir la página
-        sb.AppendLine("<script type=""text/javascript"">document.querySelectorAll('iframe[data-url-mapa]').forEach(function(f){f.src=f.getAttribute('data-url-mapa');});</script>")
+        ' Los iframes del mapa y de las gráficas del panel llevan su URL en data-url-mapa o data-url-grafica-dashboard; se carga al abrir la página
+        sb.AppendLine("<script type=""text/javascript"">document.querySelectorAll('iframe[data-url-mapa],iframe[data-url-grafica-dashboard]').forEach(function(f){f.src=f.getAttribute('data-url-mapa')||f.getAttribute('data-url-grafica-dashboard');});</script>")
         Return sb.ToString
     End Function
 
