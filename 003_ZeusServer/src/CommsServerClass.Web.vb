@@ -17,9 +17,10 @@ Partial Public Class CommsServerClass
     ' Páginas y datos que piden una sesión abierta (cookie usrzeus de chklogin.html)
     Private Shared ReadOnly rutas_con_sesion As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
         "general.html", "map-fullscreen.html", "mapa.html", "synoptics.html", "report.html", "embeber-iframe.html",
+        "alarms.html", "graph-fullscreen.html", "grafica.html", "administracion.html", "api_credentials.html",
         "administracion-estaciones.html", "administracion-comandos.html", "administracion-usuarios.html",
         "administracion-reenvio-alarmas.html", "administracion-configurar-notificaciones-push.html",
-        "administracion-vista-general.html", "mis-sesiones.html", "alarms.html", "graph-fullscreen.html", "grafica.html", "administracion.html", "api_credentials.html", "envio_comando_sinoptico.html", "guardar_cambios_mapa.html",
+        "administracion-vista-general.html", "mis-sesiones.html", "envio_comando_sinoptico.html", "guardar_cambios_mapa.html",
         "descargar_syn.html", "poner_por_defecto_syn.html", "report.pdf", "exportar_csv_informe.html", "exportar_pdf_informe.html",
         "datos_json_alarmas.html", "datos_json_estadisticas.html", "datos_json_historicos.html", "csv_historicos_estadisticas.html",
         "datos_json_perfiles_notificaciones_push.html", "datos_json_destinatarios_reenvio_alarmas.html", "datos_json_usuarios_propios.html",
