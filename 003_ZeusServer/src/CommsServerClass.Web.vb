@@ -17,6 +17,7 @@ Partial Public Class CommsServerClass
     ' Páginas y datos que piden una sesión abierta (cookie usrzeus de chklogin.html)
     Private Shared ReadOnly rutas_con_sesion As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
         "general.html", "map-fullscreen.html", "mapa.html", "synoptics.html", "report.html", "embeber-iframe.html",
+        "alarms.html", "graph-fullscreen.html", "grafica.html", "administracion.html", "api_credentials.html",
         "administracion-estaciones.html", "administracion-comandos.html", "administracion-usuarios.html",
         "administracion-reenvio-alarmas.html", "administracion-configurar-notificaciones-push.html",
         "administracion-vista-general.html", "mis-sesiones.html", "envio_comando_sinoptico.html", "guardar_cambios_mapa.html",
@@ -73,6 +74,8 @@ Partial Public Class CommsServerClass
                 Case "embeber-iframe.html"
                     Return Html(ZeusWeb.DevolverPaginaContenidoIframeUrlExternaOpdfInforme(parametros_get, cookies))
                 Case "administracion-estaciones.html"
+                    ' El enlace Estaciones del menú de administración va sin estación: se elige en administracion.html
+                    If Not parametros_get.ContainsKey("estacion") Then Return Redireccion("administracion.html")
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionPropiedadesEstacion(c, parametros_get, cookies)))
                 Case "administracion-comandos.html"
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionComandos(c, parametros_get, cookies)))
@@ -86,6 +89,14 @@ Partial Public Class CommsServerClass
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionConfigurarDashboard(c, parametros_get, cookies)))
                 Case "mis-sesiones.html"
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionMisSesiones(c, parametros_get, cookies)))
+                Case "alarms.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaAlarmas(c, parametros_get, cookies)))
+                Case "graph-fullscreen.html", "grafica.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaGrafica(c, parametros_get, cookies, ruta_min = "graph-fullscreen.html")))
+                Case "administracion.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracion(c, parametros_get, cookies)))
+                Case "api_credentials.html"
+                    Return HtmlOProhibido(ConBD(Function(c) ZeusWeb.DevolverPaginaCredencialesAPI(c, parametros_get, cookies)))
 
                 Case "envio_comando_sinoptico.html"
                     Return EnviarComandoSinoptico(usuario, parametros_post)
@@ -142,6 +153,12 @@ Partial Public Class CommsServerClass
         Dim salida = Html(contenido)
         salida.cabeceras("Content-Type") = tipo
         Return salida
+    End Function
+
+    ' Las páginas devuelven "" al usuario sin el permiso o sin acceso a la estación que piden
+    Private Shared Function HtmlOProhibido(contenido As String) As RespuestaWeb
+        If contenido = "" Then Return Texto("403", "Forbidden")
+        Return Html(contenido)
     End Function
 
     Private Shared Function Texto(codigo As String, contenido As String) As RespuestaWeb
