@@ -134,18 +134,23 @@ Public Class ZeusWebTests
         estacion.ZeusID = "EST2" : estacion.nombre_alias = "Deposito sur"
         Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_estaciones_nuevas", New List(Of DraneVex.Globales.TPNemos) From {estacion}, "127.0.0.1", 65000))
         Dim usuario As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "ana", .contraseña = "clave-de-ana-1", .email = "ana@example.com", .HistorEn = True, .GraphEn = True, .RealTEn = True, .ReportsEn = True, .SendCommandsEn = True, .AdminStationsEn = True, .AdminUsersEn = True, .SuperUserEn = True}
-        Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
         usuario.estaciones_a_las_que_tiene_acceso.AddRange({"EST1", "EST2"})
+        Return (web, UsuarioConSesion(web, usuario))
+    End Function
+
+    ' El usuario dado de alta como lo hace DraneVex (nuevo, y luego modificado con sus casillas y estaciones); la cookie de su sesión
+    Private Shared Function UsuarioConSesion(web As String, usuario As DraneVex.Globales.PropiedadesUsuarios) As String
+        Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_nuevos", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
         Threading.Thread.Sleep(1000)
         Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SEND_usuarios_modificados", New List(Of DraneVex.Globales.PropiedadesUsuarios) From {usuario}, "127.0.0.1", 65000))
         Dim entrada = (codigo:=0, cabeceras:=New WebHeaderCollection, cuerpo:="")
         Dim limite As Date = Now.AddSeconds(20)
         Do
             Threading.Thread.Sleep(500)
-            entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x")
+            entrada = Pedir(web & "chklogin.html", formulario:="usrzeus=" & usuario.nombre & "&p=" & usuario.contraseña & "&csrf-token=x")
         Loop While entrada.cabeceras("Location") <> "general.html" AndAlso Now < limite
         Assert.Equal("general.html", entrada.cabeceras("Location"))
-        Return (web, entrada.cabeceras("Set-Cookie").Split(";"c)(0))
+        Return entrada.cabeceras("Set-Cookie").Split(";"c)(0)
     End Function
 
     ' ZeusServer.exe bajo Mono con HOME en carpeta y TCPIPPort en un puerto libre: la URL de su web cuando ya sirve el login y el enlace con DraneVex
@@ -218,6 +223,80 @@ Public Class ZeusWebTests
             Loop While Not historicos.Contains("22.5") AndAlso Now < limite
             Assert.Contains("21.5", historicos)
             Assert.Contains("22.5", historicos)
+        Finally
+            Parar(carpeta)
+        End Try
+    End Sub
+
+    ' Informes de la web: ana hace dos en editar-informe.html, salen en la lista y en sus exportaciones (el XLSX con las filas del CSV); cambia los canales de uno y borra el otro, y tras rearrancar el servidor siguen así
+    <Fact>
+    Public Sub InformesDeLaWeb_SeHacenCambianYBorranYElXLSXLlevaLasFilasDelCSV()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim sesion = ServidorConEstacionesYAna(carpeta)
+            Dim web As String = sesion.web, cookie As String = sesion.cookie
+            Dim jwt As String = CStr(New Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(Pedir(web & "api/v1/token", formulario:="user=ana&password=clave-de-ana-1").cuerpo)("message"))
+            For Each estacion In {"EST1", "EST2"}
+                Assert.Equal(200, Pedir(web & "api/v1/UploadHistorical", token:=jwt, formulario:="{""stationID"": """ & estacion & """, ""historical"": [{""DateOfRecord"": ""01-12-2026;10:00:00.000"", ""ChannelID"": 0, ""Reason"": ""0"", ""Value"": 21.5}, {""DateOfRecord"": ""01-12-2026;11:00:00.000"", ""ChannelID"": 1, ""Reason"": ""0"", ""Value"": 7}]}").codigo)
+            Next
+            Dim guardado = Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=diario&grupo=Zona&canales=EST1%3A0%3BEST1%3A1%3BEST2%3A0&id_resolucion_informe=1&id_color_informe=3&id_plantilla_informe=0&id_periodo_preseleccionado=1&csrf-token=x")
+            Assert.Equal("informes.html", guardado.cabeceras("Location"))
+            Assert.Equal("informes.html", Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=otro&canales=EST2%3A0&id_resolucion_informe=1&csrf-token=x").cabeceras("Location"))
+            Assert.Contains("contenedor_arbol_gestion_informes_jstree", Pedir(web & "informes.html", cookie).cuerpo)
+            Dim arbol As String = Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo
+            Assert.Contains("id=""Zona""", arbol)
+            Assert.Contains("id=""diario"" node_path=""#\Zona""", arbol)
+
+            Dim csv As String = ""
+            Dim limite As Date = Now.AddSeconds(20)
+            Do
+                Threading.Thread.Sleep(500)
+                csv = Pedir(web & "exportar_CSV_informe.html?id=diario&today=2026-12-01", cookie).cuerpo
+            Loop While Not csv.Contains("21.5") AndAlso Now < limite
+            Dim filas_csv = csv.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) String.Join("|", l.Split(","c).Select(Function(c) c.Trim(""""c)))).ToList
+            Assert.Equal("diario", filas_csv(0))
+            Assert.Equal(3, filas_csv.Where(Function(f) f.StartsWith("01/12/2026|01/12/2026")).Count)
+            Dim xlsx As Byte()
+            Using cliente As New WebClient
+                cliente.Headers("Cookie") = cookie
+                xlsx = cliente.DownloadData(web & "exportar_XLSX_informe.html?id=diario&today=2026-12-01")
+            End Using
+            Using libro = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(New MemoryStream(xlsx), False)
+                Dim hoja = libro.WorkbookPart.WorksheetParts.First.Worksheet
+                Assert.Equal(filas_csv, hoja.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.Row).Select(Function(r) String.Join("|", r.Elements(Of DocumentFormat.OpenXml.Spreadsheet.Cell).Select(Function(c) c.InnerText))).ToList)
+            End Using
+
+            ' Otros canales para diario; otro se borra desde la lista
+            Assert.Equal("informes.html", Pedir(web & "editar-informe.html", cookie, "id=diario&nombre_informe=diario&grupo=Zona&canales=EST2%3A0&id_resolucion_informe=1&csrf-token=x").cabeceras("Location"))
+            Pedir(web & "informes.html", cookie, "eliminar=otro&csrf-token=x")
+            Threading.Thread.Sleep(2000)
+            Ayudas.PararProcesosDe(carpeta)
+            web = ArrancarServidor(carpeta)
+            cookie = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x").cabeceras("Set-Cookie").Split(";"c)(0)
+            Assert.Contains("name=""canales"" id=""canales"" value=""EST2:0""", Pedir(web & "editar-informe.html?id=diario", cookie).cuerpo)
+            Assert.DoesNotContain("otro", Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo)
+        Finally
+            Parar(carpeta)
+        End Try
+    End Sub
+
+    ' Los informes se niegan como los demás formularios: un nombre vacío vuelve al editor con el aviso y un usuario sin la casilla Informes no recibe las páginas ni guarda nada
+    <Fact>
+    Public Sub InformesDeLaWeb_NombreVacioYUsuarioSinInformesSeRechazan()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim sesion = ServidorConEstacionesYAna(carpeta)
+            Dim web As String = sesion.web
+            Dim vacio = Pedir(web & "editar-informe.html", sesion.cookie, "id=&nombre_informe=+&canales=EST1%3A0&csrf-token=x")
+            Assert.Equal("editar-informe.html?error=1", vacio.cabeceras("Location"))
+            Assert.Contains("bg-orange-light", Pedir(web & vacio.cabeceras("Location"), sesion.cookie).cuerpo)
+            Assert.DoesNotContain("<li", Pedir(web & "datos_html_tree_informes.html", sesion.cookie).cuerpo)
+
+            Dim cookie As String = UsuarioConSesion(web, New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave-de-luis-1", .HistorEn = True})
+            Assert.Equal("", Pedir(web & "informes.html", cookie).cuerpo)
+            Assert.Equal("", Pedir(web & "editar-informe.html", cookie).cuerpo)
+            Assert.Equal("", Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=suyo&csrf-token=x").cuerpo)
+            Assert.DoesNotContain("<li", Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo)
         Finally
             Parar(carpeta)
         End Try

@@ -20,7 +20,8 @@ Partial Public Class CommsServerClass
         "administracion-estaciones.html", "administracion-comandos.html", "administracion-usuarios.html",
         "administracion-reenvio-alarmas.html", "administracion-configurar-notificaciones-push.html",
         "administracion-vista-general.html", "mis-sesiones.html", "envio_comando_sinoptico.html", "guardar_cambios_mapa.html",
-        "descargar_syn.html", "poner_por_defecto_syn.html", "report.pdf", "exportar_csv_informe.html", "exportar_pdf_informe.html",
+        "descargar_syn.html", "poner_por_defecto_syn.html", "report.pdf", "exportar_csv_informe.html", "exportar_pdf_informe.html", "exportar_xlsx_informe.html",
+        "informes.html", "editar-informe.html",
         "datos_json_alarmas.html", "datos_json_estadisticas.html", "datos_json_historicos.html", "csv_historicos_estadisticas.html",
         "datos_json_perfiles_notificaciones_push.html", "datos_json_destinatarios_reenvio_alarmas.html", "datos_json_usuarios_propios.html",
         "datos_json_estaciones_destacadas.html", "datos_json_estaciones_admin.html", "datos_html_tree_estaciones.html", "datos_html_tree_informes.html"}
@@ -86,6 +87,14 @@ Partial Public Class CommsServerClass
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionConfigurarDashboard(c, parametros_get, cookies)))
                 Case "mis-sesiones.html"
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionMisSesiones(c, parametros_get, cookies)))
+                Case "informes.html"
+                    Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaGestionInformes(c, parametros_get, parametros_post, cookies)))
+                Case "editar-informe.html"
+                    If metodo = "POST" Then
+                        Dim destino As String = ZeusWeb.GuardarInformeWeb(parametros_post, cookies)
+                        Return If(destino = "", Html(""), Redireccion(destino))
+                    End If
+                    Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaEditarInforme(c, parametros_get, cookies)))
 
                 Case "envio_comando_sinoptico.html"
                     Return EnviarComandoSinoptico(usuario, parametros_post)
@@ -96,7 +105,7 @@ Partial Public Class CommsServerClass
                     Return Texto("200", "OK")
                 Case "descargar_syn.html", "poner_por_defecto_syn.html"
                     Return AccionSinopticoEstacion(ruta_min, usuario, parametros_get)
-                Case "report.pdf", "exportar_pdf_informe.html", "exportar_csv_informe.html"
+                Case "report.pdf", "exportar_pdf_informe.html", "exportar_csv_informe.html", "exportar_xlsx_informe.html"
                     Return InformeUsuario(ruta_min, usuario, parametros_get, cookies)
 
                 Case "datos_json_alarmas.html"
@@ -290,7 +299,7 @@ Partial Public Class CommsServerClass
         Return Redireccion("synoptics.html?estacion=" & HttpUtility.UrlEncode(estacion, Encoding.UTF8))
     End Function
 
-    ' report.pdf (en el iframe de report.html), exportar_PDF_informe.html y exportar_CSV_informe.html: id, periodo, fecha_inicio, fecha_fin, granularidad
+    ' report.pdf (en el iframe de report.html), exportar_PDF_informe.html, exportar_CSV_informe.html y exportar_XLSX_informe.html (las filas del CSV): id, periodo, fecha_inicio, fecha_fin, granularidad
     Private Function InformeUsuario(ruta As String, usuario As String, parametros_get As Dictionary(Of String, String), cookies As Dictionary(Of String, String)) As RespuestaWeb
         Dim id_informe As String = ""
         parametros_get.TryGetValue("id", id_informe)
@@ -304,6 +313,7 @@ Partial Public Class CommsServerClass
         If parametros_get.ContainsKey("granularidad") AndAlso Val(parametros_get("granularidad")) > 0 Then resolucion = CInt(Val(parametros_get("granularidad")))
         Dim csv As String = CStr(ConBD(Function(c) Informes.InformeUsuarioToCSV(c, usuario, id_informe, resolucion, inicio, fin, idioma)))
         If ruta = "exportar_csv_informe.html" Then Return Fichero(Encoding.UTF8.GetBytes(csv), "text/csv; charset=utf-8", id_informe & ".csv")
+        If ruta = "exportar_xlsx_informe.html" Then Return Fichero(Informes.CSVToXLSX(csv), "application/vnd.openxmlformats-officedocument.spreadsheetml.sheet", id_informe & ".xlsx")
         Dim sin_conexion As New List(Of String)
         For Each estacion In DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso
             If Nemos.ContainsKey(estacion) AndAlso estacion_ha_pasado_limite_horas_sin_conectarse(estacion) Then sin_conexion.Add(estacion)
