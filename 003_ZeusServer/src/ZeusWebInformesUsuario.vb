@@ -94,7 +94,7 @@ Partial Module ZeusWeb
         salida.AppendLine("<script type=""text/javascript"">")
         salida.AppendLine("function canalDeNodo(id){var p=id.split('$$$$$');return p.length<2?'':p[0].split(' | ').pop()+':'+p[1].split(' - ')[0];}")
         salida.AppendLine("var arbol_canales=null;")
-        salida.AppendLine("$.get('datos_html_tree_estaciones.html?canales=1',function(d){$('#contenedor_arbol_canales_informe_jstree').html(d).on('ready.jstree',function(){arbol_canales=$(this).jstree(true);var elegidos=$('#canales').val().split(';');$.each(arbol_canales.get_json('#',{flat:true}),function(i,n){if(elegidos.indexOf(canalDeNodo(n.id))>=0)arbol_canales.check_node(n.id);});}).jstree({plugins:['checkbox']});});")
+        salida.AppendLine("$.get('datos_html_tree_estaciones.html?canales=1',function(d){$('#contenedor_arbol_canales_informe_jstree').html(d).on('ready.jstree',function(){arbol_canales=$(this).jstree(true);var elegidos=$('#canales').val().split(';');$.each(arbol_canales.get_json('#',{flat:true}),function(i,n){var c=canalDeNodo(n.id);if(c&&elegidos.indexOf(c)>=0)arbol_canales.select_node(n.id);});}).jstree({plugins:['checkbox']});});")
         salida.AppendLine("$('#btn_guardar_informe').on('click',function(e){e.preventDefault();if(arbol_canales)$('#canales').val($.map(arbol_canales.get_bottom_checked(),canalDeNodo).filter(function(c){return c!='';}).join(';'));document.formulario_editar_informe.submit();});")
         salida.AppendLine("</script>")
         salida.AppendLine("</body>")
