@@ -88,7 +88,7 @@ Partial Public Class CommsServerClass
                     Return Html(ConBD(Function(c) ZeusWeb.DevolverPaginaAdministracionMisSesiones(c, parametros_get, cookies)))
 
                 Case "envio_comando_sinoptico.html"
-                    Return EnviarComandoSinoptico(usuario, parametros_post)
+                    Return EnviarComandoSinoptico(usuario, parametros_post, cuerpo)
                 Case "guardar_cambios_mapa.html"
                     If Not parametros_post.ContainsKey("geojson") Then Return Texto("400", "Bad Request")
                     DatosUsuarios(usuario).mapa_personalizado = parametros_post("geojson")
@@ -252,15 +252,17 @@ Partial Public Class CommsServerClass
     End Function
 
     ' envio_comando_sinoptico.html: comando de un botón o relé de un sinóptico (comando_a_ejecutar, estaciones[], id_control_sinoptico, syn, sk)
-    Private Function EnviarComandoSinoptico(usuario As String, parametros_post As Dictionary(Of String, String)) As RespuestaWeb
-        Dim comando As String = "", estacion As String = "", control As String = "", sinoptico As String = "", sk As String = ""
+    ' o de la página de comandos, con un estaciones[] por estación elegida
+    Private Function EnviarComandoSinoptico(usuario As String, parametros_post As Dictionary(Of String, String), cuerpo As String) As RespuestaWeb
+        Dim comando As String = "", control As String = "", sinoptico As String = "", sk As String = ""
         parametros_post.TryGetValue("comando_a_ejecutar", comando)
-        parametros_post.TryGetValue("estaciones[]", estacion)
+        ' parametros_post une con comas los valores de una clave repetida, y un ZeusID puede llevar comas: se leen del cuerpo uno a uno
+        Dim estaciones As String() = If(HttpUtility.ParseQueryString(If(cuerpo, ""), Encoding.UTF8).GetValues("estaciones[]"), {})
         parametros_post.TryGetValue("id_control_sinoptico", control)
         parametros_post.TryGetValue("syn", sinoptico)
         parametros_post.TryGetValue("sk", sk)
-        If comando = "" OrElse estacion = "" OrElse Not Nemos.ContainsKey(estacion) OrElse Not DatosUsuarios(usuario).SendCommandsEn OrElse
-           Not DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.Contains(estacion, StringComparer.OrdinalIgnoreCase) Then Return Texto("403", "Forbidden")
+        If comando = "" OrElse estaciones.Length = 0 OrElse Not DatosUsuarios(usuario).SendCommandsEn OrElse estaciones.Any(Function(estacion) Not Nemos.ContainsKey(estacion) OrElse
+           Not DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.Contains(estacion, StringComparer.OrdinalIgnoreCase)) Then Return Texto("403", "Forbidden")
         ' Un control con contraseña guarda su SHA256 en comandos_cifrados_sinopticos; el navegador manda la misma huella en sk
         Dim huella As String = ""
         If ZeusWeb.comandos_cifrados_sinopticos.TryGetValue(sinoptico & "_" & comando, huella) AndAlso huella <> ZeusWeb.Sha256OfString("") AndAlso Not String.Equals(huella, sk, StringComparison.OrdinalIgnoreCase) Then
@@ -268,9 +270,13 @@ Partial Public Class CommsServerClass
         End If
         ' El sinóptico marca como pendientes los controles "<sinóptico>:<control>"; la cola se guarda en la BD como la de la API
         Dim fecha As Date = Now
-        Dim id As Integer = encolar_comando_estacion(estacion, usuario, False, comando, fecha, -1, sinoptico & ":" & control)
-        ChannelEscrituraBDestaciones.Writer.TryWrite("encolar_comando;" & estacion & ";" & id & ";" & usuario & ";" & comando.Replace(";", "$puntoycoma$") & ";" & fecha.ToString("dd\/MM\/yyyy HH\:mm\:ss"))
-        Return Texto("200", CStr(id))
+        Dim ids As New List(Of String)
+        For Each estacion In estaciones
+            Dim id As Integer = encolar_comando_estacion(estacion, usuario, False, comando, fecha, -1, sinoptico & ":" & control)
+            ChannelEscrituraBDestaciones.Writer.TryWrite("encolar_comando;" & estacion & ";" & id & ";" & usuario & ";" & comando.Replace(";", "$puntoycoma$") & ";" & fecha.ToString("dd\/MM\/yyyy HH\:mm\:ss"))
+            ids.Add(CStr(id))
+        Next
+        Return Texto("200", String.Join(",", ids))
     End Function
 
     ' descargar_syn.html y poner_por_defecto_syn.html?estacion=: el .syn propio de la estación

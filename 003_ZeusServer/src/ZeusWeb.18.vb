@@ -141,6 +141,10 @@ Partial Module ZeusWeb
         pagina.AppendLine("</div>")
         pagina.AppendLine("")
         pagina.AppendLine(DevolverPie())
+        ' Árbol de estaciones con casillas; Enviar manda el comando a las estaciones marcadas por la ruta de los sinópticos, que lo encola para cada una
+        pagina.AppendLine("<script type=""text/javascript"">cargarArbol('#contenedor_arbol_estaciones_envio_comandos_jstree','datos_html_tree_estaciones.html','#buscador-estaciones-administracion-comandos',['checkbox']);")
+        pagina.AppendLine("$('#btn_enviar_comando').on('click',function(e){e.preventDefault();var comando=$('#comando_a_ejecutar').val(),arbol=$('#contenedor_arbol_estaciones_envio_comandos_jstree').jstree(true);var estaciones=arbol?arbol.get_bottom_selected(true).map(function(n){return estacionNodoArbol(n.id);}):[];if(comando==''||estaciones.length==0)return;")
+        pagina.AppendLine("$.post('envio_comando_sinoptico.html',{'comando_a_ejecutar':comando,'estaciones[]':estaciones}).done(function(){$('#comando_a_ejecutar').val('');}).fail(function(x){alert(x.status+' '+x.responseText);});});</script>")
 
         pagina.AppendLine("</body>")
         pagina.AppendLine("</html>")

@@ -22,6 +22,9 @@ Partial Module ZeusWeb
         sb.AppendLine("<link rel=""stylesheet"" type=""text/css"" href=""styles/splide.min.css"">")
         ' Los menús y popups (class "menu") se muestran con la clase menu-active, como hacen los scripts de las páginas
         sb.AppendLine("<style>#preloader, .menu {display:none;} .menu.menu-active {display:block; position:fixed; z-index:1000; top:10%; left:50%; transform:translateX(-50%); max-width:95%; max-height:80%; overflow:auto; background:#fff; padding:10px; box-shadow:0 0 20px rgba(0,0,0,.3);}</style>")
+        ' De las dos variantes de tema (show-on-theme-light / show-on-theme-dark) sólo se ven las claras, o las oscuras en una página oscura (body theme-dark);
+        ' el texto color-theme (los árboles del menú lateral, blanco en él) se lee oscuro sobre el fondo claro
+        sb.AppendLine("<style>body:not(.theme-dark) .show-on-theme-dark, .theme-dark .show-on-theme-light {display:none !important;} body:not(.theme-dark) .color-theme {color:#1f1f1f;}</style>")
         If ocultar_menu Then sb.AppendLine("<style>#footer-bar, .header-bar {display:none !important;}</style>")
         sb.AppendLine("</head>")
         Return sb.ToString
@@ -38,6 +41,15 @@ Partial Module ZeusWeb
         sb.AppendLine("<script type=""text/javascript"" src=""scripts/splide.min.js""></script>")
         ' Los enlaces data-menu="id" abren el popup de ese id y los close-menu lo cierran
         sb.AppendLine("<script type=""text/javascript"">document.addEventListener('click',function(e){var a=e.target.closest('[data-menu]');if(a){var m=document.getElementById(a.getAttribute('data-menu'));if(m){m.classList.add('menu-active');e.preventDefault();}}var c=e.target.closest('.close-menu');if(c&&c.closest('.menu')){c.closest('.menu').classList.remove('menu-active');e.preventDefault();}});</script>")
+        ' La página abierta con oscuro=true es oscura
+        sb.AppendLine("<script type=""text/javascript"">if(/[?&]oscuro=true/.test(location.search)){document.body.classList.remove('theme-light');document.body.classList.add('theme-dark');}</script>")
+        ' Árboles jstree con el HTML de las rutas datos_html_tree_*: el buscador estrecha la lista (plugin search), el nodo preseleccionado
+        ' queda elegido y al pulsar una hoja se llama a al_elegir con su id ("alias | ZeusID" de una estación, nombre del informe)
+        sb.AppendLine("<script type=""text/javascript"">function idNodoArbol(id){return id.replace(/repeated\d+$/,'');}function estacionNodoArbol(id){return idNodoArbol(id).split(' | ').pop();}")
+        sb.AppendLine("function cargarArbol(contenedor,url,buscador,plugins,al_elegir,preseleccionado){var c=$(contenedor);if(!c.length)return;$.get(url,function(h){c.html(h).on('ready.jstree',function(){if(preseleccionado)c.jstree(true).select_node(preseleccionado);}).on('activate_node.jstree',function(e,d){if(d.node.children.length)c.jstree(true).toggle_node(d.node);else if(al_elegir)al_elegir(d.node.id);}).jstree({plugins:['search'].concat(plugins),search:{show_only_matches:true}});});$(buscador).on('input',function(){if(c.jstree(true))c.jstree(true).search(this.value);});}")
+        ' Menú lateral: árbol de estaciones (abre su sinóptico) y de informes (abre el informe)
+        sb.AppendLine("cargarArbol('#contenedor_arbol_estaciones_jstree','datos_html_tree_estaciones.html','#buscador-estaciones',[],function(id){location.href='synoptics.html?estacion='+encodeURIComponent(estacionNodoArbol(id));},$('#id_nodo_tree_preseleccionado').text());")
+        sb.AppendLine("cargarArbol('#contenedor_arbol_informes_jstree','datos_html_tree_informes.html','#buscador-informes',[],function(id){location.href='report.html?id='+encodeURIComponent(idNodoArbol(id));},$('#id_nodo_tree_informes_preseleccionado').text());</script>")
         ' Los iframes del mapa llevan su URL en data-url-mapa; se carga al abrir la página
         sb.AppendLine("<script type=""text/javascript"">document.querySelectorAll('iframe[data-url-mapa]').forEach(function(f){f.src=f.getAttribute('data-url-mapa');});</script>")
         Return sb.ToString
