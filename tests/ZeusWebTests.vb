@@ -223,4 +223,68 @@ Public Class ZeusWebTests
         End Try
     End Sub
 
+    ' La página de comandos manda el comando y un estaciones[] por estación marcada en su árbol a la ruta de los sinópticos, que lo encola para cada una
+    <Fact>
+    Public Sub PaginaDeComandos_EncolaElComandoParaCadaEstacionElegida()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim sesion = ServidorConEstacionesYAna(carpeta)
+            Dim pagina = Pedir(sesion.web & "administracion-comandos.html", sesion.cookie).cuerpo
+            Assert.Contains("cargarArbol('#contenedor_arbol_estaciones_envio_comandos_jstree','datos_html_tree_estaciones.html'", pagina)
+            Assert.Contains("$.post('envio_comando_sinoptico.html',{'comando_a_ejecutar':comando,'estaciones[]':estaciones})", pagina)
+            ' Con una estación ajena no se encola nada
+            Assert.Equal(403, Pedir(sesion.web & "envio_comando_sinoptico.html", sesion.cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST9").codigo)
+            Assert.Equal(200, Pedir(sesion.web & "envio_comando_sinoptico.html", sesion.cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST2").codigo)
+            Dim encolados As String = ""
+            Ayudas.Esperar(Function()
+                               encolados = String.Join(",", ConsultaSQLite(Path.Combine(carpeta, ".config", "Raltefen", "Zeus", "estaciones.db3"), "SELECT estacion || ' ' || usuario || ' ' || comando FROM comandos_encolados_estaciones ORDER BY estacion"))
+                               Return encolados.Contains("EST2")
+                           End Function)
+            Assert.Equal("EST1 ana OUT1=1,EST2 ana OUT1=1", encolados)
+        Finally
+            Parar(carpeta)
+        End Try
+    End Sub
+
+    ' El menú lateral de las páginas carga en sus árboles las rutas que listan las estaciones y los informes del usuario
+    <Fact>
+    Public Sub MenuLateral_SusArbolesCarganLasEstacionesYLosInformesDelUsuario()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            ServidorConEstacionesYAna(carpeta)
+            ' Un informe de ana en informes_cliente, que el servidor lee al arrancar
+            Dim usuarios As String = Path.Combine(carpeta, ".config", "Raltefen", "Zeus", "usuarios.db3")
+            Assert.True(Ayudas.Esperar(Function() ConsultaSQLite(usuarios, "SELECT estacion FROM estaciones_cliente WHERE nombre_de_usuario = 'ana'").Count = 2))
+            ConsultaSQLite(usuarios, "INSERT INTO informes_cliente (nombre_de_usuario, nombre_informe, grupo, canales_informe, resolucion_id, color_id) VALUES ('ana', 'Consumo diario', 'Zona norte', 'EST1:0', 3, 2)")
+            Ayudas.PararProcesosDe(carpeta)
+            Dim web As String = ArrancarServidor(carpeta)
+            Dim cookie As String = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x").cabeceras("Set-Cookie").Split(";"c)(0)
+
+            Dim pagina = Pedir(web & "general.html", cookie).cuerpo
+            Assert.Contains("<div id=""contenedor_arbol_estaciones_jstree""", pagina)
+            Assert.Contains("cargarArbol('#contenedor_arbol_estaciones_jstree','datos_html_tree_estaciones.html','#buscador-estaciones'", pagina)
+            Assert.Contains("cargarArbol('#contenedor_arbol_informes_jstree','datos_html_tree_informes.html','#buscador-informes'", pagina)
+            Dim estaciones = Pedir(web & "datos_html_tree_estaciones.html", cookie).cuerpo
+            Assert.Contains("<li id=""Deposito norte | EST1""", estaciones)
+            Assert.Contains("<li id=""Deposito sur | EST2""", estaciones)
+            Assert.Contains("<li id=""Consumo diario""", Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo)
+        Finally
+            Parar(carpeta)
+        End Try
+    End Sub
+
+    ' Los valores de la primera columna de una consulta a una base SQLite del servidor
+    Private Shared Function ConsultaSQLite(fichero As String, sql As String) As List(Of String)
+        Dim valores As New List(Of String)
+        Using conexion As New Data.SQLite.SQLiteConnection("Data Source=" & fichero)
+            conexion.Open()
+            Using lector = New Data.SQLite.SQLiteCommand(sql, conexion).ExecuteReader()
+                While lector.Read()
+                    valores.Add(CStr(lector(0)))
+                End While
+            End Using
+        End Using
+        Return valores
+    End Function
+
 End Class
