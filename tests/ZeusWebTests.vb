@@ -255,6 +255,29 @@ Public Class ZeusWebTests
         End Try
     End Sub
 
+    ' La página de comandos manda el comando y un estaciones[] por estación marcada en su árbol a la ruta de los sinópticos, que lo encola para cada una
+    <Fact>
+    Public Sub PaginaDeComandos_EncolaElComandoParaCadaEstacionElegida()
+        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
+        Try
+            Dim sesion = ServidorConEstacionesYAna(carpeta)
+            Dim pagina = Pedir(sesion.web & "administracion-comandos.html", sesion.cookie).cuerpo
+            Assert.Contains("cargarArbol('#contenedor_arbol_estaciones_envio_comandos_jstree','datos_html_tree_estaciones.html'", pagina)
+            Assert.Contains("$.post('envio_comando_sinoptico.html',{'comando_a_ejecutar':comando,'estaciones[]':estaciones})", pagina)
+            ' Con una estación ajena no se encola nada
+            Assert.Equal(403, Pedir(sesion.web & "envio_comando_sinoptico.html", sesion.cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST9").codigo)
+            Assert.Equal(200, Pedir(sesion.web & "envio_comando_sinoptico.html", sesion.cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST2").codigo)
+            Dim encolados As String = ""
+            Ayudas.Esperar(Function()
+                               encolados = String.Join(",", ConsultaSQLite(Path.Combine(carpeta, ".config", "Raltefen", "Zeus", "estaciones.db3"), "SELECT estacion || ' ' || usuario || ' ' || comando FROM comandos_encolados_estaciones ORDER BY estacion"))
+                               Return encolados.Contains("EST2")
+                           End Function)
+            Assert.Equal("EST1 ana OUT1=1,EST2 ana OUT1=1", encolados)
+        Finally
+            Parar(carpeta)
+        End Try
+    End Sub
+
     ' Informes de la web: ana hace dos en editar-informe.html, salen en la lista y en sus exportaciones (el XLSX con las filas del CSV); cambia los canales de uno y borra el otro, y tras rearrancar el servidor siguen así
     <Fact>
     Public Sub InformesDeLaWeb_SeHacenCambianYBorranYElXLSXLlevaLasFilasDelCSV()
@@ -305,6 +328,22 @@ Public Class ZeusWebTests
         Finally
             Parar(carpeta)
         End Try
+    End Sub
+
+    ' El menú lateral de las páginas carga en sus árboles las rutas que listan las estaciones y los informes del usuario
+    <Fact>
+    Public Sub MenuLateral_SusArbolesCarganLasEstacionesYLosInformesDelUsuario()
+        ConServidorYAna(Sub(web, cookie)
+            Assert.Equal("informes.html", Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=Consumo+diario&grupo=Zona+norte&canales=EST1%3A0&id_resolucion_informe=3&csrf-token=x").cabeceras("Location"))
+            Dim pagina = Pedir(web & "general.html", cookie).cuerpo
+            Assert.Contains("<div id=""contenedor_arbol_estaciones_jstree""", pagina)
+            Assert.Contains("cargarArbol('#contenedor_arbol_estaciones_jstree','datos_html_tree_estaciones.html','#buscador-estaciones'", pagina)
+            Assert.Contains("cargarArbol('#contenedor_arbol_informes_jstree','datos_html_tree_informes.html','#buscador-informes'", pagina)
+            Dim estaciones = Pedir(web & "datos_html_tree_estaciones.html", cookie).cuerpo
+            Assert.Contains("<li id=""Deposito norte | EST1""", estaciones)
+            Assert.Contains("<li id=""Deposito sur | EST2""", estaciones)
+            Assert.Contains("<li id=""Consumo diario""", Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo)
+        End Sub)
     End Sub
 
     ' alarms.html: la tabla de la página lee las dos alarmas subidas por la API y, con estacion, sólo las de esa estación; una estación que no es de ana no se abre
@@ -386,5 +425,19 @@ Public Class ZeusWebTests
             Parar(carpeta)
         End Try
     End Sub
+
+    ' Los valores de la primera columna de una consulta a una base SQLite del servidor
+    Private Shared Function ConsultaSQLite(fichero As String, sql As String) As List(Of String)
+        Dim valores As New List(Of String)
+        Using conexion As New Data.SQLite.SQLiteConnection("Data Source=" & fichero)
+            conexion.Open()
+            Using lector = New Data.SQLite.SQLiteCommand(sql, conexion).ExecuteReader()
+                While lector.Read()
+                    valores.Add(CStr(lector(0)))
+                End While
+            End Using
+        End Using
+        Return valores
+    End Function
 
 End Class
