@@ -23,8 +23,9 @@ Partial Module ZeusWeb
         ' Los menús y popups (class "menu") se muestran con la clase menu-active, como hacen los scripts de las páginas
         sb.AppendLine("<style>#preloader, .menu {display:none;} .menu.menu-active {display:block; position:fixed; z-index:1000; top:10%; left:50%; transform:translateX(-50%); max-width:95%; max-height:80%; overflow:auto; background:#fff; padding:10px; box-shadow:0 0 20px rgba(0,0,0,.3);}</style>")
         ' De las dos variantes de tema (show-on-theme-light / show-on-theme-dark) sólo se ven las claras, o las oscuras en una página oscura (body theme-dark);
-        ' el texto color-theme (los árboles del menú lateral, blanco en él) se lee oscuro sobre el fondo claro
-        sb.AppendLine("<style>body:not(.theme-dark) .show-on-theme-dark, .theme-dark .show-on-theme-light {display:none !important;} body:not(.theme-dark) .color-theme {color:#1f1f1f;}</style>")
+        ' el texto color-theme y los títulos menu-divider (los árboles del menú lateral, blanco en él) se leen oscuros sobre el fondo claro,
+        ' y los botones bg-highlight (el "Gestionar" de los informes, de texto blanco) llevan fondo
+        sb.AppendLine("<style>body:not(.theme-dark) .show-on-theme-dark, .theme-dark .show-on-theme-light {display:none !important;} body:not(.theme-dark) .color-theme, body:not(.theme-dark) .menu-divider {color:#1f1f1f;} .bg-highlight {background-color:#4a89dc;}</style>")
         If ocultar_menu Then sb.AppendLine("<style>#footer-bar, .header-bar {display:none !important;}</style>")
         sb.AppendLine("</head>")
         Return sb.ToString
