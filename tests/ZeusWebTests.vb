@@ -53,11 +53,7 @@ Public Class ZeusWebTests
 
     <Fact>
     Public Sub LoginPaginasYAPIREST_ConUnUsuarioDadoDeAltaPorDraneVex()
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
-        Try
-            Dim sesion = ServidorConEstacionesYAna(carpeta)
-            Dim web As String = sesion.web, cookie As String = sesion.cookie
-
+        ConServidorYAna(Sub(web, cookie, carpeta)
             ' Contraseña errónea: vuelta a la página de login con el aviso
             Dim fallo = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=otra&csrf-token=x")
             Assert.Equal(302, fallo.codigo)
@@ -100,9 +96,7 @@ Public Class ZeusWebTests
             Loop While alarmas.Length < 2 AndAlso Now < limite
             Assert.Equal(2, alarmas.Length)
             Assert.Equal(2, json.Deserialize(Of Object())(Pedir(web & "datos_json_estaciones_admin.html", cookie).cuerpo).Length)
-        Finally
-            Parar(carpeta)
-        End Try
+        End Sub)
     End Sub
 
     ' El token que el servidor escribe en la cookie usrzeus es el que lee; uno alterado no vale
@@ -244,12 +238,12 @@ Public Class ZeusWebTests
         Return WebUtility.HtmlDecode(url.Groups(1).Value)
     End Function
 
-    ' La prueba con el servidor de ServidorConEstacionesYAna (su web y la cookie de ana), que después se para
-    Private Shared Sub ConServidorYAna(prueba As Action(Of String, String))
+    ' La prueba con el servidor de ServidorConEstacionesYAna (su web, la cookie de ana y su carpeta HOME), que después se para
+    Private Shared Sub ConServidorYAna(prueba As Action(Of String, String, String))
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
         Try
             Dim sesion = ServidorConEstacionesYAna(carpeta)
-            prueba(sesion.web, sesion.cookie)
+            prueba(sesion.web, sesion.cookie, carpeta)
         Finally
             Parar(carpeta)
         End Try
@@ -258,33 +252,26 @@ Public Class ZeusWebTests
     ' La página de comandos manda el comando y un estaciones[] por estación marcada en su árbol a la ruta de los sinópticos, que lo encola para cada una
     <Fact>
     Public Sub PaginaDeComandos_EncolaElComandoParaCadaEstacionElegida()
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
-        Try
-            Dim sesion = ServidorConEstacionesYAna(carpeta)
-            Dim pagina = Pedir(sesion.web & "administracion-comandos.html", sesion.cookie).cuerpo
+        ConServidorYAna(Sub(web, cookie, carpeta)
+            Dim pagina = Pedir(web & "administracion-comandos.html", cookie).cuerpo
             Assert.Contains("cargarArbol('#contenedor_arbol_estaciones_envio_comandos_jstree','datos_html_tree_estaciones.html'", pagina)
             Assert.Contains("$.post('envio_comando_sinoptico.html',{'comando_a_ejecutar':comando,'estaciones[]':estaciones})", pagina)
             ' Con una estación ajena no se encola nada
-            Assert.Equal(403, Pedir(sesion.web & "envio_comando_sinoptico.html", sesion.cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST9").codigo)
-            Assert.Equal(200, Pedir(sesion.web & "envio_comando_sinoptico.html", sesion.cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST2").codigo)
+            Assert.Equal(403, Pedir(web & "envio_comando_sinoptico.html", cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST9").codigo)
+            Assert.Equal(200, Pedir(web & "envio_comando_sinoptico.html", cookie, "comando_a_ejecutar=OUT1%3D1&estaciones%5B%5D=EST1&estaciones%5B%5D=EST2").codigo)
             Dim encolados As String = ""
             Ayudas.Esperar(Function()
                                encolados = String.Join(",", ConsultaSQLite(Path.Combine(carpeta, ".config", "Raltefen", "Zeus", "estaciones.db3"), "SELECT estacion || ' ' || usuario || ' ' || comando FROM comandos_encolados_estaciones ORDER BY estacion"))
                                Return encolados.Contains("EST2")
                            End Function)
             Assert.Equal("EST1 ana OUT1=1,EST2 ana OUT1=1", encolados)
-        Finally
-            Parar(carpeta)
-        End Try
+        End Sub)
     End Sub
 
     ' Informes de la web: ana hace dos en editar-informe.html, salen en la lista y en sus exportaciones (el XLSX con las filas del CSV); cambia los canales de uno y borra el otro, y tras rearrancar el servidor siguen así
     <Fact>
     Public Sub InformesDeLaWeb_SeHacenCambianYBorranYElXLSXLlevaLasFilasDelCSV()
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
-        Try
-            Dim sesion = ServidorConEstacionesYAna(carpeta)
-            Dim web As String = sesion.web, cookie As String = sesion.cookie
+        ConServidorYAna(Sub(web, cookie, carpeta)
             Dim jwt As String = TokenDeAna(web)
             For Each estacion In {"EST1", "EST2"}
                 Assert.Equal(200, Pedir(web & "api/v1/UploadHistorical", token:=jwt, formulario:="{""stationID"": """ & estacion & """, ""historical"": [{""DateOfRecord"": ""01-12-2026;10:00:00.000"", ""ChannelID"": 0, ""Reason"": ""0"", ""Value"": 21.5}, {""DateOfRecord"": ""01-12-2026;11:00:00.000"", ""ChannelID"": 1, ""Reason"": ""0"", ""Value"": 7}]}").codigo)
@@ -325,15 +312,13 @@ Public Class ZeusWebTests
             cookie = CookieDeSesion(web, "ana", "clave-de-ana-1")
             Assert.Contains("name=""canales"" id=""canales"" value=""EST2:0""", Pedir(web & "editar-informe.html?id=diario", cookie).cuerpo)
             Assert.DoesNotContain("otro", Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo)
-        Finally
-            Parar(carpeta)
-        End Try
+        End Sub)
     End Sub
 
     ' El menú lateral de las páginas carga en sus árboles las rutas que listan las estaciones y los informes del usuario
     <Fact>
     Public Sub MenuLateral_SusArbolesCarganLasEstacionesYLosInformesDelUsuario()
-        ConServidorYAna(Sub(web, cookie)
+        ConServidorYAna(Sub(web, cookie, carpeta)
             Assert.Equal("informes.html", Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=Consumo+diario&grupo=Zona+norte&canales=EST1%3A0&id_resolucion_informe=3&csrf-token=x").cabeceras("Location"))
             Dim pagina = Pedir(web & "general.html", cookie).cuerpo
             Assert.Contains("<div id=""contenedor_arbol_estaciones_jstree""", pagina)
@@ -349,7 +334,7 @@ Public Class ZeusWebTests
     ' alarms.html: la tabla de la página lee las dos alarmas subidas por la API y, con estacion, sólo las de esa estación; una estación que no es de ana no se abre
     <Fact>
     Public Sub PaginaAlarmas_LasSubidasYConEstacionSoloLasSuyas()
-        ConServidorYAna(Sub(web, cookie)
+        ConServidorYAna(Sub(web, cookie, carpeta)
             Assert.Equal(200, Pedir(web & "api/v1/UploadAlarms", formulario:="{""alarms"":[{""StationID"":""EST1"",""DateOfRecord"":""04-03-2026;05:06:07.000"",""Reason"":1,""ChannelID"":3,""AlarmText"":""Nivel alto""},{""StationID"":""EST2"",""DateOfRecord"":""04-03-2026;05:07:07.000"",""Reason"":1,""ChannelID"":3,""AlarmText"":""Nivel bajo""}]}", token:=TokenDeAna(web)).codigo)
 
             Dim todas = Pedir(web & "alarms.html", cookie)
@@ -369,7 +354,7 @@ Public Class ZeusWebTests
     ' página completa los exporta en CSV; una estación que no es de ana no se abre
     <Fact>
     Public Sub PaginasGrafica_LosHistoricosSubidosDeLaEstacion()
-        ConServidorYAna(Sub(web, cookie)
+        ConServidorYAna(Sub(web, cookie, carpeta)
             Dim fecha As String = Now.AddHours(-1).ToString("dd-MM-yyyy;HH\:mm\:ss") & ".000"
             Assert.Equal(200, Pedir(web & "api/v1/UploadHistorical", token:=TokenDeAna(web), formulario:="{""stationID"": ""EST1"", ""historical"": [{""DateOfRecord"": """ & fecha & """, ""ChannelID"": 0, ""Reason"": ""0"", ""Value"": 21.5}]}").codigo)
 
@@ -387,7 +372,7 @@ Public Class ZeusWebTests
     ' lleva a ella); api_credentials.html sólo para el usuario con ZeusAPI, no para luis, que no tiene la casilla
     <Fact>
     Public Sub PaginasAdministracionYCredencialesAPI_SoloConZeusAPI()
-        ConServidorYAna(Sub(web, cookie)
+        ConServidorYAna(Sub(web, cookie, carpeta)
             Dim admin = Pedir(web & "administracion.html?estacion=EST1", cookie)
             Assert.Equal(200, admin.codigo)
             Assert.Contains("administracion-usuarios.html", admin.cuerpo)
@@ -407,23 +392,18 @@ Public Class ZeusWebTests
     ' Los informes se niegan como los demás formularios: un nombre vacío vuelve al editor con el aviso y un usuario sin la casilla Informes no recibe las páginas ni guarda nada
     <Fact>
     Public Sub InformesDeLaWeb_NombreVacioYUsuarioSinInformesSeRechazan()
-        Dim carpeta As String = Path.Combine(Path.GetTempPath(), "zeusweb-" & Guid.NewGuid().ToString("N"))
-        Try
-            Dim sesion = ServidorConEstacionesYAna(carpeta)
-            Dim web As String = sesion.web
-            Dim vacio = Pedir(web & "editar-informe.html", sesion.cookie, "id=&nombre_informe=+&canales=EST1%3A0&csrf-token=x")
+        ConServidorYAna(Sub(web, cookie, carpeta)
+            Dim vacio = Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=+&canales=EST1%3A0&csrf-token=x")
             Assert.Equal("editar-informe.html?error=1", vacio.cabeceras("Location"))
-            Assert.Contains("bg-orange-light", Pedir(web & vacio.cabeceras("Location"), sesion.cookie).cuerpo)
-            Assert.DoesNotContain("<li", Pedir(web & "datos_html_tree_informes.html", sesion.cookie).cuerpo)
-
-            Dim cookie As String = UsuarioConSesion(web, New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave-de-luis-1", .HistorEn = True})
-            Assert.Equal(403, Pedir(web & "informes.html", cookie).codigo)
-            Assert.Equal(403, Pedir(web & "editar-informe.html", cookie).codigo)
-            Assert.Equal(403, Pedir(web & "editar-informe.html", cookie, "id=&nombre_informe=suyo&csrf-token=x").codigo)
+            Assert.Contains("bg-orange-light", Pedir(web & vacio.cabeceras("Location"), cookie).cuerpo)
             Assert.DoesNotContain("<li", Pedir(web & "datos_html_tree_informes.html", cookie).cuerpo)
-        Finally
-            Parar(carpeta)
-        End Try
+
+            Dim cookie_luis As String = UsuarioConSesion(web, New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave-de-luis-1", .HistorEn = True})
+            Assert.Equal(403, Pedir(web & "informes.html", cookie_luis).codigo)
+            Assert.Equal(403, Pedir(web & "editar-informe.html", cookie_luis).codigo)
+            Assert.Equal(403, Pedir(web & "editar-informe.html", cookie_luis, "id=&nombre_informe=suyo&csrf-token=x").codigo)
+            Assert.DoesNotContain("<li", Pedir(web & "datos_html_tree_informes.html", cookie_luis).cuerpo)
+        End Sub)
     End Sub
 
     ' Los valores de la primera columna de una consulta a una base SQLite del servidor
