@@ -112,6 +112,9 @@ Module Utils
 
             Try
                 proc.Kill()
+                For Each OtherProc As Process In BuscarProcesos.ProcesosPorNombre(ProccessName)
+                    If OtherProc.Id <> proc.Id Then OtherProc.Kill()
+                Next
                 ' Blocks, checking once a second, until no process of that name is found; there is
                 ' no timeout.
                 While BuscarProcesos.ProcesosPorNombre(ProccessName).Count > 0
