@@ -355,13 +355,16 @@ Module APIRest
                 End If
             Else
                 blankCounter = 0 'las lineas de headers no pueden estar en blanco por eso se resetea el contador
-                HTTPRequestStruct.headers.Add(line.Substring(0, line.IndexOf(":")), line.Substring(line.IndexOf(":") + 1))
+                Dim colonIndex As Integer = line.IndexOf(":")
+                If colonIndex >= 0 Then
+                    HTTPRequestStruct.headers(line.Substring(0, colonIndex)) = line.Substring(colonIndex + 1)
+                End If
             End If
             bodyStartIndex += 1
         Next
 
         If bodyStartIndex < urlTokens.Count Then
-            HTTPRequestStruct.payload = urlTokens(bodyStartIndex)
+            HTTPRequestStruct.payload = request.Substring(String.Join(vbLf, urlTokens, 0, bodyStartIndex).Length + 1).TrimEnd(ControlChars.Cr, ControlChars.Lf)
         End If
 
         Return HTTPRequestStruct
@@ -741,6 +744,7 @@ Module APIRest
                     Next
                 Catch ex As Exception
                     _returnAPIResultRespond = New APIResultRespond("500", "Impossible recover pending messages.")
+                    Return _returnAPIResultRespond
                 End Try
                 Dim _JSserializer As New JavaScriptSerializer()
                 _JSserializer.MaxJsonLength = Integer.MaxValue
@@ -1609,7 +1613,7 @@ Module APIRest
         Dim Reg As New System.Text.RegularExpressions.Regex(Pattern)
 
         If destination IsNot Nothing AndAlso destination <> "" Then
-            If destination.StartsWith("+") AndAlso Reg.IsMatch(destination.Replace("+", "")) OrElse Reg.IsMatch(destination.Replace("+", "")) Then
+            If Not Nemos.ContainsKey(destination) AndAlso (destination.StartsWith("+") AndAlso Reg.IsMatch(destination.Replace("+", "")) OrElse Reg.IsMatch(destination.Replace("+", ""))) Then
                 isPhoneNumber = True
             End If
         End If
@@ -1705,6 +1709,7 @@ Module APIRest
                                 Try
                                     _nivelbateria = CSng(myLastKnownValues.PowerSupply.Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator))
                                 Catch ex As Exception
+                                    _nivelbateria = Nemos(stationID).Channels_last_known_values.Battery
 
                                 End Try
                         End Select
@@ -1800,6 +1805,7 @@ Module APIRest
                                 Try
                                     _nivelbateria = CSng(myLastKnownValues("PowerSupply").Replace(".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator))
                                 Catch ex As Exception
+                                    _nivelbateria = Nemos(stationID).Channels_last_known_values.Battery
 
                                 End Try
                         End Select
@@ -1852,8 +1858,9 @@ Module APIRest
                             _APIResultRespond = New APIResultRespond("500", "Historical data quota exceeded.")
                         Else
                             ' mandamos a la cola para que se guarden los datos
+                            Dim stationKey As String = stationID
                             If ModifyRecords Then 'modificar la clave con $$ si no es original
-                                stationID &= "$$$MODIFY$$$"
+                                stationKey &= "$$$MODIFY$$$"
                             End If
                             If IsNothing(listHistorical) = False AndAlso listHistorical.Count <> 0 Then
                                 Dim _ArrayHistoricos(listHistorical.Count - 1) As Globales.TPHistor
@@ -1865,7 +1872,7 @@ Module APIRest
                                         _APIResultRespond = New APIResultRespond("500", "Invalid DateOfRecord.")
                                         Return _APIResultRespond
                                     End If
-                                    _ArrayHistoricos(count).Station = stationID
+                                    _ArrayHistoricos(count).Station = stationKey
                                     _ArrayHistoricos(count).RegTime = _singleHistorical.DateOfRecord
                                     _ArrayHistoricos(count).Reason = _singleHistorical.Reason
                                     _ArrayHistoricos(count).Channel = _singleHistorical.ChannelID
