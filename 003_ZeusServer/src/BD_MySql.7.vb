@@ -113,7 +113,8 @@ Partial Module bd_mysql
                             hay_resultados = base_datos.SQLreader.HasRows
                         Catch ex As Exception
                             hay_resultados = False
-                            ' This is the only path that reports acceso_bd_correcto as False.
+                            ' This path and a query failing with a non-timeout error report
+                            ' acceso_bd_correcto as False.
                             acceso_bd_correcto = False
                         End Try
                         acceso_completado = True
@@ -155,11 +156,12 @@ Partial Module bd_mysql
                         envio_email = False
 
                         ' Only errors whose text contains "Timeout" are retried. Any other error
-                        ' ends the loop with hay_resultados False, so a caller cannot tell "no
-                        ' rows" from a failed query.
+                        ' ends the loop with hay_resultados False and acceso_bd_correcto False.
                         If Not (ex.ToString().Contains("Timeout")) Then
+                            acceso_bd_correcto = False
                             acceso_completado = True
                         Else
+                            cerrar_base_datos_MySQL(base_datos)
                             acceso_completado = False
                         End If
 
