@@ -92,6 +92,7 @@ Partial Module bd_sqlite
                         End If
                         reintentar = False
                         If rwl_Usuarios_SQLite.IsReadLockHeld Then rwl_Usuarios_SQLite.ExitReadLock()
+                        cerrar_base_datos_usuarios_SQLite(base_datos)
                         ' Setting salir to False makes the Finally block wait 30 s, and the loop
                         ' then opens a new connection.
                         salir = False
@@ -123,6 +124,7 @@ Partial Module bd_sqlite
                         End If
                         reintentar = False
                         If rwl_Usuarios_SQLite.IsWriteLockHeld Then rwl_Usuarios_SQLite.ExitWriteLock()
+                        cerrar_base_datos_usuarios_SQLite(base_datos)
                         salir = False
 #Enable Warning BC42016 ' Conversión implícita a "Boolean".
                     End Try
