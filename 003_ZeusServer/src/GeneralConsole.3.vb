@@ -101,40 +101,45 @@ Partial Public Module GeneralConsole
             End If
 
             If comunicaciones_con_ui.anadir_nodo_en_trees_en_ui_por_parte_del_server.Count <> 0 Then
-                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_anadir_nodo_en_UI", comunicaciones_con_ui.anadir_nodo_en_trees_en_ui_por_parte_del_server.ToList, Host, PortWrite) Then
+                Dim pendientes As List(Of String) = comunicaciones_con_ui.anadir_nodo_en_trees_en_ui_por_parte_del_server.ToList
+                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_anadir_nodo_en_UI", pendientes, Host, PortWrite) Then
                 Else
                 End If
-                ' The queue is replaced after the send whatever its result. Sent or failed, these
+                ' The sent items are removed after the send whatever its result. Sent or failed, these
                 ' items are not sent again.
-                comunicaciones_con_ui.anadir_nodo_en_trees_en_ui_por_parte_del_server = New Concurrent.ConcurrentQueue(Of String)
+                QuitarDeCola(comunicaciones_con_ui.anadir_nodo_en_trees_en_ui_por_parte_del_server, pendientes.Count)
             End If
 
             If comunicaciones_con_ui.modificar_nodo_en_trees_en_ui_por_parte_del_server.Count <> 0 Then
-                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_modificar_nodo_en_UI", comunicaciones_con_ui.modificar_nodo_en_trees_en_ui_por_parte_del_server.ToList, Host, PortWrite) Then
+                Dim pendientes As List(Of String) = comunicaciones_con_ui.modificar_nodo_en_trees_en_ui_por_parte_del_server.ToList
+                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_modificar_nodo_en_UI", pendientes, Host, PortWrite) Then
                 Else
                 End If
-                comunicaciones_con_ui.modificar_nodo_en_trees_en_ui_por_parte_del_server = New Concurrent.ConcurrentQueue(Of String)
+                QuitarDeCola(comunicaciones_con_ui.modificar_nodo_en_trees_en_ui_por_parte_del_server, pendientes.Count)
             End If
 
             If comunicaciones_con_ui.eliminar_nodo_en_trees_en_ui_por_parte_del_server.Count <> 0 Then
-                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_eliminar_nodo_en_UI", comunicaciones_con_ui.eliminar_nodo_en_trees_en_ui_por_parte_del_server.ToList, Host, PortWrite) Then
+                Dim pendientes As List(Of String) = comunicaciones_con_ui.eliminar_nodo_en_trees_en_ui_por_parte_del_server.ToList
+                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_eliminar_nodo_en_UI", pendientes, Host, PortWrite) Then
                 Else
                 End If
-                comunicaciones_con_ui.eliminar_nodo_en_trees_en_ui_por_parte_del_server = New Concurrent.ConcurrentQueue(Of String)
+                QuitarDeCola(comunicaciones_con_ui.eliminar_nodo_en_trees_en_ui_por_parte_del_server, pendientes.Count)
             End If
 
             If comunicaciones_con_ui.anadir_usuario_ui_por_parte_del_server.Count <> 0 Then
-                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_anadir_usuario_en_UI", comunicaciones_con_ui.anadir_usuario_ui_por_parte_del_server.ToList, Host, PortWrite) Then
+                Dim pendientes As List(Of String) = comunicaciones_con_ui.anadir_usuario_ui_por_parte_del_server.ToList
+                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_anadir_usuario_en_UI", pendientes, Host, PortWrite) Then
                 Else
                 End If
-                comunicaciones_con_ui.anadir_usuario_ui_por_parte_del_server = New Concurrent.ConcurrentQueue(Of String)
+                QuitarDeCola(comunicaciones_con_ui.anadir_usuario_ui_por_parte_del_server, pendientes.Count)
             End If
 
             If comunicaciones_con_ui.eliminar_usuario_ui_por_parte_del_server.Count <> 0 Then
-                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_eliminar_usuario_en_UI", comunicaciones_con_ui.eliminar_usuario_ui_por_parte_del_server.ToList, Host, PortWrite) Then
+                Dim pendientes As List(Of String) = comunicaciones_con_ui.eliminar_usuario_ui_por_parte_del_server.ToList
+                If Not comunicaciones_con_ui.SendCommand("CMD_SEND_eliminar_usuario_en_UI", pendientes, Host, PortWrite) Then
                 Else
                 End If
-                comunicaciones_con_ui.eliminar_usuario_ui_por_parte_del_server = New Concurrent.ConcurrentQueue(Of String)
+                QuitarDeCola(comunicaciones_con_ui.eliminar_usuario_ui_por_parte_del_server, pendientes.Count)
             End If
 
             ' Sent only when the text differs from the last value sent. The field starts as
@@ -202,6 +207,13 @@ Partial Public Module GeneralConsole
 
     End Sub
 
+    Private Sub QuitarDeCola(cola As Concurrent.ConcurrentQueue(Of String), cantidad As Integer)
+        Dim item As String = Nothing
+        For i As Integer = 1 To cantidad
+            cola.TryDequeue(item)
+        Next
+    End Sub
+
     Private Sub CheckLogs()
 
         While Not ShutdownEvent.WaitOne(0)
@@ -210,11 +222,12 @@ Partial Public Module GeneralConsole
                 ' Each log has its own Try, so a failure on one does not stop the others from
                 ' being sent.
                 If comunicaciones_con_ui.logComunicacionesUI.Count <> 0 Then
-                    If Not comunicaciones_con_ui.SendCommand("CMD_SET_LogComunicacionesUI", comunicaciones_con_ui.logComunicacionesUI.ToList, Host, PortWrite) Then
+                    Dim pendientes As List(Of String) = comunicaciones_con_ui.logComunicacionesUI.ToList
+                    If Not comunicaciones_con_ui.SendCommand("CMD_SET_LogComunicacionesUI", pendientes, Host, PortWrite) Then
                         Console.WriteLine("ERROR: No se pudo enviar el comando -> CMD_SET_LogComunicacionesUI")
                     Else
                     End If
-                    comunicaciones_con_ui.logComunicacionesUI = New Concurrent.ConcurrentQueue(Of String)
+                    QuitarDeCola(comunicaciones_con_ui.logComunicacionesUI, pendientes.Count)
                 End If
             Catch ex As Exception
 
@@ -222,11 +235,12 @@ Partial Public Module GeneralConsole
 
             Try
                 If comunicaciones_con_ui.logMantenimiento.Count <> 0 Then
-                    If Not comunicaciones_con_ui.SendCommand("CMD_SET_logMantenimiento", comunicaciones_con_ui.logMantenimiento.ToList, Host, PortWrite) Then
+                    Dim pendientes As List(Of String) = comunicaciones_con_ui.logMantenimiento.ToList
+                    If Not comunicaciones_con_ui.SendCommand("CMD_SET_logMantenimiento", pendientes, Host, PortWrite) Then
                         Console.WriteLine("ERROR: No se pudo enviar el comando -> CMD_SET_logMantenimiento")
                     Else
                     End If
-                    comunicaciones_con_ui.logMantenimiento = New Concurrent.ConcurrentQueue(Of String)
+                    QuitarDeCola(comunicaciones_con_ui.logMantenimiento, pendientes.Count)
                 End If
             Catch ex As Exception
 
@@ -234,11 +248,12 @@ Partial Public Module GeneralConsole
 
             Try
                 If comunicaciones_con_ui.logDebugGSM.Count <> 0 Then
-                    If Not comunicaciones_con_ui.SendCommand("CMD_SET_logDebugGSM", comunicaciones_con_ui.logDebugGSM.ToList, Host, PortWrite) Then
+                    Dim pendientes As List(Of String) = comunicaciones_con_ui.logDebugGSM.ToList
+                    If Not comunicaciones_con_ui.SendCommand("CMD_SET_logDebugGSM", pendientes, Host, PortWrite) Then
                         Console.WriteLine("ERROR: No se pudo enviar el comando -> CMD_SET_logDebugGSM")
                     Else
                     End If
-                    comunicaciones_con_ui.logDebugGSM = New Concurrent.ConcurrentQueue(Of String)
+                    QuitarDeCola(comunicaciones_con_ui.logDebugGSM, pendientes.Count)
                 End If
             Catch ex As Exception
 
@@ -392,9 +407,9 @@ Partial Public Module GeneralConsole
         For Each linestationActual In arraylinestations
 
             If linestationActual.Contains("]") And Not linestationActual.StartsWith("General") Then
-                ' Left with LastIndexOf keeps the text before the last "]" in the piece. For "Pump
+                ' Left with IndexOf keeps the text before the first "]" in the piece. For "Pump
                 ' 1/A]" plus the keys, that gives "Pump 1/A".
-                nombre_estacion_actual_con_corchete = Left(linestationActual, linestationActual.LastIndexOf("]"))
+                nombre_estacion_actual_con_corchete = Left(linestationActual, linestationActual.IndexOf("]"))
                 ' Characters that Windows forbids in file names become spaces, so "Pump 1/A" is
                 ' written as "Pump 1 A.ini".
                 nombre_estacion_actual_para_filename = nombre_estacion_actual_con_corchete
