@@ -22,6 +22,7 @@ Partial Public Module GeneralConsole
             paquete = Serializer.DeserializeWithLengthPrefix(Of CommandPackage)(msPaquete, PrefixStyle.Base128)
         Catch ex As Exception
         End Try
+        Try
         Select Case paquete.cmd
 
             'ACCIONES DE RECEPCION DE ORDENES DE LA UI, NO ENVIO AL CLIENTE DE LO QUE PIDE 
@@ -253,9 +254,12 @@ Partial Public Module GeneralConsole
             Case "CMD_GET_CacheData" : If Not (SendCommand("CMD_SET_CacheData", cacheData, Host, PortWrite)) Then
                 End If
         End Select
+        Finally
         stream.Close()
         stream.Dispose()
         msPaquete.Dispose()
+        client.Close()
+        End Try
     End Sub
 
 End Module
