@@ -10,6 +10,9 @@ Imports GALVONIXServiceLayer
 
 Partial Public Module GeneralConsole
 
+    ' True once this process has queued a history test record for a later run to read.
+    Private test_historicos_encolado As Boolean = False
+
     ''' <summary>
     ''' Always returns True. Problems are only reported through the error log and the incident
     ''' e-mail, never through the return value.
@@ -97,7 +100,7 @@ Partial Public Module GeneralConsole
                 ' mirando la fecha más reciente de la bd, si hace más de 20 minutos que no se ha escrito --> saltar alarma
                 '------------------------------------------
 
-                If (InstanciaCommsServer.VolcadoBDHistoricosThread IsNot Nothing AndAlso fecha_test_recuperada_BD_historicos < Now.AddMinutes(-20)) OrElse (InstanciaCommsServer.VolcadoBDHistoricosThread Is Nothing AndAlso fecha_test_recuperada_BD_historicos < Now.AddMinutes(-180)) Then
+                If test_historicos_encolado AndAlso ((InstanciaCommsServer.VolcadoBDHistoricosThread IsNot Nothing AndAlso fecha_test_recuperada_BD_historicos < Now.AddMinutes(-20)) OrElse (InstanciaCommsServer.VolcadoBDHistoricosThread Is Nothing AndAlso fecha_test_recuperada_BD_historicos < Now.AddMinutes(-180))) Then
 
                     Try
 
@@ -164,6 +167,7 @@ Partial Public Module GeneralConsole
                 ' The record goes through the same channel as real history blocks, so its arrival
                 ' in the table proves the dump path works, not just a direct insert.
                 InstanciaCommsServer.ChannelBloquesHistoricosPorVolcarEnBD.Writer.TryWrite(test_write_bd_historicos)
+                test_historicos_encolado = True
 
             End If
 
