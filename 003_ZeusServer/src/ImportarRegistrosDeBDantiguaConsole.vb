@@ -33,8 +33,11 @@ Public Module ImportarRegistrosDeBDantiguaConsole
 
         ' A DBMS value that matches no case imports nothing, but still sets importacion_terminada
         ' and exits normally.
+        Try
         Select Case DBMS_antiguo
             Case "MDB"
+                contador_registros_importados = 0
+                texto_contador = ""
                 Dim BD_PATH As String
                 BD_PATH = GetSetting(MANUFACTURER, PNAME, "BD_Path", System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + ApplicationDataPath)
 
@@ -48,7 +51,7 @@ Public Module ImportarRegistrosDeBDantiguaConsole
                 End If
 
                 ' The counter is not reset between the two MDB files, so the count adds up across
-                ' both. texto_contador keeps whatever value it held before.
+                ' both. texto_contador is left empty.
                 If StrComp(Dir(BD_PATH + "\" + "sms.mdb"), "sms.mdb", CompareMethod.Text) = 0 Then
                     Call bd.importar_BD_MDB_SMS(BD_PATH, contador_registros_importados)
                     My.Computer.FileSystem.MoveFile(BD_PATH + "\" + "sms.mdb", BD_PATH + "\" + "sms_backup.mdb", True)
@@ -123,6 +126,9 @@ Public Module ImportarRegistrosDeBDantiguaConsole
                 Call bd.importar_BD_antigua_SQLServer_estadisticas(contador_registros_importados)
 
         End Select
+        Catch ex As Exception
+            Console.WriteLine("ERROR: " + ex.Message)
+        End Try
 
         ' This flag is polled by HebraEnvioProgresoUI, which then runs the exit routine. This
         ' thread never runs it.
