@@ -91,8 +91,8 @@ Partial Module Informes
                 ' first one whose station part is empty.
                 For i As Short = 0 To 31
                     Dim EstacionSuma As String = Split(Globales.Nemos(Estacion).Sumas(i), ":")(0)
-                    Dim CanalSuma As Short = CShort(Val(Split(Globales.Nemos(Estacion).Sumas(i), ":")(1)))
                     If EstacionSuma = "" Then Exit For
+                    Dim CanalSuma As Short = CShort(Val(Split(Globales.Nemos(Estacion).Sumas(i), ":")(1)))
                     HayEstaciones = True
                     Consulta &= "(Estacion = '" & EstacionSuma & "' and Canal = " & CanalSuma & " and Motivo NOT IN (7,8,11)) or "
                 Next
