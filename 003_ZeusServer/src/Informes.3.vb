@@ -134,6 +134,7 @@ Partial Module Informes
                 ' The first reader is closed before a fresh variable is opened on conexion_bd for
                 ' the second query.
                 bd.cerrar_base_datos_sms(base_datos)
+                HayResultados = False
                 If DatosUsuarios(Nombre_usuario).estaciones_a_las_que_tiene_acceso.Count > 0 Then
                     base_datos = bd.nueva_variable_bd(Nothing)
                     base_datos.SQLconnect = conexion_bd
