@@ -94,10 +94,11 @@ Partial Module Informes
                 ' here.
                 Dim strCanal As Short = CShort(Val(Split(nemo_canal, ":")(1)))
 
-                ' The station check ignores case, but the entry is kept as written. The record
-                ' keys built later from Estacion and Canal are matched against it exactly, and
-                ' its position is used directly as an array index.
-                If DatosUsuarios(nombre_usuario).estaciones_a_las_que_tiene_acceso.Contains(strNemo, StringComparer.OrdinalIgnoreCase) Then estaciones_a_consultar.Add(nemo_canal)
+                ' The station check ignores case, and the entry takes the station name as stored
+                ' in the access list. The record keys built later from Estacion and Canal are
+                ' matched against it exactly, and its position is used directly as an array index.
+                Dim strAcceso As String = DatosUsuarios(nombre_usuario).estaciones_a_las_que_tiene_acceso.FirstOrDefault(Function(e) String.Equals(e, strNemo, StringComparison.OrdinalIgnoreCase))
+                If strAcceso IsNot Nothing Then estaciones_a_consultar.Add(strAcceso & nemo_canal.Substring(strNemo.Length))
 
             Next
 
@@ -125,6 +126,8 @@ Partial Module Informes
             ' is counted.
             datos_union = Await bd.abrir_historicos(variable_bd, bd.LecturaEscritura.Lectura, "", bd.MetodoOrdenacionBD.PrimeroMasAntiguo, Inicio.AddDays(-1).ToString("dd\/MM\/yyyy"), "00:00:00", Inicio.AddDays(-1).ToString("dd\/MM\/yyyy"), "23:59:59", estaciones_a_consultar, "", True, "", "00:00:00", 0).ConfigureAwait(False)
             variable_bd = datos_union.base_datos
+
+            Try
 
             If datos_union.hay_resultados Then
                 Do
@@ -1105,8 +1108,10 @@ Partial Module Informes
 
             End If
 
-            ' The history database is closed only on this path, after every row has been read.
-            bd.cerrar_base_datos_historicos(variable_bd)
+            ' The history database is closed once the rows have been read, or when reading fails.
+            Finally
+                bd.cerrar_base_datos_historicos(variable_bd)
+            End Try
 
             ' The report id goes on its own quoted line above the body.
             Return separador_cadenas & id_informe & separador_cadenas & vbCrLf & SD.ToString
