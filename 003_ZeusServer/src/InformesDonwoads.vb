@@ -27,6 +27,7 @@ Partial Module Informes
       System.IO.Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & ApplicationDataPath & "\reports_cache\")
 
       Dim fs As New IO.FileStream(ficheroSalida, FileMode.OpenOrCreate)
+      Try
       Dim writer As PdfWriter = PdfWriter.GetInstance(pdfDoc, fs)
       pdfDoc.Open()
 
@@ -270,6 +271,13 @@ Partial Module Informes
 
          Next
 
+         ' The last row added to the table gets the bottom rule.
+         If table.Rows.Count > 0 Then
+            For Each celdaFinal As PdfPCell In table.Rows(table.Rows.Count - 1).GetCells()
+               If celdaFinal IsNot Nothing Then celdaFinal.BorderWidthBottom = 0.5
+            Next
+         End If
+
          pdfDoc.Add(table)
 
       Else
@@ -297,6 +305,11 @@ Partial Module Informes
       pdfDoc.Close()
       pdfDoc.Dispose()
       fs.Dispose()
+      Catch
+         fs.Dispose()
+         File.Delete(ficheroSalida)
+         Throw
+      End Try
 
       Return ficheroSalida
 
