@@ -19,6 +19,10 @@ Public Class PropiedadTensionAlimentacion
             End If
 
             Me.m_Tag_ID = value
+            ' A state tag equal to the new main tag is cleared, so it follows the main tag.
+            If Me.m_tag_ID_estado_1 = value Then Me.m_tag_ID_estado_1 = ""
+            If Me.m_tag_ID_estado_2 = value Then Me.m_tag_ID_estado_2 = ""
+            If Me.m_tag_ID_estado_3 = value Then Me.m_tag_ID_estado_3 = ""
             ' New tags start at 0, and an existing key keeps its value. An empty value is also
             ' added as a key.
             If Not m_valor.ContainsKey(value) Then
@@ -72,8 +76,9 @@ Public Class PropiedadTensionAlimentacion
             ' the main tag never gets its own key, so changing that state tag later never removes
             ' the main tag's key.
             If value <> "" AndAlso Me.m_Tag_ID <> value AndAlso Me.m_tag_ID_estado_1 <> value Then
-                ' The key of the previous state tag is released before the new one is registered.
-                If Me.m_tag_ID_estado_1 <> "" AndAlso Me.m_valor.ContainsKey(Me.m_tag_ID_estado_1) Then
+                ' The key of the previous state tag is released, unless another state tag still uses
+                ' it, before the new one is registered.
+                If Me.m_tag_ID_estado_1 <> "" AndAlso Me.m_tag_ID_estado_1 <> Me.m_tag_ID_estado_2 AndAlso Me.m_tag_ID_estado_1 <> Me.m_tag_ID_estado_3 AndAlso Me.m_valor.ContainsKey(Me.m_tag_ID_estado_1) Then
                     Me.m_valor.Remove(Me.m_tag_ID_estado_1)
                 End If
 
@@ -167,7 +172,7 @@ Public Class PropiedadTensionAlimentacion
             ' Same rules as estado_1_Tag_ID: empty is ignored, and the main tag clears the state
             ' tag.
             If value <> "" AndAlso Me.m_Tag_ID <> value AndAlso Me.m_tag_ID_estado_2 <> value Then
-                If Me.m_tag_ID_estado_2 <> "" AndAlso Me.m_valor.ContainsKey(Me.m_tag_ID_estado_2) Then
+                If Me.m_tag_ID_estado_2 <> "" AndAlso Me.m_tag_ID_estado_2 <> Me.m_tag_ID_estado_1 AndAlso Me.m_tag_ID_estado_2 <> Me.m_tag_ID_estado_3 AndAlso Me.m_valor.ContainsKey(Me.m_tag_ID_estado_2) Then
                     Me.m_valor.Remove(Me.m_tag_ID_estado_2)
                 End If
 
@@ -260,7 +265,7 @@ Public Class PropiedadTensionAlimentacion
             ' Same rules as estado_1_Tag_ID: empty is ignored, and the main tag clears the state
             ' tag.
             If value <> "" AndAlso Me.m_Tag_ID <> value AndAlso Me.m_tag_ID_estado_3 <> value Then
-                If Me.m_tag_ID_estado_3 <> "" AndAlso Me.m_valor.ContainsKey(Me.m_tag_ID_estado_3) Then
+                If Me.m_tag_ID_estado_3 <> "" AndAlso Me.m_tag_ID_estado_3 <> Me.m_tag_ID_estado_1 AndAlso Me.m_tag_ID_estado_3 <> Me.m_tag_ID_estado_2 AndAlso Me.m_valor.ContainsKey(Me.m_tag_ID_estado_3) Then
                     Me.m_valor.Remove(Me.m_tag_ID_estado_3)
                 End If
 
