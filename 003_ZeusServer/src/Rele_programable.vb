@@ -48,8 +48,8 @@ Public Class Rele_programable
 
     Const tamano_fuente_controles As Integer = 9
     Const alto_cabecera As Integer = 35
-    Const alto_cada_control_tipo_periodos_tipo_normales As Integer = 88
-    Const alto_cada_control_tipo_periodos_tipo_consecutivos As Integer = 32
+    Const alto_cada_control_tipo_periodos_tipo_normales As Integer = 90
+    Const alto_cada_control_tipo_periodos_tipo_consecutivos As Integer = 41
     Const separacion_entre_dias As Integer = 32
     Const ancho_conjunto_controles As Integer = 215
 
@@ -187,9 +187,9 @@ Public Class Rele_programable
     End Property
 
     Private Function calcular_alto_panel_interior() As Integer
-        ' Normal mode takes 88 px per period. Consecutive mode takes 32 px per period plus 88 for
-        ' the start-time row. With the 35 px header and 50 px margin, four normal periods give 352
-        ' + 85 = 437, and four consecutive ones give 128 + 88 + 85 = 301.
+        ' Normal mode takes 90 px per period. Consecutive mode takes 41 px per period plus 90 for
+        ' the start-time row. With the 35 px header and 50 px margin, four normal periods give 360
+        ' + 85 = 445, and four consecutive ones give 164 + 90 + 85 = 339.
         Dim ret As Integer = ((If(m_tipo_periodos = Lang.Translate("salidas consecutivas", 2), alto_cada_control_tipo_periodos_tipo_consecutivos, alto_cada_control_tipo_periodos_tipo_normales) * m_numero_periodos)) +
                              (If(m_tipo_periodos = Lang.Translate("salidas consecutivas", 2), alto_cada_control_tipo_periodos_tipo_normales, 0))
 
