@@ -79,7 +79,10 @@ Partial Module bd_sqlserver
                         ' or one of these codes. Any other error ends the loop with nothing read.
                         error_filas = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005") Or ex.ToString.Contains("0x80131904"))
                         ' A retry waits 5 s here and then 30 s more in Finally, so 35 s in total.
-                        If error_filas = False Then Thread.Sleep(5000)
+                        If error_filas = False Then
+                            cerrar_base_datos_SQLServer(base_datos)
+                            Thread.Sleep(5000)
+                        End If
                     End Try
                 Else
                     Try
@@ -106,7 +109,10 @@ Partial Module bd_sqlserver
                         primer_intento = False
                         ' Unlike the read path, 0x80131904 does not trigger a retry here.
                         error_filas = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005"))
-                        If error_filas = False Then Thread.Sleep(5000)
+                        If error_filas = False Then
+                            cerrar_base_datos_SQLServer(base_datos)
+                            Thread.Sleep(5000)
+                        End If
                     End Try
                 End If
 
