@@ -582,7 +582,7 @@ Imports System.Timers
             Return 0
         End Get
         Set(value As Single)
-            If tagid <> "" AndAlso m_valor.ContainsKey(tagid) Then
+            If m_valor.ContainsKey(tagid) Then
                 m_valor(tagid) = value
             Else
                 m_valor.Add(tagid, value)
@@ -699,12 +699,14 @@ Imports System.Timers
 
                 ' The copy matters because with angle 0 RotateImage returns m_Image itself.
                 ' Disposing that directly would destroy the cached tinted image.
-                Dim imagentemp As New Bitmap(RotateImage(Me.m_Image, Me.m_angulo_rotacion))
+                Dim imagenrotada As Bitmap = RotateImage(Me.m_Image, Me.m_angulo_rotacion)
+                Dim imagentemp As New Bitmap(imagenrotada)
                 ' The rotated bounding box is stretched back into the control. A 100x50 image
                 ' turned 90° becomes a 50x100 bitmap, which is then squeezed into the 100x50
                 ' panel.
                 graphics.DrawImage(imagentemp, 0, 0, Me.Width, Me.Height)
                 imagentemp.Dispose()
+                If imagenrotada IsNot Me.m_Image Then imagenrotada.Dispose()
             End If
         End If
         If m_Selected Then
@@ -827,10 +829,6 @@ Imports System.Timers
 
             gr.DrawImage(image, corners)
         End Using
-
-        If angle < 0 Then
-            result_bmp.RotateFlip(RotateFlipType.RotateNoneFlipX)
-        End If
 
         ' Return the result.
         Return result_bmp
