@@ -357,9 +357,9 @@ Public Class Boton
             r.Y = Me.Location.Y
             r.Width = Me.Width
             r.Height = Me.Height
-            ' The pressed frame is drawn only when the background is opaque, so a transparent
-            ' button does not ask the parent to repaint.
-            If Not Me.Parent Is Nothing AndAlso color_fondo <> Color.Transparent Then
+            ' The pressed text offset is drawn for every background, so the parent is asked to
+            ' repaint whether or not the background is transparent.
+            If Not Me.Parent Is Nothing Then
                 Me.Parent.Invalidate(r)
             End If
 
