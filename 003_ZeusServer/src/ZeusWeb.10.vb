@@ -527,8 +527,8 @@ Partial Module ZeusWeb
 
                     If Nemos(item.Key).Model <> "Sumas" Then
                         If estacion_seleccionada_lat <> "" AndAlso
-                                Val(estacion_seleccionada_lat) >= -180.0 AndAlso
-                                Val(estacion_seleccionada_lat) <= 180.0 AndAlso
+                                Val(estacion_seleccionada_lat) >= -90.0 AndAlso
+                                Val(estacion_seleccionada_lat) <= 90.0 AndAlso
                                 estacion_seleccionada_lon <> "" AndAlso
                                 Val(estacion_seleccionada_lon) >= -180.0 AndAlso
                                 Val(estacion_seleccionada_lon) <= 180.0 Then
@@ -692,15 +692,15 @@ Partial Module ZeusWeb
         sb.AppendLine("")
         sb.AppendLine("		setTimeout(function(){")
         sb.AppendLine("		  map.fitBounds(mybounds);")
-        If modo_editar_coordenadas_estacion Then
-            sb.AppendLine("		map.setZoom(" & If(modoAppleMaps, "16", "14") & ");")
-        End If
         If Not modoAppleMaps Then
             If tipo_mapa = 0 Then
                 sb.AppendLine("		  map.setMaxZoom(18);")
             Else
                 sb.AppendLine("		  map.setMaxZoom(14);")
             End If
+        End If
+        If modo_editar_coordenadas_estacion Then
+            sb.AppendLine("		map.setZoom(" & If(modoAppleMaps, "16", "14") & ");")
         End If
         sb.AppendLine("		}, 1000);")
         sb.AppendLine("")
@@ -751,7 +751,9 @@ Partial Module ZeusWeb
         sb.AppendLine("		    layer.setStyle(newStyle);")
         sb.AppendLine("		    layer.options['fillOpacity'] = 0.9;")
         sb.AppendLine("		    if (props.description){")
-        sb.AppendLine("		        layer.bindPopup(props.description);")
+        sb.AppendLine("		        var contenidoPopup = document.createElement('div');")
+        sb.AppendLine("		        contenidoPopup.textContent = props.description;")
+        sb.AppendLine("		        layer.bindPopup(contenidoPopup);")
         sb.AppendLine("		        layer.options['popupContent'] = props.description;")
         sb.AppendLine("		    }")
         sb.AppendLine("		    if (props.stroke){")
@@ -802,7 +804,7 @@ Partial Module ZeusWeb
         sb.AppendLine("")
         sb.AppendLine("		map.whenReady(function(e) {")
         If modoZeusWeb AndAlso DatosUsuarios(nombre_usuario).mapa_personalizado.Length > 0 Then
-            sb.AppendLine("			var geoJSONpersonalizado = `" & DatosUsuarios(nombre_usuario).mapa_personalizado & "`;")
+            sb.AppendLine("			var geoJSONpersonalizado = """ & HttpUtility.JavaScriptStringEncode(DatosUsuarios(nombre_usuario).mapa_personalizado) & """;")
             sb.AppendLine("			insertarGeoJSON(geoJSONpersonalizado);")
         End If
         sb.AppendLine("		});")
