@@ -160,7 +160,7 @@ Partial Module ZeusWeb
                 Dim lista_key_sesiones_por_antiguedad As New List(Of String)(InstanciaCommsServer.sesiones(nombre_usuario).Keys)
                 InstanciaCommsServer.ordenacionListaBurbuja(lista_key_sesiones_por_antiguedad)
                 'liquidamos las sesiones sobrantes (las más antiguas)
-                For i = InstanciaCommsServer.maxSesionesPorUsuario To lista_key_sesiones_por_antiguedad.Count - 1
+                For i = InstanciaCommsServer.maxSesionesPorUsuario - 1 To lista_key_sesiones_por_antiguedad.Count - 1
                     Dim key As String = ""
                     InstanciaCommsServer.sesiones(nombre_usuario).TryRemove(lista_key_sesiones_por_antiguedad(i), key)
                     Try
