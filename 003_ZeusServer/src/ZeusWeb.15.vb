@@ -1,5 +1,6 @@
 Imports System.Web
 Imports System.Text
+Imports System.Linq
 
 Partial Module ZeusWeb
 
@@ -12,7 +13,10 @@ Partial Module ZeusWeb
         Dim idioma As Int16 = Lang.LangSel
         ' The language index is 1-based. The default is replaced by the "lang" cookie, and a
         ' "lang" query parameter found in Lang.Idiom overrides both.
-        If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+        If cookies.ContainsKey("lang") Then
+            Dim idioma_cookie As Double = Val(cookies("lang"))
+            If idioma_cookie >= 1 AndAlso idioma_cookie <= Lang.Idiom.Count Then idioma = CShort(idioma_cookie)
+        End If
         If parametros_get.ContainsKey("lang") Then
             Dim i As Integer = 1
             For Each idioma_parser In Lang.Idiom
