@@ -476,7 +476,9 @@ Partial Module ZeusWeb
                 '####################################
                 Dim usuarios_con_acceso As New List(Of String)
                 ' Every user is scanned to find those whose access list holds this station, so the
-                ' cost grows with the total number of users on each request.
+                ' cost grows with the total number of users on each request. The list is only
+                ' written for users with AdminUsersEn.
+                If DatosUsuarios(usr).AdminUsersEn Then
                 For Each dato As KeyValuePair(Of String, Globales.PropiedadesUsuarios) In Globales.DatosUsuarios
 
                     If dato.Value.estaciones_a_las_que_tiene_acceso.Contains(estacion) Then
@@ -494,6 +496,7 @@ Partial Module ZeusWeb
                     End If
 
                 Next
+                End If
                 '####################################
 
                 pagina_html.AppendLine("            </div>  ")
