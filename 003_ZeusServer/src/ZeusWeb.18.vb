@@ -188,11 +188,11 @@ Partial Module ZeusWeb
         pagina.AppendLine("")
         pagina.AppendLine("    <div class=""page-content"" style=""padding-bottom: 0 !important;"">")
 
-        ' Whenever appIOS is set, the usrzeus cookie must also be present, because the indexer
-        ' throws otherwise. UrlEncode turns characters such as < and & into %-escapes before the
+        ' When appIOS is set without the usrzeus cookie, the token is written empty.
+        ' UrlEncode turns characters such as < and & into %-escapes before the
         ' token is written into the HTML.
         If cookies.ContainsKey("appIOS") Then
-            Dim jwt_codificado As String = System.Web.HttpUtility.UrlEncode(cookies("usrzeus"))
+            Dim jwt_codificado As String = System.Web.HttpUtility.UrlEncode(If(cookies.ContainsKey("usrzeus"), cookies("usrzeus"), ""))
             pagina.AppendLine("                <div id=""jwt"" style=""display:none;"">" + jwt_codificado + "</div>")
         End If
 
