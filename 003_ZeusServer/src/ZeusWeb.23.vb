@@ -392,8 +392,8 @@ Partial Module ZeusWeb
                 Try
                     ' The tab script writes this "inline" or "none" value into
                     ' capa_estacion_antigua's style.display when the tab is selected. This check
-                    ' does not exclude "Sumas", unlike the one used for the first view.
-                    result_builder.AppendLine("                        <input type=""hidden"" id=""avisar_estacion_antigua_" & (i + 1) & """ value=""" & If(Nemos(nemo).Model <> VIRTUAL_ALIAS AndAlso (Nemos(nemo).FirmwareVersion Is Nothing OrElse Nemos(nemo).FirmwareVersion = "" OrElse (Nemos(nemo).FirmwareVersion.Length > 1 AndAlso Val(Nemos(nemo).FirmwareVersion.Replace(".", "")) < 720)), "inline", "none") & """ />")
+                    ' excludes "Sumas", like the one used for the first view.
+                    result_builder.AppendLine("                        <input type=""hidden"" id=""avisar_estacion_antigua_" & (i + 1) & """ value=""" & If(Nemos(nemo).Model <> VIRTUAL_ALIAS AndAlso Nemos(nemo).Model <> "Sumas" AndAlso (Nemos(nemo).FirmwareVersion Is Nothing OrElse Nemos(nemo).FirmwareVersion = "" OrElse (Nemos(nemo).FirmwareVersion.Length > 1 AndAlso Val(Nemos(nemo).FirmwareVersion.Replace(".", "")) < 720)), "inline", "none") & """ />")
                 Catch ex As Exception
                 End Try
 
