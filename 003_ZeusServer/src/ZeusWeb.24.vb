@@ -131,6 +131,7 @@ Partial Module ZeusWeb
 
                     base_datos_query = valores_devueltos.base_datos
 
+                    Try
                     If valores_devueltos.hay_resultados Then
 
                         Dim ContenidoSMS As String = ""
@@ -188,8 +189,10 @@ Partial Module ZeusWeb
                         Loop
                     End If
 
+                    Finally
                     ' The reader is closed whether or not any rows were returned.
                     Call cerrar_base_datos_sms(base_datos_query)
+                    End Try
 
                 End If
             End If
@@ -201,6 +204,7 @@ Partial Module ZeusWeb
             html_respuesta.Append("]}").Replace("," & Environment.NewLine & "]", "]")
         Catch ex As Exception
             addtoErrorlog("ERROR JsonAlarmas usuario" & LoginUsuario & ":" & ex.ToString)
+            html_respuesta.Clear().Append("{""data"":[]}")
         End Try
 
         Return html_respuesta.ToString
@@ -225,7 +229,7 @@ Partial Module ZeusWeb
 
         cookiesTryGetLoginValue(cookies, "usrzeus", LoginUsuario)
 
-        If LoginUsuario = "" Then Return "{""data"":}"
+        If LoginUsuario = "" Then Return "{""data"":[]}"
 
         ' Paging needs both length and start. When both are given, the default order becomes desc.
         If parametros_get.ContainsKey("length") And parametros_get.ContainsKey("start") Then
@@ -241,7 +245,7 @@ Partial Module ZeusWeb
         parametros_get.TryGetValue("estacion", NemoEstacionEstadisticas)
 
         ' Station names are compared here ordinally, ignoring case.
-        If NemoEstacionEstadisticas = "" OrElse Not DatosUsuarios(LoginUsuario).estaciones_a_las_que_tiene_acceso.Contains(NemoEstacionEstadisticas, StringComparer.OrdinalIgnoreCase) Then Return "{""data"":}"
+        If NemoEstacionEstadisticas = "" OrElse Not DatosUsuarios.ContainsKey(LoginUsuario) OrElse Not DatosUsuarios(LoginUsuario).estaciones_a_las_que_tiene_acceso.Contains(NemoEstacionEstadisticas, StringComparer.OrdinalIgnoreCase) Then Return "{""data"":[]}"
 
         Dim fecha_desde As Date = Nothing
         Dim fecha_hasta As Date = Nothing
