@@ -225,7 +225,7 @@ Partial Module ZeusWeb
         Return respuesta
 ' Reached only by GoTo, for a missing login or station access; the normal path returns above.
 salir:
-        respuesta = "{""data"":}"
+        respuesta = "{""data"":[]}"
         Return respuesta
     End Function
 
