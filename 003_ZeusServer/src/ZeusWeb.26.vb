@@ -110,7 +110,7 @@ Partial Module ZeusWeb
                         End Select
                         ' id_grupo_canales is assigned only on this path. For a custom view, the
                         ' Sumas model or a missing or empty "vista", it keeps its default of zero,
-                        ' and that zero is what gets passed on as CStr(id_grupo_canales) below.
+                        ' and vista_seleccionada is what gets passed on below.
                         lista_registros = ChannelGroupToChannelList(estacion, id_grupo_canales)
                         vista_seleccionada = CStr(id_grupo_canales)
                     Else
@@ -157,7 +157,7 @@ Partial Module ZeusWeb
             Else
                 ' The number of returned rows is capped at
                 ' NUM_MAX_HISTORICOS_DEVUELTOS_WEB_O_ZEUSCLIENT.
-                Return Await HistoricoToDataset_o_JSON_o_CSV(conexion_bd, estacion, fecha_desde, fecha_hasta, lista_registros, ModoRecuperacionHistorico.CSV, , , , , , CStr(id_grupo_canales), False, nivel_idioma, , , no_incluir_cabecera_csv, , NUM_MAX_HISTORICOS_DEVUELTOS_WEB_O_ZEUSCLIENT).ConfigureAwait(False)
+                Return Await HistoricoToDataset_o_JSON_o_CSV(conexion_bd, estacion, fecha_desde, fecha_hasta, lista_registros, ModoRecuperacionHistorico.CSV, , , , , , vista_seleccionada, False, nivel_idioma, , , no_incluir_cabecera_csv, , NUM_MAX_HISTORICOS_DEVUELTOS_WEB_O_ZEUSCLIENT).ConfigureAwait(False)
             End If
 
         End If
