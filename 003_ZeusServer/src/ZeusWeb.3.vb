@@ -16,7 +16,7 @@ Partial Module ZeusWeb
         Dim lang_sel As Short = LangSel
         ' The cookie holds the numeric 1-based index, not the code. Val returns 0 for text that
         ' does not start with a number.
-        If cookies.ContainsKey("lang") Then lang_sel = CType(Val(cookies("lang")), Short)
+        If cookies.ContainsKey("lang") AndAlso Round(Val(cookies("lang"))) >= Short.MinValue AndAlso Round(Val(cookies("lang"))) <= Short.MaxValue Then lang_sel = CType(Val(cookies("lang")), Short)
         If parametros_get.ContainsKey("lang") Then
             Dim i As Integer = 1
             For Each s In Idiom
