@@ -10,7 +10,7 @@ Partial Module ZeusWeb
         End If
 
         Dim url_iframe As String = Web.HttpUtility.UrlDecode(parametros_get("u"))
-        If url_iframe.Contains("report.pdf") Then
+        If url_iframe.Contains("report.pdf") AndAlso url_iframe.IndexOf("id=") >= 0 AndAlso url_iframe.IndexOf("&periodo") > url_iframe.IndexOf("id=") Then
             Dim id_urlencoded As String = Mid(url_iframe, url_iframe.IndexOf("id=") + 4, url_iframe.IndexOf("&periodo") - (url_iframe.IndexOf("id=") + 3))
             url_iframe = url_iframe.Replace(id_urlencoded, Web.HttpUtility.UrlEncode(id_urlencoded, Text.Encoding.UTF8))
         End If
