@@ -119,6 +119,7 @@ Partial Module ZeusWeb
                         objeto.m_Image = Bitmap.FromStream(stream)
                         ' m_Image and m_Image_original are built as two separate Bitmap objects
                         ' rather than one shared instance.
+                        stream.Position = 0
                         objeto.m_Image_original = Bitmap.FromStream(stream)
                         ' Tag keeps the full path string, not just the entry name.
                         objeto.Tag = tipo_objeto
