@@ -173,16 +173,17 @@ Partial Module ZeusWeb
                 valor = calcular_ultimo_valor_conocido_estacion_suma(estacion_canal, valido)
             Catch ex As Exception
                 valor = 0.0F
+                valido = False
             End Try
         Else
-            ' If either read throws, the value falls back to 0 and valido keeps its initial True
-            ' unless the validity read succeeded, so a failed read shows a plain 0 or Off with no
-            ' "!" mark.
+            ' If either read throws, the value falls back to 0 and valido is set to False, so a
+            ' failed read shows 0 or Off with a "!" mark.
             Try
                 valor = Nemos(estacion_canal).Channels_last_known_values.Value(id_canal)
                 valido = Nemos(estacion_canal).Channels_last_known_values.ValueIsValid(id_canal)
             Catch ex As Exception
                 valor = 0.0F
+                valido = False
             End Try
         End If
 
