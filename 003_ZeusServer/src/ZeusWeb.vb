@@ -300,9 +300,9 @@ Partial Module ZeusWeb
                                         End If
                                     Next
 
-                                    ' Channels 61 to 76 are listed whether or not they are in the
+                                    ' Channels 61 to 84 are listed whether or not they are in the
                                     ' database.
-                                    For i = 61 To 76
+                                    For i = 61 To 84
                                         Dim treeGroup As New List(Of String)
                                         treeGroup.Add(dataNemo)
 
