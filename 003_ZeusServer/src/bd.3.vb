@@ -109,12 +109,13 @@ Partial Module bd
     End Sub
 
     Public Sub importar_BD_MDB_SMS(path As String, ByRef contador_registros_importados As Long)
-        Dim conexion As OleDbConnection
-        Dim comando As OleDbCommand
-        Dim lector As OleDbDataReader
+        Dim conexion As OleDbConnection = Nothing
+        Dim comando As OleDbCommand = Nothing
+        Dim lector As OleDbDataReader = Nothing
         ' Creates an empty handle for the configured engine. abrir_sms replaces it with the opened
         ' one.
         Dim bd_destino As Object = nueva_variable_bd(Nothing)
+        Dim destino_abierto As Boolean = False
         Try
             ' Always reads a file named sms.mdb inside the given folder. The Jet 4.0 OLE DB
             ' provider is only available to 32-bit processes.
@@ -123,6 +124,7 @@ Partial Module bd
             comando = New OleDbCommand("SELECT * FROM SMS", conexion)
             lector = comando.ExecuteReader()
             bd_destino = abrir_sms(bd_destino, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).Result.base_datos
+            destino_abierto = True
             ' Messages dated two days or more past now are skipped and not counted.
             Dim fecha_limite As Date = Now.AddDays(2)
             Dim fecha_sms As Date
@@ -139,26 +141,37 @@ Partial Module bd
                 End If
             End While
             cerrar_base_datos_sms(bd_destino)
+            destino_abierto = False
             lector.Close()
             conexion.Close()
             conexion.Dispose()
             comando.Dispose()
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString())
+            Try
+                If destino_abierto Then cerrar_base_datos_sms(bd_destino)
+            Catch ex_cierre As Exception
+                Globales.addtoErrorlog(ex_cierre.ToString())
+            End Try
+            If lector IsNot Nothing Then lector.Close()
+            If comando IsNot Nothing Then comando.Dispose()
+            If conexion IsNot Nothing Then conexion.Dispose()
         End Try
     End Sub
 
     Public Sub importar_BD_MDB_historicos(path As String, ByRef contador_registros_importados As Long)
-        Dim conexion As OleDbConnection
-        Dim comando As OleDbCommand
-        Dim lector As OleDbDataReader
+        Dim conexion As OleDbConnection = Nothing
+        Dim comando As OleDbCommand = Nothing
+        Dim lector As OleDbDataReader = Nothing
         Dim bd_destino As Object = nueva_variable_bd(Nothing)
+        Dim destino_abierto As Boolean = False
         Try
             conexion = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & path & "\historicos.mdb")
             conexion.Open()
             comando = New OleDbCommand("SELECT * FROM Historicos", conexion)
             lector = comando.ExecuteReader()
             bd_destino = abrir_historicos(bd_destino, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "", True, "", "00:00:00", 0).Result.base_datos
+            destino_abierto = True
             While lector.Read()
                 ' ".000" sets milliseconds to zero. Unlike the SMS import, no date limit applies
                 ' here, so every row is imported.
@@ -166,12 +179,21 @@ Partial Module bd
                 contador_registros_importados += 1
             End While
             cerrar_base_datos_historicos(bd_destino)
+            destino_abierto = False
             lector.Close()
             conexion.Close()
             conexion.Dispose()
             comando.Dispose()
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString())
+            Try
+                If destino_abierto Then cerrar_base_datos_historicos(bd_destino)
+            Catch ex_cierre As Exception
+                Globales.addtoErrorlog(ex_cierre.ToString())
+            End Try
+            If lector IsNot Nothing Then lector.Close()
+            If comando IsNot Nothing Then comando.Dispose()
+            If conexion IsNot Nothing Then conexion.Dispose()
         End Try
     End Sub
 
