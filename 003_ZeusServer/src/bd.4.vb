@@ -255,8 +255,8 @@ Partial Module bd
         Dim textoAnalisis As String = texto
 
         ' 1. Eliminar comentarios SQL para que no enmascaren código malicioso
-        textoAnalisis = Regex.Replace(textoAnalisis, "/\*.*?\*/", " ", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-        textoAnalisis = Regex.Replace(textoAnalisis, "--[^\r\n]*", " ", RegexOptions.IgnoreCase)
+        textoAnalisis = Regex.Replace(textoAnalisis, "('(''|[^'])*')|/\*.*?\*/", Function(m As Match) If(m.Groups(1).Success, m.Value, " "), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        textoAnalisis = Regex.Replace(textoAnalisis, "('(''|[^'])*')|--[^\r\n]*", Function(m As Match) If(m.Groups(1).Success, m.Value, " "), RegexOptions.IgnoreCase)
 
         ' 2. Normalizar espacios
         textoAnalisis = Regex.Replace(textoAnalisis, "[\s\t\r\n]+", " ").Trim()
