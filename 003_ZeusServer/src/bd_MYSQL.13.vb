@@ -9,6 +9,7 @@ Partial Module bd_mysql
     ''' </summary>
     Public Async Function actualizar_estructura_bd_usuarios_MySQL(SQLconnect As MySqlConnection) As Task(Of bd.valores_devueltos_funcion_bd)
 
+        Dim migracion_correcta As Boolean = True
         Try
 
             'AÑADIMOS LA COLUMNA DispositivosPush para guardar id de dispositivo para push notifications
@@ -397,7 +398,7 @@ Partial Module bd_mysql
 
                     SQLcmd = New MySqlCommand
                     SQLcmd = SQLconnect.CreateCommand
-                    SQLcmd.CommandText = "update acceso_zeus set contrasena_del_usuario = @clave, AuthEncrypted2 = @clave2 where nombre_de_usuario = @usuario"
+                    SQLcmd.CommandText = "update acceso_zeus set contrasena_del_usuario = @clave, AuthEncrypted2 = @clave2 where nombre_de_usuario = @usuario and AuthEncrypted2 IS NULL"
                     SQLcmd.Parameters.AddWithValue("@clave", EncryptStringHMAC(kvp_usr_pwd.Value))
                     SQLcmd.Parameters.AddWithValue("@clave2", EncryptString(kvp_usr_pwd.Value))
                     SQLcmd.Parameters.AddWithValue("@usuario", kvp_usr_pwd.Key)
@@ -455,17 +456,18 @@ Partial Module bd_mysql
             End If
 
         Catch ex As Exception
-            ' Errors from the password migration end up here and are only logged.
+            ' Errors from the password migration end up here, are logged and reported in the result.
             Globales.addtoErrorlog(ex.ToString)
+            migracion_correcta = False
         End Try
 
-        ' The result always reports success and wraps the same connection, whatever failed above.
+        ' The result wraps the same connection and reports whether the password migration failed.
         Dim retorno_function As New bd.valores_devueltos_funcion_bd
         retorno_function.base_datos = New BaseDatos_MySQL With {
             .SQLconnect = SQLconnect
         }
         retorno_function.hay_resultados = True
-        retorno_function.acceso_bd_correcto = True
+        retorno_function.acceso_bd_correcto = migracion_correcta
         Return retorno_function
 
     End Function
