@@ -69,7 +69,7 @@ Partial Module bd_mysql
                             hay_resultados = base_datos.SQLreader.HasRows
                         Catch ex As Exception
                             hay_resultados = False
-                            ' Only a failure reading HasRows marks the access as incorrect.
+                            ' A failure reading HasRows marks the access as incorrect.
                             acceso_bd_correcto = False
                         End Try
 
@@ -103,6 +103,7 @@ Partial Module bd_mysql
                         ' Only a timeout is retried; any other reader error ends the loop with
                         ' hay_resultados False, and the caller gets no new reader.
                         consulta_terminada = Not ex.ToString.Contains("Timeout")
+                        If consulta_terminada Then acceso_bd_correcto = False Else cerrar_base_datos_MySQL(base_datos)
                     End Try
 
                 Else
@@ -136,6 +137,7 @@ Partial Module bd_mysql
                         End If
                         MostrarIncidencias = False
                         consulta_terminada = Not ex.ToString.Contains("Timeout")
+                        If Not consulta_terminada Then cerrar_base_datos_MySQL(base_datos)
                     End Try
 
                 End If
