@@ -9,18 +9,20 @@ Partial Module bd_mysql
     ''' <returns>True o False indicando si ha habido o no acceso a la base de datos</returns>
     Public Async Function fila_siguiente_bd_MySQL(ByVal base_datos As BaseDatos_MySQL) As Task(Of valores_devueltos_funcion_bd)
         Dim retorno As Boolean = False
+        Dim acceso As Boolean = True
         Try
-            ' If ReadAsync throws, retorno stays False, so a failed read looks to callers like the
-            ' end of the rows.
+            ' If ReadAsync throws, retorno stays False and acceso is set to False, so callers can
+            ' tell a failed read from the end of the rows.
             retorno = Await base_datos.SQLreader.ReadAsync.ConfigureAwait(False)
         Catch ex As Exception
             addtoErrorlog(ex.ToString)
+            acceso = False
         End Try
-        ' acceso_bd_correcto is always True here, so only the error log shows that a read failed.
+        ' acceso_bd_correcto is False when the read failed.
         Return New valores_devueltos_funcion_bd With {
             .base_datos = base_datos,
             .hay_resultados = retorno,
-            .acceso_bd_correcto = True
+            .acceso_bd_correcto = acceso
         }
     End Function
 
