@@ -41,10 +41,11 @@ Partial Module bd_mysql
             & "TBOT6 varchar(50) NOT NULL DEFAULT '', MBOT6 varchar(150) NOT NULL DEFAULT '', " _
             & "TBOT7 varchar(50) NOT NULL DEFAULT '', MBOT7 varchar(150) NOT NULL DEFAULT '', " _
             & "MapaPersonalizado TEXT, EstacionesDestacadas TEXT) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-
-
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
         End Try
@@ -58,9 +59,11 @@ Partial Module bd_mysql
 
             'tabla estacionesCliente
             SQLcommand1_SOCIO.CommandText = "CREATE TABLE estaciones_cliente(nombre_de_usuario varchar(100), estacion varchar(50), PRIMARY KEY (nombre_de_usuario, estacion)) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
         End Try
@@ -75,9 +78,11 @@ Partial Module bd_mysql
             'tabla informesCliente
             SQLcommand1_SOCIO.CommandText = "CREATE TABLE informes_cliente(nombre_de_usuario varchar(100), nombre_informe varchar(50), grupo varchar(200), email_auto varchar(200), " _
             & "cabecera varchar(200), agrupar_por_columnas tinyint(1) NOT NULL default 0, canales_informe TEXT, resolucion_id INTEGER, plantilla_id INTEGER NOT NULL default 0, color_id INTEGER, nombres_columnas_informe TEXT, PRIMARY KEY (nombre_de_usuario, nombre_informe)) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
         End Try
@@ -91,9 +96,11 @@ Partial Module bd_mysql
 
             'tabla usuariosCliente
             SQLcommand1_SOCIO.CommandText = "CREATE TABLE usuarios_cliente(nombre_de_usuario varchar(100), sub_usuario varchar(100), PRIMARY KEY (nombre_de_usuario, sub_usuario)) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
         End Try
@@ -110,9 +117,12 @@ Partial Module bd_mysql
             SQLcommand1_SOCIO = SQLconnect.CreateCommand
             'tabla dispositivos push cliente
             SQLcommand1_SOCIO.CommandText = "CREATE TABLE dispositivosPushCliente(nombre_de_usuario varchar(100), id_dispositivo varchar(" + CStr(500) + "), tipo varchar(10), Fecha datetime NOT NULL, PRIMARY KEY (nombre_de_usuario, id_dispositivo)) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-            push_conv = True
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+                push_conv = True
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
 
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
@@ -156,9 +166,12 @@ Partial Module bd_mysql
                     ' Entries are separated by "$" and each is "tipo:id", with colons inside the
                     ' id stored as "___dospuntos___". For example,
                     ' "ios:ab___dospuntos___cd$androidFCM:xy" gives {"ab:cd" → "ios", "xy" →
-                    ' "androidFCM"}. An entry without ":" or a repeated id throws here. That ends
-                    ' the whole conversion at the outer Catch, and the column is not cleared.
-                    Dim dispositivos_push_usuario As Dictionary(Of String, String) = (From kvp2 In Split(kvp.Value, "$") Select kvp2.Split(":"c)).ToDictionary(Function(kvp2) kvp2(1).Replace("___dospuntos___", ":"), Function(kvp3) kvp3(0))
+                    ' "androidFCM"}. An entry without ":" is skipped, and a repeated id keeps the
+                    ' type of its last entry.
+                    Dim dispositivos_push_usuario As New Dictionary(Of String, String)
+                    For Each partes In (From kvp2 In Split(kvp.Value, "$") Where kvp2.Contains(":") Select kvp2.Split(":"c))
+                        dispositivos_push_usuario(partes(1).Replace("___dospuntos___", ":")) = partes(0)
+                    Next
                     For Each kvp4 In dispositivos_push_usuario
                         ' Only these two types are kept. Ids must be 11 to 499 characters, so they
                         ' fit the varchar(500) column.
@@ -174,8 +187,11 @@ Partial Module bd_mysql
                                 ' whatever the current culture's time separator is.
                                 SQLcommand1_SOCIO.Parameters.AddWithValue("@fecha", DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss"))
 
-                                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-                                SQLcommand1_SOCIO.Dispose()
+                                Try
+                                    Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+                                Finally
+                                    SQLcommand1_SOCIO.Dispose()
+                                End Try
                             Catch ex As Exception
                                 ' A device already stored for the user fails on the primary key.
                                 ' These duplicates are expected and are matched by message text so
@@ -210,9 +226,11 @@ Partial Module bd_mysql
             SQLcommand1_SOCIO = SQLconnect.CreateCommand
 
             SQLcommand1_SOCIO.CommandText = "CREATE TABLE mascara_reenvio_alarmas_cliente(nombre_de_usuario varchar(100), destino varchar(100), estacion varchar(50), canales_estacion TEXT, PRIMARY KEY (nombre_de_usuario, destino, estacion)) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
         End Try
@@ -225,9 +243,11 @@ Partial Module bd_mysql
             SQLcommand1_SOCIO = SQLconnect.CreateCommand
 
             SQLcommand1_SOCIO.CommandText = "CREATE TABLE horario_reenvio_alarmas_cliente(nombre_de_usuario varchar(100), destino varchar(100), horario varchar(50), PRIMARY KEY (nombre_de_usuario, destino)) ENGINE = InnoDB;"
-            Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
-
-            SQLcommand1_SOCIO.Dispose()
+            Try
+                Await SQLcommand1_SOCIO.ExecuteNonQueryAsync().ConfigureAwait(False)
+            Finally
+                SQLcommand1_SOCIO.Dispose()
+            End Try
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
         End Try
