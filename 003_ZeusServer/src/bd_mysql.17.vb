@@ -39,12 +39,12 @@ Public Async Function add_historico_bd_MySQL(ByVal base_datos As BaseDatos_MySQL
             ' Guardar Historico
 
             consulta = "INSERT INTO Historicos (Estacion, Fecha, Motivo, Canal, Dato) VALUES (@Estacion,'" & Fecha_txt & "'," & Motivo & "," & Canal & "," & Dato.ToString("0.###", CultureInfo.InvariantCulture) & ")"
-            Dim comando = base_datos.SQLconnect.CreateCommand()
-            comando.Transaction = base_datos.transaccion
-            comando.CommandText = consulta
-            comando.Parameters.AddWithValue("@Estacion", If(Estacion, ""))
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando.Dispose()
+            Using comando = base_datos.SQLconnect.CreateCommand()
+                comando.Transaction = base_datos.transaccion
+                comando.CommandText = consulta
+                comando.Parameters.AddWithValue("@Estacion", If(Estacion, ""))
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
             fin = True
 
         Catch ex As Exception
@@ -118,13 +118,15 @@ Public Async Function add_or_modify_bloque_historico_bd_MySQL(ByVal base_datos A
             comando.CommandText = consulta_inserciones_bloques_historicos
             Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
 
-            ' Commit is attempted only when a transaction is attached, and any commit exception is
-            ' discarded.
+            ' Commit is attempted only when a transaction is attached, and a commit exception is
+            ' logged and reported as a failed access.
+            Dim commit_correcto As Boolean = True
             If comando.Transaction IsNot Nothing Then
                 Try
                     comando.Transaction.Commit()
                 Catch ex As Exception
-
+                    addtoErrorlog(ex.ToString)
+                    commit_correcto = False
                 End Try
             End If
 
@@ -133,7 +135,7 @@ Public Async Function add_or_modify_bloque_historico_bd_MySQL(ByVal base_datos A
             ' Later commands that use base_datos.transaccion run in this fresh transaction.
             base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
 
-            acceso_bd_correcto = True
+            acceso_bd_correcto = commit_correcto
             fin = True
 
         Catch ex As Exception
@@ -150,6 +152,9 @@ Public Async Function add_or_modify_bloque_historico_bd_MySQL(ByVal base_datos A
             If ex.ToString.Contains("Timeout") = False Then
                 fin = False
             Else
+                fin = True
+            End If
+            If TypeOf ex Is MySqlException AndAlso DirectCast(ex, MySqlException).IsTransient = False Then
                 fin = True
             End If
             If ex.ToString.Contains("Duplicate") Then
@@ -182,6 +187,7 @@ Public Async Function add_sms_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVa
     ' This conversion runs outside the Try, so an unparsable date throws to the caller and nothing
     ' is inserted.
     Dim Fecha As String = CDate(ParseSMS(Dato, "Fecha")).ToString("yyyy-MM-dd HH\:mm\:ss")
+    Dim acceso_bd_correcto As Boolean = True
     Dim consulta As String = ""
     Dim puedo_cerrar_base_datos As Boolean = True
     Dim fin As Boolean = False
@@ -226,6 +232,7 @@ Public Async Function add_sms_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVa
                 fin = False
             Else
                 fin = True
+                acceso_bd_correcto = False
             End If
             If ex.ToString.Contains("Duplicate") Then
                 fin = True
@@ -243,8 +250,8 @@ Public Async Function add_sms_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVa
 
     resultad_obj.base_datos = base_datos
     resultad_obj.hay_resultados = True
-    ' Always True, even when the insert ended on a timeout or duplicate.
-    resultad_obj.acceso_bd_correcto = True
+    ' False when the insert ended on a timeout; True after success or a duplicate.
+    resultad_obj.acceso_bd_correcto = acceso_bd_correcto
 
     Return resultad_obj
 
