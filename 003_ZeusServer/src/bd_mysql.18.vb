@@ -23,10 +23,11 @@ Partial Module bd_mysql
                 ' nothing to commit.
                 If Not command.Transaction Is Nothing Then
                     Try
-                        ' A failed commit is swallowed. The code still counts the batch as written
-                        ' and opens a new transaction.
+                        ' A failed commit is passed on to the outer handler, so the batch is not
+                        ' counted as written.
                         command.Transaction.Commit()
                     Catch ex As Exception
+                        Throw
                     End Try
                 End If
                 command.Dispose()
@@ -94,6 +95,7 @@ Partial Module bd_mysql
                     Try
                         command.Transaction.Commit()
                     Catch ex As Exception
+                        Throw
                     End Try
                 End If
                 command.Dispose()
@@ -153,6 +155,7 @@ Partial Module bd_mysql
                     Try
                         command.Transaction.Commit()
                     Catch ex As Exception
+                        Throw
                     End Try
                 End If
                 command.Dispose()
@@ -207,6 +210,7 @@ Partial Module bd_mysql
                     Try
                         command.Transaction.Commit()
                     Catch ex As Exception
+                        Throw
                     End Try
                 End If
                 command.Dispose()
@@ -248,6 +252,7 @@ Partial Module bd_mysql
         Dim fecha_Str As String = fecha.ToString("yyyy-MM-dd HH\:mm\:ss")
         Dim consulta_sql As String = ""
         Dim primer_intento As Boolean = True
+        Dim acceso_bd_correcto As Boolean = False
         Dim continuar_intentos As Boolean
         Dim command As MySqlCommand
 
@@ -266,6 +271,7 @@ Partial Module bd_mysql
 
                 Await command.ExecuteNonQueryAsync.ConfigureAwait(False)
                 command.Dispose()
+                acceso_bd_correcto = True
                 continuar_intentos = True
             Catch ex As Exception
 
@@ -291,7 +297,7 @@ Partial Module bd_mysql
         Return New valores_devueltos_funcion_bd With {
             .base_datos = base_datos,
             .hay_resultados = True,
-            .acceso_bd_correcto = True}
+            .acceso_bd_correcto = acceso_bd_correcto}
 
     End Function
 
