@@ -46,7 +46,7 @@ Partial Module bd_mysql
                                                        "grafica_color" & _
                                                        ") " & _
                                                        "VALUES " & _
-                                                       "('" & If(estacion, "").Replace("'", "''") & "'" & "," & _
+                                                       "('" & escapar_literal_cadena_bd_MySQL(estacion) & "'" & "," & _
                                                        CStr(id_canal) & "," & _
                                                        "'" & escapar_literal_cadena_bd_MySQL(Left(If(nombre_canal, ""), 30)) & "'" & "," & _
                                                        "'" & escapar_literal_cadena_bd_MySQL(tipo_canal) & "'" & "," & _
@@ -108,7 +108,7 @@ Partial Module bd_mysql
 
         stringbuilder_consultas.Append("update estaciones set " & _
                                            "" & str_nombre_columna & " = " & str_nombre_valor & " " & _
-                                           "where nombre = '" & If(estacion, "").Replace("'", "''") & "';")
+                                           "where nombre = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -150,7 +150,7 @@ Partial Module bd_mysql
                                                                                   ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from estaciones " & _
-                                   "where nombre = '" & If(estacion, "").Replace("'", "''") & "';")
+                                   "where nombre = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -216,9 +216,9 @@ Partial Module bd_mysql
                                                    "ZeusID" & _
                                                    ") " & _
                                                    "VALUES " & _
-                                                   "('" + If(nombre_usuario, "").Replace("'", "''") + "'," + _
-                                                    "'" + If(AuthEncrypted, "").Replace("'", "''") + "'," + _
-                                                    "'" + If(AuthEncrypted2, "").Replace("'", "''") + "'," + _
+                                                   "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "'," + _
+                                                    "'" + escapar_literal_cadena_bd_MySQL(AuthEncrypted) + "'," + _
+                                                    "'" + escapar_literal_cadena_bd_MySQL(AuthEncrypted2) + "'," + _
                                                            "'" + escapar_literal_cadena_bd_MySQL(ZeusID) + "'" + _
                                                    ");")
 
@@ -260,7 +260,7 @@ Partial Module bd_mysql
                                                    "VALUES " & _
                                                    "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
                                                           escapar_literal_cadena_bd_MySQL(destino_reenvio) + "','" + _
-                                                          If(horario_reenvio, "").Replace("'", "''") + "'" + _
+                                                          escapar_literal_cadena_bd_MySQL(horario_reenvio) + "'" + _
                                                    ");")
 
     End Sub
@@ -294,9 +294,9 @@ Partial Module bd_mysql
                                            "Fecha" & _
                                            ") " & _
                                            "VALUES " & _
-                                           "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
+                                           "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "','" + _
                                                   escapar_literal_cadena_bd_MySQL(Left(If(id_dispositivo, ""), 500)) + "','" + _
-                                                  If(tipo, "").Replace("'", "''") + "','" + _
+                                                  escapar_literal_cadena_bd_MySQL(tipo) + "','" + _
                                                   DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") + "'" + _
                                            ");")
 
@@ -318,7 +318,7 @@ Partial Module bd_mysql
                                                                                                   ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from dispositivosPushCliente " & _
-                                           "where nombre_de_usuario = '" + If(nombre_usuario, "").Replace("'", "''") + "' AND id_dispositivo = '" + If(id_dispositivo, "").Replace("'", "''") + "'" + _
+                                           "where nombre_de_usuario = '" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "' AND id_dispositivo = '" + escapar_literal_cadena_bd_MySQL(id_dispositivo) + "'" + _
                                            ";")
 
     End Sub
@@ -351,11 +351,11 @@ Partial Module bd_mysql
                                            "plantilla_id" & _
                                            ") " & _
                                            "VALUES " & _
-                                           "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
-                                                  If(nombre_informe, "").Replace("'", "''") + "','" + _
+                                           "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "','" + _
+                                                  escapar_literal_cadena_bd_MySQL(nombre_informe) + "','" + _
                                                   If(grupo, "").Replace("'", "''").Replace("\", "\\") + "','" + _
-                                                  If(email_auto, "").Replace("'", "''") + "','" + _
-                                                  If(cabecera, "").Replace("'", "''") + "'," + _
+                                                  escapar_literal_cadena_bd_MySQL(email_auto) + "','" + _
+                                                  escapar_literal_cadena_bd_MySQL(cabecera) + "'," + _
                                                   If(agrupar_por_columnas, "1", "0") + ",'" + _
                                                   escapar_literal_cadena_bd_MySQL(String.Join(";", canales_informe.ToArray)) + "', " + _
                                                   CStr(id_resolucion_informe) + ", " + _
@@ -376,8 +376,8 @@ Partial Module bd_mysql
                                            "sub_usuario" & _
                                            ") " & _
                                            "VALUES " & _
-                                           "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
-                                                  If(subusuario, "").Replace("'", "''") + "'" + _
+                                           "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "','" + _
+                                                  escapar_literal_cadena_bd_MySQL(subusuario) + "'" + _
                                            ");")
 
     End Sub
