@@ -49,6 +49,7 @@ Partial Module bd_mysql
 
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
@@ -98,6 +99,7 @@ Partial Module bd_mysql
 
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
@@ -151,6 +153,7 @@ Partial Module bd_mysql
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
@@ -166,6 +169,7 @@ Partial Module bd_mysql
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
@@ -181,6 +185,7 @@ Partial Module bd_mysql
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
@@ -196,6 +201,7 @@ Partial Module bd_mysql
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
@@ -211,6 +217,7 @@ Partial Module bd_mysql
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLconnect.Dispose()
             Return False
         End Try
 
