@@ -195,13 +195,13 @@ Partial Module bd_mysql
 
     Public Sub escribir_cadena_consulta_marcar_como_cerrada_todas_alarmas_canal_restaurado_en_stringbuilder_bd_MySQL(ByVal estacion As String, ByVal canal As Integer, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = " & "'" & Now.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", cerrada_por = '$$_ZEUS__$$' where Estacion = '" & If(estacion, "").Replace("'", "''") & "' and Canal = " & canal & " and cerrada_por = '';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", cerrada_por = '$$_ZEUS__$$' where Estacion = '" & If(estacion, "").Replace("'", "''") & "' and Canal = " & canal & " and cerrada_por = '';")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_marcar_como_reconocida_todas_alarmas_canal_restaurado_en_stringbuilder_bd_MySQL(ByVal estacion As String, ByVal canal As Integer, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = " & "'" & Now.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", reconocida_por = '$$_ZEUS__$$' where Estacion = '" & If(estacion, "").Replace("'", "''") & "' and Canal = " & canal & " and reconocida_por = '';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", reconocida_por = '$$_ZEUS__$$' where Estacion = '" & If(estacion, "").Replace("'", "''") & "' and Canal = " & canal & " and reconocida_por = '';")
 
     End Sub
 #End Region
