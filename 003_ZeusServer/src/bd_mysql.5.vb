@@ -69,7 +69,7 @@ Partial Module bd_mysql
                             consulta_MySQL &= " Fecha BETWEEN @fechahora1 AND @fechahora2"
                             ' LIMIT sits inside each parenthesised subselect, so it applies per
                             ' station, not to the whole result.
-                            If limite_registros > 0 Then consulta_MySQL &= " LIMIT " & limite_registros
+                            If limite_registros > 0 Then consulta_MySQL &= " ORDER BY Fecha " & orden & " LIMIT " & limite_registros
                             consulta_MySQL &= ")"
                             consulta_MySQL &= " UNION ALL "
                         Next
@@ -100,7 +100,7 @@ Partial Module bd_mysql
                         consulta_MySQL = "(SELECT Estacion, Fecha, Motivo, Canal, Dato FROM Historicos where"
                         consulta_MySQL &= " Estacion = @estacion AND"
                         consulta_MySQL &= " Fecha BETWEEN @fechahora1 AND @fechahora2"
-                        If limite_registros > 0 Then consulta_MySQL &= " LIMIT " & limite_registros
+                        If limite_registros > 0 Then consulta_MySQL &= " ORDER BY Fecha " & orden & " LIMIT " & limite_registros
                         consulta_MySQL &= ")"
                     End If
                     ' The subselects are parenthesised, so this ORDER BY applies to the whole
@@ -193,6 +193,8 @@ Partial Module bd_mysql
                         primer_intento = False
                         ' Only errors whose text contains "Timeout" lead to another attempt.
                         solo_una_iteracion = If(ex.ToString.Contains("Timeout") = True, False, True)
+                        If solo_una_iteracion = True Then continuar = False
+                        cerrar_base_datos_MySQL(base_datos)
 
                         If hacer_reintentos = False Then
                             solo_una_iteracion = True
@@ -227,6 +229,7 @@ Partial Module bd_mysql
                         End If
                         primer_intento = False
                         solo_una_iteracion = If(ex.ToString.Contains("Timeout") = True, False, True)
+                        If solo_una_iteracion = False AndAlso hacer_reintentos = True Then cerrar_base_datos_MySQL(base_datos)
                         If hacer_reintentos = False Then
                             solo_una_iteracion = True
                             continuar = False
@@ -268,7 +271,8 @@ Partial Module bd_mysql
         valores.base_datos = base_datos
         valores.hay_resultados = hay_resultados
 
-        ' False only when an attempt failed with retries off, or when checking HasRows threw.
+        ' False when an attempt failed with retries off, when a read failed with an error that is
+        ' not retried, or when checking HasRows threw.
         valores.acceso_bd_correcto = continuar
 
         Return valores
