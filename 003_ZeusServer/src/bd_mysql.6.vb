@@ -145,11 +145,17 @@ Partial Module bd_mysql
                         primera_pasada = False
                         'Si el error es distinto de tiemout (un Time Out puede no ser incidencia porque por ejemplo una consulta puede durar más de 1 minuto)
                         sal_bucle_while = ex.ToString.Contains("Timeout") = False
+                        If sal_bucle_while = True Then
+                            ejecutar_consulta = False
+                        End If
 
                         'si no hay reintentos siempre salgo
                         If hacer_reintentos = False Then
                             sal_bucle_while = True
                             ejecutar_consulta = False
+                        End If
+                        If sal_bucle_while = False Then
+                            cerrar_base_datos_MySQL(base_datos)
                         End If
                     End Try
                 Else
@@ -233,8 +239,8 @@ Partial Module bd_mysql
                 End If
             End Try
         End While
-        ' acceso_bd_correcto is False only when retries are disabled and an attempt failed, or
-        ' when HasRows could not be read.
+        ' acceso_bd_correcto is False when an attempt failed with retries disabled, when the read
+        ' failed with an error that is not retried, or when HasRows could not be read.
         Return New bd.valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = hay_resultados, .acceso_bd_correcto = ejecutar_consulta}
     End Function
 
