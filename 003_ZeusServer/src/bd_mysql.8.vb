@@ -110,6 +110,10 @@ Partial Module bd_mysql
                             ' Only errors whose text contains "Timeout" are retried; any other
                             ' error ends the loop.
                             cerrar_consulta = Not ex.ToString.Contains("Timeout")
+                            If cerrar_consulta Then
+                                acceso_bd_correcto = False
+                            End If
+                            cerrar_base_datos_MySQL(base_datos)
                         End Try
                     Else
                         Try
