@@ -22,6 +22,7 @@ Partial Module bd_mysql
             Try
                 base_datos.transaccion.Commit()
             Catch ex As Exception
+                addtoErrorlog(ex.ToString)
             End Try
         End If
 
@@ -285,7 +286,7 @@ Partial Module bd_mysql
         sql = sql & RunStop & "," & soporta_reles_v2 & "," & soporta_microplc_v2 & ",'" & texto_literal_sql_mysql(datos_estacion.Reference1) & "','" & texto_literal_sql_mysql(datos_estacion.Reference2) & "','" & texto_literal_sql_mysql(datos_estacion.Reference3) & "','" & texto_literal_sql_mysql(datos_estacion.Reference4) & "','" & texto_literal_sql_mysql(datos_estacion.Reference5) & "','" & texto_literal_sql_mysql(datos_estacion.Reference6) & "','" & texto_literal_sql_mysql(datos_estacion.Reference7) & "','" & texto_literal_sql_mysql(datos_estacion.Reference8) & "','" & texto_literal_sql_mysql(datos_estacion.FirmwareVersion) & "','" & texto_literal_sql_mysql(datos_estacion.ExternalURL) & "'," & datos_estacion.ExternalURLWidth & "," & datos_estacion.ExternalURLHeight & "," & datos_estacion.RSSI & "," & datos_estacion.minutes_without_connection_alarm & ",'" & DateOfLastSentWithoutConnectionAlarm & "','" & _
              texto_literal_sql_mysql(datos_estacion.emails_without_connection_alarm) & "'," & datos_estacion.minutes_resend_without_connection_alarm & ",'" & fecha_configuration & "','" & texto_literal_sql_mysql(Left(datos_estacion.Remarks, 4000)) & "'" & ",'" & texto_literal_sql_mysql(datos_estacion.GEO_LAT) & "','" & texto_literal_sql_mysql(datos_estacion.GEO_LNG) & "','" & texto_literal_sql_mysql(String.Join(";", If(datos_estacion.Views.ContainsKey("ZEUSDEFVIEW"), datos_estacion.Views("ZEUSDEFVIEW"), New List(Of String)).ToArray)) & "','" & texto_literal_sql_mysql(String.Join(";", datos_estacion.Sumas).TrimEnd(";"c)) & "','" & texto_literal_sql_mysql(datos_estacion.Sinoptic_configuration.Sinoptic) & "'," & ReportsMinimumOfAdds & "," & datos_estacion.Week & ",'" & _
              DownLoadTime & "','" & fecha_last_historian_downloaded & "','" & fecha_last_known_channels_values & "'," & datos_estacion.Channels_last_known_values.Battery.ToString("0.###", System.Globalization.CultureInfo.InvariantCulture) & _
-             "," & datos_estacion.NivelAlarmaBateria.ToString("0.###", System.Globalization.CultureInfo.InvariantCulture) & ",1," & RPAuto & "," & RPAuto_raw_mode & ",'" & texto_literal_sql_mysql(datos_estacion.RPAuto_header_string) & "'," & _
+             "," & datos_estacion.NivelAlarmaBateria.ToString("0.###", System.Globalization.CultureInfo.InvariantCulture) & "," & If(datos_estacion.AvisarNivelAlarmaBateriaBajo, 1, 0) & "," & RPAuto & "," & RPAuto_raw_mode & ",'" & texto_literal_sql_mysql(datos_estacion.RPAuto_header_string) & "'," & _
              RPAuto_emails_enabled & ",'" & texto_literal_sql_mysql(datos_estacion.RPAuto_emails) & _
              "','" & texto_literal_sql_mysql(datos_estacion.RPAuto_email_days) & "','" & texto_literal_sql_mysql(datos_estacion.AutoExportIndustrialSQLServer) & "','" & texto_literal_sql_mysql(datos_estacion.AutoExportIDAE) & "'," & permitir_comparticion_variables_con_otros_dispositivos & ",'" & texto_literal_sql_mysql(datos_estacion.pass_comparticion_variables_con_otros_dispositivos) & "'," & ocultar_en_zeusweb & ");"
 
