@@ -79,6 +79,7 @@ Partial Module bd_sqlite
                         If rwl_Estaciones_SQLite.IsReadLockHeld Then
                             rwl_Estaciones_SQLite.ExitReadLock()
                         End If
+                        cerrar_base_datos_estaciones_SQLite(base_datos)
                         salir_bucle = False
                     End Try
                 Else
@@ -112,6 +113,7 @@ Partial Module bd_sqlite
                         If rwl_Estaciones_SQLite.IsWriteLockHeld Then
                             rwl_Estaciones_SQLite.ExitWriteLock()
                         End If
+                        cerrar_base_datos_estaciones_SQLite(base_datos)
                         salir_bucle = False
 
                     End Try
