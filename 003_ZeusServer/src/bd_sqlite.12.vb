@@ -38,9 +38,10 @@ Partial Module bd_sqlite
             ' DEFAULT '' is removed from a NOT NULL column, the add fails on every run, and the
             ' empty Catch hides it. Existing rows get the default value when the column is added.
             Await sqliteCmd.ExecuteNonQueryAsync().ConfigureAwait(False)
-            sqliteCmd.Dispose()
         Catch ex As Exception
 
+        Finally
+            sqliteCmd.Dispose()
         End Try
 
         '18/12/2019: Eliminamos los nulls que puedan haber en la columna de serie de la tabla estaciones (si existe la columna)
