@@ -87,11 +87,12 @@ Partial Module bd_sqlite
 
             Dim SQLcomm_readDispositivosPush As SQLite.SQLiteCommand
             SQLcomm_readDispositivosPush = SQLconn.CreateCommand()
+            Dim SQLreader_readDispositivosPush As SQLite.SQLiteDataReader = Nothing
+            Try
             ' Timeout in seconds (five minutes) for the full scan of acceso_zeus.
             SQLcomm_readDispositivosPush.CommandTimeout = 300
             SQLcomm_readDispositivosPush.CommandText = "SELECT nombre_de_usuario, DispositivosPush from acceso_zeus"
 
-            Dim SQLreader_readDispositivosPush As SQLite.SQLiteDataReader
             SQLreader_readDispositivosPush = Await SQLcomm_readDispositivosPush.ExecuteReaderAsync().ConfigureAwait(False)
             Dim dic_codigosReenvio_todos_clientes As New Dictionary(Of String, String)
             Dim cadena_codigos_actual As String
@@ -128,9 +129,9 @@ Partial Module bd_sqlite
                 ' Entries are separated by "$" and each has the form tipo:id, with ':' inside an
                 ' id written as "___dospuntos___". The result maps id to tipo. Example:
                 ' "ios:ab___dospuntos___cd$androidFCM:xyz" gives {"ab:cd" -> "ios", "xyz" ->
-                ' "androidFCM"}. Each entry needs a ':' and each id must appear once per user,
-                ' otherwise ToDictionary throws here outside any Try.
-                Dim dic_codigos_parseado As Dictionary(Of String, String) = Split(kvpUser.Value, "$").Select(Function(kvp As String) kvp.Split(":")).ToDictionary(Function(kvp As String()) kvp(1).Replace("___dospuntos___", ":"), Function(kvp As String()) kvp(0))
+                ' "androidFCM"}. Entries without a ':' are skipped, and a repeated id keeps the
+                ' tipo of its first entry.
+                Dim dic_codigos_parseado As Dictionary(Of String, String) = Split(kvpUser.Value, "$").Select(Function(kvp As String) kvp.Split(":")).Where(Function(kvp As String()) kvp.Length > 1).GroupBy(Function(kvp As String()) kvp(1).Replace("___dospuntos___", ":")).ToDictionary(Function(g) g.Key, Function(g) g.First()(0))
 
                 For Each kvpDevice As KeyValuePair(Of String, String) In dic_codigos_parseado
                     ' Only the types androidFCM and ios with an id of 11 to 499 characters are
@@ -167,6 +168,12 @@ Partial Module bd_sqlite
             SQLcomm.CommandText = "update acceso_zeus set DispositivosPush = ''"
             Await SQLcomm.ExecuteNonQueryAsync().ConfigureAwait(False)
             SQLcomm.Dispose()
+            Catch ex
+                addtoErrorlog(ex.ToString)
+            Finally
+                If SQLreader_readDispositivosPush IsNot Nothing Then SQLreader_readDispositivosPush.Dispose()
+                SQLcomm_readDispositivosPush.Dispose()
+            End Try
         End If
 
         SQLcomm = SQLconn.CreateCommand()
