@@ -77,7 +77,7 @@ Partial Module bd_sqlite
 
     Public Async Function crear_bd_historicos_SQLite() As Task(Of Boolean)
 
-        Dim Conexion_SQLite As SQLiteConnection
+        Dim Conexion_SQLite As SQLiteConnection = Nothing
         Dim cmd_SQLite_v2 As SQLiteCommand
 
         Try
@@ -109,6 +109,10 @@ Partial Module bd_sqlite
 
             Globales.addtoErrorlog(ex.ToString())
 
+        Finally
+
+            If Conexion_SQLite IsNot Nothing Then Conexion_SQLite.Dispose()
+
         End Try
 
         ' Returns True even when creation failed, so callers cannot tell the outcome from this
@@ -120,7 +124,7 @@ Partial Module bd_sqlite
 
     Public Async Function crear_bd_sms_SQLite() As Task(Of Boolean)
 
-        Dim Conexion_SQLite As SQLiteConnection
+        Dim Conexion_SQLite As SQLiteConnection = Nothing
         Dim cmd_SQLite_v2 As SQLiteCommand
 
         Try
@@ -151,6 +155,10 @@ Partial Module bd_sqlite
         Catch ex As Exception
 
             Globales.addtoErrorlog(ex.ToString())
+
+        Finally
+
+            If Conexion_SQLite IsNot Nothing Then Conexion_SQLite.Dispose()
 
         End Try
 
