@@ -7,7 +7,7 @@ Partial Module bd_sqlite
         Try
 
             'Creamos la base de datos y creamos las tablas.
-            Dim BDsql3Connection As New SQLiteConnection
+            Using BDsql3Connection As New SQLiteConnection
 
             ' Opening creates the file if missing.
             BDsql3Connection.ConnectionString = "Data Source=" & BDPath_SQLite & "\estadisticas.db3" & ";"
@@ -32,6 +32,7 @@ Partial Module bd_sqlite
 
             BDsqlite3Command.Dispose()
             BDsql3Connection.Close()
+            End Using
 
         Catch ex As Exception
             addtoErrorlog(ex.ToString)
