@@ -12,7 +12,7 @@ Partial Module bd_sqlite
 
         Try
 
-            Dim miConexion As SQLiteConnection = New SQLiteConnection
+            Using miConexion As SQLiteConnection = New SQLiteConnection
             ' BDPath_SQLite is taken as a folder, and the file name is appended after a backslash.
             ' Every block below opens this same file.
             miConexion.ConnectionString = "Data Source=" + BDPath_SQLite + "\estaciones.db3;"
@@ -23,7 +23,7 @@ Partial Module bd_sqlite
 
 
             'Tabla de estaciones
-            Dim miComando2 As SQLiteCommand = miConexion.CreateCommand
+            Using miComando2 As SQLiteCommand = miConexion.CreateCommand
             ' The nombre column is the key, so a second station with the same name is rejected.
             ' Columns declared NOT NULL DEFAULT '' or default 0 never read back as null, even when
             ' an insert leaves them out.
@@ -82,7 +82,9 @@ Partial Module bd_sqlite
             ' and none of the channel, tag, view, command, relay or hcfx tables are created.
             Await miComando2.ExecuteNonQueryAsync().ConfigureAwait(False)
             miComando2.Dispose()
+            End Using
             miConexion.Close()
+            End Using
 
             'Tabla de canales
             Dim miConexion2 As SQLiteConnection = New SQLiteConnection
@@ -112,6 +114,7 @@ Partial Module bd_sqlite
                                                                         "PRIMARY KEY (estacion, id_canal));"
             Await miComando4.ExecuteNonQueryAsync().ConfigureAwait(False)
 
+            miComando4.Dispose()
             miComando4 = miConexion2.CreateCommand
             ' The index name must be unique in the file. Reusing IndiceCanales for another index
             ' makes that CREATE fail.
@@ -137,6 +140,7 @@ Partial Module bd_sqlite
                                                                                     "PRIMARY KEY (estacion, nombre_tag));"
             Await miComando5.ExecuteNonQueryAsync().ConfigureAwait(False)
 
+            miComando5.Dispose()
             miComando5 = miConexion3.CreateCommand
             miComando5.CommandText = "CREATE INDEX IndiceTags ON tags_sinopticos_estaciones (estacion, nombre_tag);"
             Await miComando5.ExecuteNonQueryAsync().ConfigureAwait(False)
@@ -159,6 +163,7 @@ Partial Module bd_sqlite
                                                                                     "PRIMARY KEY (estacion, nombre_vista));"
             Await miComando6.ExecuteNonQueryAsync().ConfigureAwait(False)
 
+            miComando6.Dispose()
             miComando6 = miConexion4.CreateCommand
             miComando6.CommandText = "CREATE INDEX IndiceVistas ON vistas_canales_estaciones (estacion, nombre_vista);"
             Await miComando6.ExecuteNonQueryAsync().ConfigureAwait(False)
@@ -206,6 +211,7 @@ Partial Module bd_sqlite
                                                                         "PRIMARY KEY (estacion, rele, intervalo));"
             Await miComando8.ExecuteNonQueryAsync().ConfigureAwait(False)
 
+            miComando8.Dispose()
             miComando8 = miConexion6.CreateCommand
             ' This index covers estacion alone, which is the leading column of the key, so it
             ' serves lookups of all relays of one station.
