@@ -10,7 +10,7 @@ Partial Module bd_sqlite
     Public Async Function crear_bd_usuarios_SQLite() As Task(Of Boolean)
         Try
 
-            Dim conn As New SQLiteConnection()
+            Using conn As New SQLiteConnection()
             Dim command As SQLiteCommand
 
             ' Opening the connection creates usuarios.db3 under BDPath_SQLite if it is not there
@@ -20,6 +20,7 @@ Partial Module bd_sqlite
 
             'Creamos la tabla de acceso al sistema
             command = conn.CreateCommand()
+            Using command
             ' New accounts get most permission flags set to 1. SuperUserEn, AdminUsersEn and
             ' RequiresPassVerificationForAdministration start at 0, and MapsPercentVisible starts
             ' at 76.
@@ -27,8 +28,10 @@ Partial Module bd_sqlite
                 "CREATE TABLE acceso_zeus(id INTEGER PRIMARY KEY AUTOINCREMENT, nombre_de_usuario TEXT, ZeusID TEXT, AuthEncrypted TEXT, AuthEncrypted2 TEXT, email TEXT, NombrePersonal TEXT, Apellidos TEXT, ReenvioAlarmas TEXT NOT NULL DEFAULT '', DispositivosPush TEXT NOT NULL DEFAULT '', limite_dias_visualizacion_alarmas INTEGER NOT NULL default 0, Idioma INTEGER NOT NULL default 0, AlarmBeep INTEGER NOT NULL default 1, HistorEn INTEGER NOT NULL default 1, GraphEn INTEGER NOT NULL default 1, ModifyGraphs INTEGER NOT NULL default 1, RealTEn INTEGER NOT NULL default 1, SendSMSEn INTEGER NOT NULL default 1, ResendAlarmsEn INTEGER NOT NULL default 1, ReportsEn INTEGER NOT NULL default 1, DataCallEn INTEGER NOT NULL default 1, SuperUserEn INTEGER NOT NULL default 0, AdminStationsEn INTEGER NOT NULL default 1, EditStationsInfoEn INTEGER NOT NULL default 1, EditAlarmsEn INTEGER NOT NULL default 1, RequiresPassVerificationForAdministration INTEGER NOT NULL default 0, SynopticsOnDashboard INTEGER NOT NULL default 0, MapAsStartScreenApp INTEGER NOT NULL default 0, AdminUsersEn INTEGER NOT NULL default 0, MapsPercentVisible INTEGER NOT NULL default 76, MapType INTEGER NOT NULL default 0, TBOT0 TEXT NOT NULL DEFAULT '', MBOT0 TEXT NOT NULL DEFAULT '', TBOT1 TEXT NOT NULL DEFAULT '', MBOT1 TEXT NOT NULL DEFAULT '', TBOT2 TEXT NOT NULL DEFAULT '', MBOT2 TEXT NOT NULL DEFAULT '', TBOT3 TEXT NOT NULL DEFAULT '', MBOT3 TEXT NOT NULL DEFAULT '', TBOT4 TEXT NOT NULL DEFAULT '', MBOT4 TEXT NOT NULL DEFAULT '', TBOT5 TEXT NOT NULL DEFAULT '', MBOT5 TEXT NOT NULL DEFAULT '', TBOT6 TEXT NOT NULL DEFAULT '', MBOT6 TEXT NOT NULL DEFAULT '', TBOT7 TEXT NOT NULL DEFAULT '', MBOT7 TEXT NOT NULL DEFAULT '', MapaPersonalizado TEXT NOT NULL DEFAULT '', EstacionesDestacadas TEXT NOT NULL DEFAULT '');"
             Await command.ExecuteNonQueryAsync().ConfigureAwait(False)
             command.Dispose()
+            End Using
 
             conn.Close()
+            End Using
 
             Dim conn2 As New SQLiteConnection()
             conn2.ConnectionString = "Data Source=" & BDPath_SQLite & "\usuarios.db3;"
