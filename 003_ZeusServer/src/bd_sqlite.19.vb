@@ -27,6 +27,14 @@ Partial Module bd_sqlite
                     Try
                         SQLcommand.Transaction.Commit()
                     Catch ex_t As Exception
+                        ' The batch is rolled back and a new transaction begun, so the retry
+                        ' runs it once and does not add its rows twice.
+                        Try
+                            SQLcommand.Transaction.Rollback()
+                        Catch
+                        End Try
+                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        Throw
                     End Try
                 End If
 
@@ -217,6 +225,14 @@ Partial Module bd_sqlite
                     Try
                         SQLcommand.Transaction.Commit()
                     Catch ex_t As Exception
+                        ' The batch is rolled back and a new transaction begun, so the retry
+                        ' runs it once and does not add its rows twice.
+                        Try
+                            SQLcommand.Transaction.Rollback()
+                        Catch
+                        End Try
+                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        Throw
                     End Try
                 End If
 
