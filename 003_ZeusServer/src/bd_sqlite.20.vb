@@ -15,7 +15,7 @@ Partial Module bd_sqlite
 
 
         While Not error_constraint_failed
-            Dim transaccion_commandsql As SQLiteCommand
+            Dim transaccion_commandsql As SQLiteCommand = Nothing
 
             Try
 
@@ -36,13 +36,21 @@ Partial Module bd_sqlite
                 Await transaccion_commandsql.ExecuteNonQueryAsync().ConfigureAwait(False)
 
 
-                ' A failed commit is swallowed and the batch still counts as done. A new
-                ' transaction is then always begun, so later commands using base_datos.transaccion
+                ' A failed commit is passed on to the error handling below. After a successful
+                ' commit a new transaction is begun, so later commands using base_datos.transaccion
                 ' have one open.
                 If transaccion_commandsql.Transaction IsNot Nothing Then
                     Try
                         transaccion_commandsql.Transaction.Commit()
                     Catch ex As Exception
+                        ' The batch is rolled back and a new transaction begun, so the retry
+                        ' runs it once and does not add its rows twice.
+                        Try
+                            transaccion_commandsql.Transaction.Rollback()
+                        Catch
+                        End Try
+                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        Throw
                     End Try
 
                 End If
@@ -57,6 +65,7 @@ Partial Module bd_sqlite
 
             Catch excepcion As Exception
 
+                If transaccion_commandsql IsNot Nothing Then transaccion_commandsql.Dispose()
 
                 If debug_alarmas = "1" Or debug_alarmas = "2" Then
                     addToRequestlog(" -- debug add_batch_alarmas_bd_SQLite excepcion: " & excepcion.ToString)
@@ -122,6 +131,14 @@ Partial Module bd_sqlite
                     Try
                         transaccion_commandsql.Transaction.Commit()
                     Catch ex As Exception
+                        ' The batch is rolled back and a new transaction begun, so the retry
+                        ' runs it once and does not add its rows twice.
+                        Try
+                            transaccion_commandsql.Transaction.Rollback()
+                        Catch
+                        End Try
+                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        Throw
                     End Try
 
                 End If
@@ -190,6 +207,14 @@ Partial Module bd_sqlite
                     Try
                         transaccion_commandsql.Transaction.Commit()
                     Catch ex As Exception
+                        ' The batch is rolled back and a new transaction begun, so the retry
+                        ' runs it once and does not add its rows twice.
+                        Try
+                            transaccion_commandsql.Transaction.Rollback()
+                        Catch
+                        End Try
+                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        Throw
                     End Try
 
                 End If
@@ -261,7 +286,7 @@ Partial Module bd_sqlite
                 consulta_sql = "INSERT INTO sms_desconocidos (texto_sms, fecha, numero_telefono) VALUES ('" & If(texto_sms, "").Replace("'", "''") & "','" & fecha_string & "','" & If(numero_telefono, "").Replace("'", "''") & "')"
 
 
-                Dim transaccion_commandsql = base_datos.SQLconnect.CreateCommand
+                Using transaccion_commandsql = base_datos.SQLconnect.CreateCommand
                 transaccion_commandsql.CommandTimeout = 300
                 transaccion_commandsql.Transaction = base_datos.transaccion
 
@@ -270,6 +295,7 @@ Partial Module bd_sqlite
 
                 Await transaccion_commandsql.ExecuteNonQueryAsync().ConfigureAwait(False)
                 transaccion_commandsql.Dispose()
+                End Using
                 otro_error = True
 
             Catch excepcion As Exception
