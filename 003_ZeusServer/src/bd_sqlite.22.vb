@@ -26,6 +26,7 @@ Partial Module bd_sqlite
             com_SQLite.Dispose()
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString)
+            SQLite_conexion.Dispose()
             Return False
         End Try
         comunicaciones_con_ui.logMantenimiento.Enqueue(Lang.Translate("Renombrado de historicos terminado", -1))
@@ -59,6 +60,7 @@ Partial Module bd_sqlite
             com_SQLite.Dispose()
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString)
+            SQLite_conexion.Dispose()
             Return False
         End Try
         comunicaciones_con_ui.logMantenimiento.Enqueue(Lang.Translate("Renombrado de alarmas terminado", -1))
