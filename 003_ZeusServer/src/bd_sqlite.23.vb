@@ -74,6 +74,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            sql_cmd.Dispose()
+            sqlite_conn.Dispose()
             Return False
         End Try
 
@@ -91,6 +93,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            sql_cmd.Dispose()
+            sqlite_conn.Dispose()
             Return False
         End Try
         sql_cmd = sqlite_conn.CreateCommand()
@@ -105,6 +109,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            sql_cmd.Dispose()
+            sqlite_conn.Dispose()
             Return False
         End Try
         sql_cmd = sqlite_conn.CreateCommand()
@@ -117,6 +123,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            sql_cmd.Dispose()
+            sqlite_conn.Dispose()
             Return False
         End Try
 
