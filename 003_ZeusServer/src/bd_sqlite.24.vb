@@ -63,6 +63,7 @@ Partial Module bd_sqlite
             _comm.Dispose()
         Catch ex As Exception
             logMantenimiento.Enqueue(ex.ToString)
+            _conn.Dispose()
             Return False
         End Try
         logMantenimiento.Enqueue(Lang.Translate("Compactacion terminada", -1))
@@ -82,6 +83,7 @@ Partial Module bd_sqlite
             _comm.Dispose()
         Catch ex As Exception
             logMantenimiento.Enqueue(ex.ToString)
+            _conn.Dispose()
             Return False
         End Try
 
@@ -95,6 +97,7 @@ Partial Module bd_sqlite
             _comm.Dispose()
         Catch ex As Exception
             logMantenimiento.Enqueue(ex.ToString)
+            _conn.Dispose()
             Return False
         End Try
 
@@ -155,6 +158,7 @@ Partial Module bd_sqlite
             _comm.Dispose()
         Catch ex As Exception
             logMantenimiento.Enqueue(ex.ToString)
+            _conn.Dispose()
             Return False
         End Try
         logMantenimiento.Enqueue(Lang.Translate("Compactacion terminada", -1))
