@@ -37,6 +37,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
 
@@ -59,6 +61,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
 
@@ -70,6 +74,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
 
@@ -81,6 +87,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
         sqlite_cmd_est = SQLConexion_SQLite.CreateCommand
@@ -91,6 +99,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
 
@@ -102,6 +112,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
         sqlite_cmd_est = SQLConexion_SQLite.CreateCommand
@@ -112,6 +124,8 @@ Partial Module bd_sqlite
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString())
             Globales.addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString())
+            sqlite_cmd_est.Dispose()
+            SQLConexion_SQLite.Dispose()
             Return False
         End Try
         comunicaciones_con_ui.logMantenimiento.Enqueue(Lang.Translate("Generación de indices terminada", -1))
@@ -142,13 +156,14 @@ Partial Module bd_sqlite
         Dim consulta As String = ""
         Dim yield_est As Boolean = True
         Dim added As Boolean = False
+        Dim sqlite_cmd As SQLiteCommand = Nothing
         ' Loops until the insert succeeds or the error text contains "SQL logic error" or
         ' "constraint failed". Any other error waits 5 seconds and retries, with no limit on
         ' attempts.
         While added = False
             Try
                 consulta = "INSERT INTO acceso_zeus (nombre_de_usuario, AuthEncrypted, AuthEncrypted2, ZeusID) VALUES (@nombre_de_usuario, @AuthEncrypted, @AuthEncrypted2, @ZeusID)"
-                Dim sqlite_cmd As SQLiteCommand = base_datos.SQLconnect.CreateCommand
+                sqlite_cmd = base_datos.SQLconnect.CreateCommand
                 ' Timeout is 300 seconds per attempt.
                 sqlite_cmd.CommandTimeout = 300
 
@@ -163,6 +178,7 @@ Partial Module bd_sqlite
                 sqlite_cmd.Dispose()
                 added = True
             Catch ex As Exception
+                If sqlite_cmd IsNot Nothing Then sqlite_cmd.Dispose()
                 ' Constraint failures are expected for duplicates and are not written to the error
                 ' log.
                 If ex.ToString.Contains("constraint failed") = False Then
