@@ -60,7 +60,7 @@ Partial Module bd_sqlite
                 ' regardless of case.
                 consulta = "update acceso_zeus set " & campo_db & " = @valor where nombre_de_usuario = @nombre_de_usuario collate nocase"
 
-                Dim SQLcommand As SQLiteCommand = base_datos.SQLconnect.CreateCommand
+                Using SQLcommand As SQLiteCommand = base_datos.SQLconnect.CreateCommand
 
                 SQLcommand.CommandTimeout = 300
 
@@ -72,7 +72,7 @@ Partial Module bd_sqlite
 
                 Await SQLcommand.ExecuteNonQueryAsync().ConfigureAwait(False)
 
-                SQLcommand.Dispose()
+                End Using
 
                 consulta_finalizada_correctamente = True
 
