@@ -157,9 +157,9 @@ Partial Module bd_sqlite
 
     Public Sub escribir_cadena_consulta_add_usuario_dispositivo_push_en_stringbuilder_bd_SQLite(ByVal nombre_usuario As String, ByVal id_dispositivo As String, ByVal tipo As String, ByRef stringbuilder_consultas As Text.StringBuilder)
 
-        ' id_dispositivo is cut to 500 characters after quote doubling. Fecha is the UTC time of
+        ' id_dispositivo is cut to 500 characters before quote doubling. Fecha is the UTC time of
         ' the insert to whole seconds, with no milliseconds, unlike station dates.
-        stringbuilder_consultas.Append("INSERT INTO dispositivosPushCliente (nombre_de_usuario, id_dispositivo, tipo, Fecha) VALUES ('" & If(nombre_usuario, "").Replace("'", "''") & "','" & Left(If(id_dispositivo, "").Replace("'", "''"), 500) & "','" & If(tipo, "").Replace("'", "''") & "','" & DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "');")
+        stringbuilder_consultas.Append("INSERT INTO dispositivosPushCliente (nombre_de_usuario, id_dispositivo, tipo, Fecha) VALUES ('" & If(nombre_usuario, "").Replace("'", "''") & "','" & Left(If(id_dispositivo, ""), 500).Replace("'", "''") & "','" & If(tipo, "").Replace("'", "''") & "','" & DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "');")
 
     End Sub
 
