@@ -161,17 +161,17 @@ Partial Module bd_sqlite
     Public Sub escribir_cadena_consulta_marcar_como_cerrada_todas_alarmas_canal_restaurado_en_stringbuilder_bd_SQLite(ByVal estacion As String, ByVal canal As Integer, ByRef stringbuilder_consulta_inserciones As System.Text.StringBuilder)
 
         ' Closes every open alarm of this station and channel, marking the closer as
-        ' '$$_ZEUS__$$'. The time comes from Now, which is local time, and canal is written
+        ' '$$_ZEUS__$$'. The time is UTC, as for user closes, and canal is written
         ' unquoted as an integer.
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = '" + Now.ToString("yyyy-MM-dd HH\:mm\:ss") + "', cerrada_por = '$$_ZEUS__$$' where Estacion = '" + If(estacion, "").Replace("'", "''") + "' and Canal = " + CStr(canal) + " and cerrada_por = '';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = '" + Date.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") + "', cerrada_por = '$$_ZEUS__$$' where Estacion = '" + If(estacion, "").Replace("'", "''") + "' and Canal = " + CStr(canal) + " and cerrada_por = '';")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_marcar_como_reconocida_todas_alarmas_canal_restaurado_en_stringbuilder_bd_SQLite(ByVal estacion As String, ByVal canal As Integer, ByRef stringbuilder_consulta_inserciones As System.Text.StringBuilder)
 
         ' Same rule as closing: only alarms not yet acknowledged take the '$$_ZEUS__$$' marker and
-        ' the local time.
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = '" + Now.ToString("yyyy-MM-dd HH\:mm\:ss") + "', reconocida_por = '$$_ZEUS__$$' where Estacion = '" + If(estacion, "").Replace("'", "''") + "' and Canal = " + CStr(canal) + " and reconocida_por = '';")
+        ' the UTC time.
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = '" + Date.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") + "', reconocida_por = '$$_ZEUS__$$' where Estacion = '" + If(estacion, "").Replace("'", "''") + "' and Canal = " + CStr(canal) + " and reconocida_por = '';")
 
     End Sub
 
