@@ -13,9 +13,9 @@ Partial Module bd_sqlite
 
         If Directory.Exists(BDPath_SQLite) Then
             Try
-                ' CreateNew throws if tempFile.tmp already exists, so that case is also reported
-                ' as missing write privilege.
-                Using w As New FileStream(BDPath_SQLite & "\tempFile.tmp", FileMode.CreateNew, FileAccess.Write)
+                ' Create overwrites a tempFile.tmp left behind by an earlier run, so only a real
+                ' write failure is reported as missing write privilege.
+                Using w As New FileStream(BDPath_SQLite & "\tempFile.tmp", FileMode.Create, FileAccess.Write)
                     w.WriteByte(255)
                 End Using
                 If File.Exists(BDPath_SQLite & "\tempFile.tmp") Then File.Delete(BDPath_SQLite & "\tempFile.tmp")
