@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports System.Data
 Imports System.Data.SQLite
 
 Partial Module bd_sqlite
@@ -215,8 +216,10 @@ Partial Module bd_sqlite
                     base_datos.SQLconnect = New SQLiteConnection()
                 End Try
 
-                base_datos.SQLconnect.ConnectionString = "Data Source=" & BDPath_SQLite & "\historicos.db3;"
-                Await base_datos.SQLconnect.OpenAsync().ConfigureAwait(False)
+                If base_datos.SQLconnect.State <> ConnectionState.Open Then
+                    base_datos.SQLconnect.ConnectionString = "Data Source=" & BDPath_SQLite & "\historicos.db3;"
+                    Await base_datos.SQLconnect.OpenAsync().ConfigureAwait(False)
+                End If
 
                 'creamos el command
                 base_datos.SQLcommand = base_datos.SQLconnect.CreateCommand()
