@@ -170,6 +170,7 @@ Partial Module bd_sqlite
 
                         ' Checked because the failure may come before EnterReadLock succeeds.
                         If rwl_SMS_SQLite.IsReadLockHeld Then rwl_SMS_SQLite.ExitReadLock()
+                        cerrar_base_datos_sms_SQLite(base_datos)
 
                         salir = False
                         If hacer_reintentos = False Then
@@ -247,7 +248,7 @@ Partial Module bd_sqlite
                 End If
                 error_apertura_bd_SQLite = False
 
-                ' Only failures outside the lock blocks close the connection before retrying.
+                ' Failures outside the lock blocks also close the connection before retrying.
                 cerrar_base_datos_sms_SQLite(base_datos)
                 If hacer_reintentos = False Then
                     salir = True
