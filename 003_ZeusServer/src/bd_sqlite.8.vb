@@ -131,6 +131,7 @@ Partial Module bd_sqlite
                             rwl_Estadisticas_SQLite.ExitReadLock()
                         End If
                         bd_abierta = False
+                        cerrar_base_datos_estadisticas_SQLite(base_datos)
                     End Try
                 Else 'Modo escritura
                     Try
@@ -165,6 +166,7 @@ Partial Module bd_sqlite
                             rwl_Estadisticas_SQLite.ExitWriteLock()
                         End If
                         bd_abierta = False
+                        cerrar_base_datos_estadisticas_SQLite(base_datos)
                     End Try
                 End If
             Catch ex As Exception
