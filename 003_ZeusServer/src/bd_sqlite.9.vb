@@ -127,6 +127,7 @@ Partial Module bd_sqlite
                         ' The read lock is released before the 30 s wait so writers are not
                         ' blocked, and the next attempt enters it again.
                         If rwl_SMS_SQLite.IsReadLockHeld Then rwl_SMS_SQLite.ExitReadLock()
+                        cerrar_base_datos_sms_desconocidos_SQLite(base_datos)
                         consulta_check_data = False
                     End Try
                 Else
@@ -163,6 +164,7 @@ Partial Module bd_sqlite
                         End If
                         email_incidente_ya_enviado = False
                         If rwl_SMS_SQLite.IsWriteLockHeld Then rwl_SMS_SQLite.ExitWriteLock()
+                        cerrar_base_datos_sms_desconocidos_SQLite(base_datos)
                         consulta_check_data = False
                     End Try
                     'SALIENDO DE WRITELOCK
