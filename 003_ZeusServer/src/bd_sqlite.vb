@@ -42,7 +42,8 @@ Partial Module bd_sqlite
                     Try
                         base_datos.transaccion.Commit()
                         success = True
-                    Catch
+                    Catch ex As Exception
+                        addtoErrorlog(ex.ToString)
                         success = False
                         System.Threading.Thread.Sleep(30000)
                     End Try
