@@ -93,6 +93,8 @@ Partial Module bd_sqlserver
                         End If
 
                         If Not consulta_finalizada Then
+                            ' Each pass creates a new SqlConnection, so the failed one is closed first.
+                            cerrar_base_datos_SQLServer(base_datos)
                             ' The outer Finally adds 30 seconds, so each read retry waits 35
                             ' seconds in total.
                             Threading.Thread.Sleep(5000)
@@ -136,6 +138,7 @@ Partial Module bd_sqlserver
                         consulta_finalizada = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005"))
 
                         If Not consulta_finalizada Then
+                            cerrar_base_datos_SQLServer(base_datos)
                             Threading.Thread.Sleep(5000)
                         End If
                     End Try
