@@ -539,10 +539,8 @@ Partial Module bd_sqlserver
             command = New SqlCommand
             command = SQLconnect.CreateCommand()
             Try
-                ' There is no DEFAULT here, and SQL Server refuses to add a NOT NULL column
-                ' without a default to a table that has rows. So this step succeeds only on an
-                ' empty informes_cliente; otherwise the error is kept in er_aux34.
-                command.CommandText = "ALTER TABLE informes_cliente ADD resolucion_id INTEGER NOT NULL;"
+                ' Existing rows take the default value 0.
+                command.CommandText = "ALTER TABLE informes_cliente ADD resolucion_id INTEGER NOT NULL default 0;"
                 Await command.ExecuteNonQueryAsync.ConfigureAwait(False)
 
 
@@ -678,7 +676,7 @@ Partial Module bd_sqlserver
                     ' the rename are skipped and the outer Catch logs the error.
                     command.CommandText = "update acceso_zeus set contrasena_del_usuario = @pass_hmac, " &
                                                                     "AuthEncrypted2 = @pass_enc " &
-                                                                "where nombre_de_usuario = @usuario"
+                                                                "where nombre_de_usuario = @usuario and AuthEncrypted2 is null"
                     ' Both values come from the same plaintext. The hash overwrites it in place,
                     ' and the output of EncryptString goes to AuthEncrypted2.
                     command.Parameters.AddWithValue("@pass_hmac", Globales.EncryptStringHMAC(entry_usu_pass.Value))
