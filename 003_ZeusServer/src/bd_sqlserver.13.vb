@@ -3,18 +3,20 @@ Imports System.Data.SqlClient
 Partial Module bd_sqlserver
 
     ''' <summary>
-    ''' Reads one row. An exception is logged and reported as hay_resultados False, the same as the
-    ''' end of the results. acceso_bd_correcto is always True.
+    ''' Reads one row. An exception is logged and reported as hay_resultados False with
+    ''' acceso_bd_correcto False, so it is told apart from the end of the results.
     ''' </summary>
     Public Async Function fila_siguiente_bd_SQLServer(ByVal base_datos As BaseDatos_SQLServer) As Task(Of bd.valores_devueltos_funcion_bd)
 
         Dim hay_resultados As Boolean = False
+        Dim acceso_correcto As Boolean = True
         Try
             hay_resultados = Await base_datos.SQLreader.ReadAsync.ConfigureAwait(False)
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
+            acceso_correcto = False
         End Try
-        Return New bd.valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = hay_resultados, .acceso_bd_correcto = True}
+        Return New bd.valores_devueltos_funcion_bd With {.base_datos = base_datos, .hay_resultados = hay_resultados, .acceso_bd_correcto = acceso_correcto}
 
     End Function
 
@@ -40,19 +42,20 @@ Partial Module bd_sqlserver
 
         Try
 
-            Dim comando As SqlCommand = SQLconnect.CreateCommand
-            ' decimal(20,3) keeps 17 digits before the point and 3 after, up to
-            ' 99999999999999999.999.
-            comando.CommandText = "CREATE TABLE Historicos(Estacion varchar(50) NOT NULL, Fecha datetime NOT NULL, Motivo SMALLINT NOT NULL, Canal SMALLINT NOT NULL, Dato decimal(20,3) NOT NULL);"
-            ' If the table already exists this throws, the index step is skipped, and the error is
-            ' only logged.
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando = SQLconnect.CreateCommand
-            ' The index is not unique, so several readings from one station at the same Fecha are
-            ' accepted.
-            comando.CommandText = "CREATE CLUSTERED INDEX IndiceHistoricos ON Historicos (Estacion, Fecha);"
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando.Dispose()
+            Using comando As SqlCommand = SQLconnect.CreateCommand
+                ' decimal(20,3) keeps 17 digits before the point and 3 after, up to
+                ' 99999999999999999.999.
+                comando.CommandText = "CREATE TABLE Historicos(Estacion varchar(50) NOT NULL, Fecha datetime NOT NULL, Motivo SMALLINT NOT NULL, Canal SMALLINT NOT NULL, Dato decimal(20,3) NOT NULL);"
+                ' If the table already exists this throws, the index step is skipped, and the error is
+                ' only logged.
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
+            Using comando As SqlCommand = SQLconnect.CreateCommand
+                ' The index is not unique, so several readings from one station at the same Fecha are
+                ' accepted.
+                comando.CommandText = "CREATE CLUSTERED INDEX IndiceHistoricos ON Historicos (Estacion, Fecha);"
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
 
         Catch ex As Exception
 
