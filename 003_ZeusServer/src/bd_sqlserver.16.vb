@@ -78,7 +78,7 @@ Partial Module bd_sqlserver
             End Try
 
 
-        Loop Until Not lanzar_excepcion_si_no_se_consigue_conexion
+        Loop Until lanzar_excepcion_si_no_se_consigue_conexion
 
 
         resultado_funcion.base_datos = base_datos
@@ -125,6 +125,7 @@ Partial Module bd_sqlserver
                         comm.Transaction.Commit()
                     Catch ex As Exception
                         ex_commit = ex
+                        addtoErrorlog(ex.ToString)
 
                     End Try
                 End If
@@ -134,7 +135,7 @@ Partial Module bd_sqlserver
                 ' base_datos.transaccion find an open transaction.
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
 
-                acceso_bd_correcto = True
+                acceso_bd_correcto = (ex_commit Is Nothing)
                 lanzar_excepcion_si_no_se_consigue_conexion = True
 
             Catch ex As Exception
@@ -164,7 +165,7 @@ Partial Module bd_sqlserver
             End Try
 
 
-        Loop Until Not lanzar_excepcion_si_no_se_consigue_conexion
+        Loop Until lanzar_excepcion_si_no_se_consigue_conexion
 
 
         resultado_funcion.base_datos = base_datos
@@ -196,6 +197,7 @@ Partial Module bd_sqlserver
         Dim lanzar_excepcion_si_no_se_consigue_conexion As Boolean = False
 
         Dim numero_filas_modificadas As Integer
+        Dim acceso_bd_correcto As Boolean = False
 
         Do
 
@@ -217,6 +219,7 @@ Partial Module bd_sqlserver
                 If debug_alarmas = "1" Or debug_alarmas = "2" Then addToRequestlog(" -- debug HebraVolcadoBDAlarmas add_sms_bd_SQLServer cadena consulta: " & consulta)
 
                 numero_filas_modificadas = Await comm.ExecuteNonQueryAsync().ConfigureAwait(False)
+                acceso_bd_correcto = True
 
                 comm.Dispose()
 
@@ -239,6 +242,7 @@ Partial Module bd_sqlserver
                 lanzar_excepcion_si_no_se_consigue_conexion = (Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005")))
 
                 If ex.ToString().Contains("UNIQUE KEY") Then lanzar_excepcion_si_no_se_consigue_conexion = True
+                acceso_bd_correcto = ex.ToString().Contains("UNIQUE KEY")
 
                 If (Not lanzar_excepcion_si_no_se_consigue_conexion) Then
                     Thread.Sleep(5000)
@@ -248,11 +252,11 @@ Partial Module bd_sqlserver
             End Try
 
 
-        Loop Until Not lanzar_excepcion_si_no_se_consigue_conexion
+        Loop Until lanzar_excepcion_si_no_se_consigue_conexion
 
         resultado_funcion.base_datos = base_datos
         resultado_funcion.hay_resultados = True
-        resultado_funcion.acceso_bd_correcto = True
+        resultado_funcion.acceso_bd_correcto = acceso_bd_correcto
 
         Return resultado_funcion
 
@@ -303,7 +307,7 @@ Partial Module bd_sqlserver
             End Try
 
 
-        Loop Until Not lanzar_excepcion_si_no_se_consigue_conexion
+        Loop Until lanzar_excepcion_si_no_se_consigue_conexion
 
 
         resultado_funcion.base_datos = base_datos
