@@ -44,9 +44,10 @@ Partial Module bd_sqlserver
                 ' a time, so beginning another before it would throw. This keeps an open
                 ' transaction ready for the next call.
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
-                acceso_bd_correcto = True
+                acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
+                If cmd3 IsNot Nothing Then cmd3.Dispose()
                 'por ahora añado el error del primer deadlock (el "deadlock will roll back the other transaction" que puede saltar
 
                 If Not ex.ToString.Contains("PRIMARY KEY") Then
@@ -111,7 +112,7 @@ Partial Module bd_sqlserver
                 End If
                 cmd3.Dispose()
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
-                acceso_bd_correcto = True
+                acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
                 'por ahora añado el error del primer deadlock (el "deadlock will roll back the other transaction" que puede saltar
@@ -172,7 +173,7 @@ Partial Module bd_sqlserver
                 End If
                 cmd3.Dispose()
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
-                acceso_bd_correcto = True
+                acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
 
@@ -228,7 +229,7 @@ Partial Module bd_sqlserver
                 End If
                 cmd3.Dispose()
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
-                acceso_bd_correcto = True
+                acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
 
@@ -270,6 +271,7 @@ Partial Module bd_sqlserver
         ' is stored as 'O''Neil'.
         consulta = "INSERT INTO sms_desconocidos (texto_sms, fecha, numero_telefono) VALUES ('" & If(texto_sms, "").Replace("'", "''") & "','" & fecha_formateada & "','" & If(numero_telefono, "").Replace("'", "''") & "')"
         Dim hay_deadlock As Boolean = True
+        Dim acceso_bd_correcto As Boolean = False
         Dim cadena_excepcion_guardar As Boolean = False
 
         Do While Not cadena_excepcion_guardar
@@ -286,6 +288,7 @@ Partial Module bd_sqlserver
 
                 Await cmd3.ExecuteNonQueryAsync.ConfigureAwait(False)
                 cmd3.Dispose()
+                acceso_bd_correcto = True
 
                 cadena_excepcion_guardar = True
             Catch ex As Exception
@@ -308,8 +311,8 @@ Partial Module bd_sqlserver
         Loop
 
 
-        ' acceso_bd_correcto is always True here, even when the insert failed.
-        Return New valores_devueltos_funcion_bd() With {.base_datos = base_datos, .hay_resultados = True, .acceso_bd_correcto = True}
+        ' acceso_bd_correcto is True only when the insert ran.
+        Return New valores_devueltos_funcion_bd() With {.base_datos = base_datos, .hay_resultados = True, .acceso_bd_correcto = acceso_bd_correcto}
     End Function
 
 
