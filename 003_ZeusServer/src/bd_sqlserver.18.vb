@@ -41,6 +41,7 @@ Partial Module bd_sqlserver
                 If primer_intento = True Then
                     addToSQLErrors(Query)
                 End If
+                If cmd IsNot Nothing Then cmd.Dispose()
                 primer_intento = False
                 ' Blocks the thread for 5 seconds after each failure, including the second.
                 System.Threading.Thread.Sleep(5000)
@@ -94,6 +95,7 @@ Partial Module bd_sqlserver
                 If primer_intento = True Then
                     addToSQLErrors(Query)
                 End If
+                If cmd IsNot Nothing Then cmd.Dispose()
                 primer_intento = False
                 System.Threading.Thread.Sleep(5000)
             End Try
