@@ -23,6 +23,7 @@ Partial Module bd_sqlserver
             Command.Dispose()
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString)
+            conn.Dispose()
             Return False
         End Try
 
@@ -63,6 +64,7 @@ Partial Module bd_sqlserver
             Command.Dispose()
         Catch ex As Exception
             comunicaciones_con_ui.logMantenimiento.Enqueue(ex.ToString)
+            conn.Dispose()
             Return False
         End Try
 
