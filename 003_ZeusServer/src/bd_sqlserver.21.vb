@@ -40,6 +40,8 @@ Partial Module bd_sqlserver
             ' and the completion lines are not logged.
             logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLcommand.Dispose()
+            SQLconnect.Dispose()
             Return False
 
         End Try
@@ -63,6 +65,8 @@ Partial Module bd_sqlserver
 
                 logMantenimiento.Enqueue("ERROR: " & ex.ToString)
                 addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+                SQLcommand.Dispose()
+                SQLconnect.Dispose()
                 Return False
 
             End Try
@@ -87,6 +91,8 @@ Partial Module bd_sqlserver
         Catch ex As Exception
             logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLcommand.Dispose()
+            SQLconnect.Dispose()
             Return False
 
         End Try
@@ -103,6 +109,8 @@ Partial Module bd_sqlserver
         Catch ex As Exception
             logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLcommand.Dispose()
+            SQLconnect.Dispose()
             Return False
 
         End Try
@@ -119,6 +127,8 @@ Partial Module bd_sqlserver
         Catch ex As Exception
             logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLcommand.Dispose()
+            SQLconnect.Dispose()
             Return False
 
         End Try
@@ -134,6 +144,8 @@ Partial Module bd_sqlserver
         Catch ex As Exception
             logMantenimiento.Enqueue("ERROR: " & ex.ToString)
             addToSQLErrors(" -- ERROR MANTENIMIENTO BD: " & ex.ToString)
+            SQLcommand.Dispose()
+            SQLconnect.Dispose()
             Return False
         End Try
 
