@@ -92,7 +92,7 @@ Partial Module bd_sqlserver
                             ' Comparison rows are shifted by the gap in seconds between the two
                             ' start dates so they line up with the main period. Their channel is
                             ' lowered by 1000 so callers can tell them from main rows.
-                            consulta_comparativa = "SELECT" & If(limite_registros > 0, " TOP " & CStr(limite_registros), "") & " Estacion, Fecha, Motivo, Canal, Dato FROM (" & cadena_consulta & " ) a UNION ALL SELECT Estacion, DATEADD(second, " & CStr((DateTime.ParseExact(fecha_desde, "yyyyMMdd HH\:mm\:ss.FFF", Nothing) - DateTime.ParseExact(fecha_desde_comparativa, "yyyyMMdd HH\:mm\:ss.FFF", Nothing)).TotalSeconds) & ", b.Fecha) As Fecha, Motivo, (b.Canal - 1000) As Canal, Dato FROM (" & cadena_consulta.Replace("@fecha_desde", "@fecha_desde_comparativa").Replace("@fecha_hasta", "@fecha_hasta_comparativa") & ") b"
+                            consulta_comparativa = "SELECT" & If(limite_registros > 0, " TOP " & CStr(limite_registros), "") & " Estacion, Fecha, Motivo, Canal, Dato FROM (" & cadena_consulta & " ) a UNION ALL SELECT Estacion, DATEADD(second, " & (DateTime.ParseExact(fecha_desde, "yyyyMMdd HH\:mm\:ss.FFF", Nothing) - DateTime.ParseExact(fecha_desde_comparativa, "yyyyMMdd HH\:mm\:ss.FFF", Nothing)).TotalSeconds.ToString(Globalization.CultureInfo.InvariantCulture) & ", b.Fecha) As Fecha, Motivo, (b.Canal - 1000) As Canal, Dato FROM (" & cadena_consulta.Replace("@fecha_desde", "@fecha_desde_comparativa").Replace("@fecha_hasta", "@fecha_hasta_comparativa") & ") b"
                             cadena_consulta = consulta_comparativa
                         End If
                     Else
@@ -190,6 +190,7 @@ Partial Module bd_sqlserver
                             terminado = True
                             acceso_correcto = False
                         End If
+                        If Not terminado Then cerrar_base_datos_SQLServer(base_datos)
                         If Not terminado Then Thread.Sleep(5000)
                     End Try
                 Else
@@ -231,6 +232,7 @@ Partial Module bd_sqlserver
                             terminado = True
                             acceso_correcto = False
                         End If
+                        If Not terminado Then cerrar_base_datos_SQLServer(base_datos)
                         If Not terminado Then Thread.Sleep(5000)
                     End Try
                 End If
