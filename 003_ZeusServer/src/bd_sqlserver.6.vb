@@ -190,6 +190,7 @@ Partial Module bd_sqlserver
 
                         ' After this 5 s pause, the Finally block below adds another 30 s, so a
                         ' failed read waits 35 s before the next try.
+                        If acabar_bucle = False Then cerrar_base_datos_SQLServer(base_datos)
                         If acabar_bucle = False Then Thread.Sleep(5000)
 
                     End Try
@@ -239,6 +240,7 @@ Partial Module bd_sqlserver
                             acceso_bd_correcto = False
                         End If
 
+                        If acabar_bucle = False Then cerrar_base_datos_SQLServer(base_datos)
                         If acabar_bucle = False Then Thread.Sleep(5000)
 
 
