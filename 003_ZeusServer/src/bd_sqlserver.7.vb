@@ -113,7 +113,8 @@ Partial Module bd_sqlserver
                         primer_intento_consulta = False
                         ' Only errors whose text holds a timeout message or one of these codes are
                         ' retried; any other error ends the loop with acceso_bd_correcto False.
-                        salir = Not (error_con_datareader.ToString.Contains("Timeout") Or error_con_datareader.ToString.Contains("tiempo de espera") Or error_con_datareader.ToString.Contains("0x80004005") Or error_con_datareader.ToString.Contains("0x80131904")) 'Microsoft Discovery detectó un error en este motor de bases de datos (error 0x80004005). Ponerse en contacto con el administrador del sistema.'Se agotó el tiempo de espera
+                        salir = Not (error_con_datareader.ToString.Contains("Timeout") Or error_con_datareader.ToString.Contains("tiempo de espera") Or error_con_datareader.ToString.Contains("0x80004005")) 'Microsoft Discovery detectó un error en este motor de bases de datos (error 0x80004005). Ponerse en contacto con el administrador del sistema.'Se agotó el tiempo de espera
+                        If salir = False Then cerrar_base_datos_SQLServer(base_datos)
                         If salir = False Then System.Threading.Thread.Sleep(5000)
                     End Try
                 Else
@@ -141,8 +142,9 @@ Partial Module bd_sqlserver
                             End Try
                         End If
                         primer_intento_consulta = False
-                        ' This retryable set lacks 0x80131904, which the read path retries.
+                        ' This retryable set matches the one on the read path.
                         salir = Not (error_transaccion.ToString.Contains("Timeout") Or error_transaccion.ToString.Contains("tiempo de espera") Or error_transaccion.ToString.Contains("0x80004005")) '"Microsoft Discovery detectó un error en este motor de bases de datos (error 0x80004005). Ponerse en contacto con el administrador del sistema."
+                        If salir = False Then cerrar_base_datos_SQLServer(base_datos)
                         If salir = False Then System.Threading.Thread.Sleep(5000)
                     End Try
                 End If
