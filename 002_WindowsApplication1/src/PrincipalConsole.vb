@@ -175,9 +175,10 @@ Module PrincipalConsole
 
     Private Sub reiniciar_proceso_zeus_server()
         If BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0 Then
-            Dim myProcess As Process = BuscarProcesos.ProcesosPorNombre("ZeusServer")(0)
             Try
-                myProcess.Kill()
+                For Each myProcess As Process In BuscarProcesos.ProcesosPorNombre("ZeusServer")
+                    myProcess.Kill()
+                Next
 
                 ' This waits in 10 second steps until no process of that name remains. If Kill
                 ' throws, the wait is skipped, and a new copy is still started.
@@ -235,7 +236,6 @@ Module PrincipalConsole
 
                 'ok, detenido. matamos proceso (si existiera), por si acaso de seguridad.
                 If BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0 Then
-                    Dim myProcess As Process = BuscarProcesos.ProcesosPorNombre("ZeusServer")(0)
                     Try
 
                         Try
@@ -243,7 +243,9 @@ Module PrincipalConsole
                         Catch ex As Exception
                         End Try
 
-                        myProcess.Kill()
+                        For Each myProcess As Process In BuscarProcesos.ProcesosPorNombre("ZeusServer")
+                            myProcess.Kill()
+                        Next
 
                         While BuscarProcesos.ProcesosPorNombre("ZeusServer").Count > 0
                             'esperar 1 seg a que mueran para volver a lanzar
