@@ -24,10 +24,15 @@ Public Class InstallUtilsTests
             Assert.Equal(carpeta & "\ZeusServer.exe", run("Zeus Server"))
             Assert.Equal(carpeta & "\DraneVex.exe", run("Zeus UI"))
             Assert.NotNull(Ayudas.ProcesoDe(carpeta & "/WatchDogZeusServer.exe", 5000))
+            ' Con una segunda copia del watchdog en marcha, "-u" las detiene las dos y termina
+            Dim segundo As Process = Ayudas.Ejecutar("WatchDogZeusServer.exe", "", carpeta)
+            Threading.Thread.Sleep(2000)
+            Assert.False(segundo.HasExited)
 
             Assert.True(Ayudas.Ejecutar("InstallUtils.exe", "-u", carpeta).WaitForExit(20000))
             Assert.Empty(Ayudas.LeerValores(carpeta, LlaveRun))
             Assert.Null(Ayudas.ProcesoDe(carpeta & "/WatchDogZeusServer.exe", 0))
+            Assert.True(segundo.HasExited)
         Finally
             Ayudas.Limpiar(carpeta)
         End Try

@@ -220,6 +220,20 @@ Public Class ZeusWebTests
             Loop While Not historicos.Contains("22.5") AndAlso Now < limite
             Assert.Contains("21.5", historicos)
             Assert.Contains("22.5", historicos)
+
+            ' Una subida de últimos valores sin PowerSupply deja la batería que había
+            Assert.Equal(200, Pedir(web & "api/v1/UploadLastKnownValues", token:=jwt, formulario:="{""stationID"": ""EST1"", ""values"": {""PowerSupply"": ""12.5"", ""values"": {""0"": 1.5}}}").codigo)
+            Assert.Equal(200, Pedir(web & "api/v1/UploadLastKnownValues", token:=jwt, formulario:="{""stationID"": ""EST1"", ""values"": {""values"": {""0"": 2.5}}}").codigo)
+            Assert.Contains("12,5 V", Pedir(web & "api/v1/LastKnownValues?stationID=EST1", token:=jwt).cuerpo)
+
+            ' Una petición con una cabecera repetida se atiende
+            Using cliente As New TcpClient("127.0.0.1", New Uri(web).Port)
+                Dim formulario As String = "user=ana&password=clave-de-ana-1"
+                Dim peticion As Byte() = Encoding.ASCII.GetBytes("POST /api/v1/token HTTP/1.1" & vbCrLf & "Host: 127.0.0.1" & vbCrLf & "Accept: text/html" & vbCrLf & "Accept: application/json" & vbCrLf &
+                                                                "Content-Type: application/x-www-form-urlencoded" & vbCrLf & "Content-Length: " & formulario.Length & vbCrLf & vbCrLf & formulario)
+                cliente.GetStream().Write(peticion, 0, peticion.Length)
+                Assert.StartsWith("HTTP/1.1 200", New StreamReader(cliente.GetStream()).ReadToEnd())
+            End Using
         Finally
             Parar(carpeta)
         End Try
