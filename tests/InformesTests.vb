@@ -60,6 +60,12 @@ Public Class InformesTests
             Assert.Contains("""30"",""10:00:00"",""32"",""12:00:00"",""31""", lineas(2))
             Assert.Contains("""50"",""10:00:00"",""52"",""12:00:00"",""51""", lineas(3))
 
+            ' Un canal del informe con la estación escrita en otras mayúsculas sale igual
+            Globales.DatosUsuarios("ana").Reports("diario").canales_informe(1) = "est1:1"
+            Dim csv_mayusculas As String = Text.Encoding.UTF8.GetString((Await PedirConSesion("exportar_csv_informe.html", dia)).contenido)
+            Assert.Equal(csv, csv_mayusculas)
+            Globales.DatosUsuarios("ana").Reports("diario").canales_informe(1) = "EST1:1"
+
             ' El PDF del mismo informe y día lleva en las celdas de su tabla los valores de las filas del CSV
             Dim lector As New iTextSharp.text.pdf.PdfReader((Await PedirConSesion("exportar_pdf_informe.html", dia)).contenido)
             Dim texto As String = Text.Encoding.ASCII.GetString(lector.GetPageContent(1))
@@ -129,7 +135,17 @@ Public Class InformesTests
             Dim estadisticas = Await Globales.obtener_dataset_estadisticas("EST1", New Date(2026, 12, 1), New Date(2026, 12, 2), Nothing, Nothing, "asc")
             Assert.Equal(2, estadisticas.DataSetEstadistica.Tables("Estadisticas").Rows.Count)
             Assert.Equal({New Date(2026, 12, 1), 5, 1, 110, 55, True, 165}, estadisticas.DataSetEstadisticaPorDias.Tables("Estadisticas").Rows(0).ItemArray.Take(7).ToArray)
+
+            ' Mínimos y máximos diarios de una estación de sumas con dos sumandos (de los 32 posibles)
+            Dim suma As New Globales.TPNemos With {.ZeusID = "SUMA1", .Model = "Sumas"}
+            comunicaciones_con_ui.CheckNemos(suma)
+            suma.Sumas(0) = "EST1:0:+"
+            suma.Sumas(1) = "EST1:1:+"
+            Globales.Nemos("SUMA1") = suma
+            Dim sumas As DataSet = Await Informes.GenerarDatasetInformeMaxMinEstacionClientSoftwareLegacy("SUMA1", {0S}, New Date(2026, 12, 1), New Date(2026, 12, 2), False)
+            Assert.Equal({"SUMA1", "01/12/2026", 80.ToString("0.000"), 84.ToString("0.000")}, sumas.Tables("Informe").Rows(0).ItemArray)
         Finally
+            Globales.Nemos.TryRemove("SUMA1", Nothing)
             BorrarPruebas(PROGRAMA_PRUEBAS, carpeta)
         End Try
     End Function
