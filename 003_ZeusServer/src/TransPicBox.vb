@@ -105,6 +105,9 @@ Imports System.Timers
                     If m_valor.ContainsKey(m_Tag_ID) Then m_valor.Remove(m_Tag_ID)
                 End If
                 m_Tag_ID = value
+                If m_tag_ID_estado_1 = value Then m_tag_ID_estado_1 = ""
+                If m_tag_ID_estado_2 = value Then m_tag_ID_estado_2 = ""
+                If m_tag_ID_estado_3 = value Then m_tag_ID_estado_3 = ""
                 If Not m_valor.ContainsKey(value) Then m_valor.Add(value, 0)
             ElseIf value = "" Then
                 m_Tag_ID = ""
@@ -228,10 +231,11 @@ Imports System.Timers
             Return m_tag_ID_estado_1
         End Get
         Set(value As String)
-            ' A new state tag is registered in m_valor with 0 and the previous one is removed. A
-            ' value equal to the main tag is not stored separately.
+            ' A new state tag is registered in m_valor with 0 and the previous one is removed,
+            ' unless another state tag still uses it. A value equal to the main tag is not stored
+            ' separately.
             If value <> "" AndAlso Not m_Tag_ID = value AndAlso Not m_tag_ID_estado_1 = value Then
-                If m_tag_ID_estado_1 <> "" Then
+                If m_tag_ID_estado_1 <> "" AndAlso m_tag_ID_estado_1 <> m_tag_ID_estado_2 AndAlso m_tag_ID_estado_1 <> m_tag_ID_estado_3 Then
                     If m_valor.ContainsKey(m_tag_ID_estado_1) Then m_valor.Remove(m_tag_ID_estado_1)
                 End If
                 m_tag_ID_estado_1 = value
@@ -336,7 +340,7 @@ Imports System.Timers
         End Get
         Set(value As String)
             If value <> "" AndAlso Not m_Tag_ID = value AndAlso Not m_tag_ID_estado_2 = value Then
-                If m_tag_ID_estado_2 <> "" Then
+                If m_tag_ID_estado_2 <> "" AndAlso m_tag_ID_estado_2 <> m_tag_ID_estado_1 AndAlso m_tag_ID_estado_2 <> m_tag_ID_estado_3 Then
                     If m_valor.ContainsKey(m_tag_ID_estado_2) Then m_valor.Remove(m_tag_ID_estado_2)
                 End If
                 m_tag_ID_estado_2 = value
@@ -439,7 +443,7 @@ Imports System.Timers
         End Get
         Set(value As String)
             If value <> "" AndAlso Not m_Tag_ID = value AndAlso Not m_tag_ID_estado_3 = value Then
-                If m_tag_ID_estado_3 <> "" Then
+                If m_tag_ID_estado_3 <> "" AndAlso m_tag_ID_estado_3 <> m_tag_ID_estado_1 AndAlso m_tag_ID_estado_3 <> m_tag_ID_estado_2 Then
                     If m_valor.ContainsKey(m_tag_ID_estado_3) Then m_valor.Remove(m_tag_ID_estado_3)
                 End If
                 m_tag_ID_estado_3 = value
