@@ -24,6 +24,9 @@ Public Class PropiedadFechaActualizacion
             ' resetting it to 0.
             If m_Tag_ID <> "" AndAlso m_Tag_ID <> value AndAlso m_valor.ContainsKey(m_Tag_ID) Then m_valor.Remove(m_Tag_ID) 'borro el valor del tag id que habia
             m_Tag_ID = value
+            If m_tag_ID_estado_1 = value Then m_tag_ID_estado_1 = ""
+            If m_tag_ID_estado_2 = value Then m_tag_ID_estado_2 = ""
+            If m_tag_ID_estado_3 = value Then m_tag_ID_estado_3 = ""
             ' Every tag id in use has an entry in m_valor, seeded with 0. An existing entry is
             ' left as it is.
             If Not m_valor.ContainsKey(value) Then m_valor.Add(value, 0)
@@ -77,7 +80,7 @@ Public Class PropiedadFechaActualizacion
                 ' The old key is dropped only after the new value passed the checks above. The
                 ' main tag's entry in m_valor is kept, because a state tag never equals
                 ' Tag_ID.
-                If m_tag_ID_estado_1 <> "" AndAlso m_valor.ContainsKey(m_tag_ID_estado_1) Then m_valor.Remove(m_tag_ID_estado_1) 'borro el valor del tag id que habia
+                If m_tag_ID_estado_1 <> "" AndAlso m_tag_ID_estado_1 <> m_tag_ID_estado_2 AndAlso m_tag_ID_estado_1 <> m_tag_ID_estado_3 AndAlso m_valor.ContainsKey(m_tag_ID_estado_1) Then m_valor.Remove(m_tag_ID_estado_1) 'borro el valor del tag id que habia
                 m_tag_ID_estado_1 = value
                 If Not m_valor.ContainsKey(value) Then m_valor.Add(value, 0)
             Else
@@ -161,7 +164,7 @@ Public Class PropiedadFechaActualizacion
         End Get
         Set(value As String)
             If value <> "" AndAlso m_Tag_ID <> value AndAlso m_tag_ID_estado_2 <> value Then
-                If m_tag_ID_estado_2 <> "" AndAlso m_valor.ContainsKey(m_tag_ID_estado_2) Then m_valor.Remove(m_tag_ID_estado_2) 'borro el valor del tag id que habia
+                If m_tag_ID_estado_2 <> "" AndAlso m_tag_ID_estado_2 <> m_tag_ID_estado_1 AndAlso m_tag_ID_estado_2 <> m_tag_ID_estado_3 AndAlso m_valor.ContainsKey(m_tag_ID_estado_2) Then m_valor.Remove(m_tag_ID_estado_2) 'borro el valor del tag id que habia
                 m_tag_ID_estado_2 = value
                 If Not m_valor.ContainsKey(value) Then m_valor.Add(value, 0)
             Else
@@ -247,7 +250,7 @@ Public Class PropiedadFechaActualizacion
         End Get
         Set(value As String)
             If value <> "" AndAlso m_Tag_ID <> value AndAlso m_tag_ID_estado_3 <> value Then
-                If m_tag_ID_estado_3 <> "" AndAlso m_valor.ContainsKey(m_tag_ID_estado_3) Then m_valor.Remove(m_tag_ID_estado_3) 'borro el valor del tag id que habia
+                If m_tag_ID_estado_3 <> "" AndAlso m_tag_ID_estado_3 <> m_tag_ID_estado_1 AndAlso m_tag_ID_estado_3 <> m_tag_ID_estado_2 AndAlso m_valor.ContainsKey(m_tag_ID_estado_3) Then m_valor.Remove(m_tag_ID_estado_3) 'borro el valor del tag id que habia
                 m_tag_ID_estado_3 = value
                 If Not m_valor.ContainsKey(value) Then m_valor.Add(value, 0)
             Else
