@@ -22,6 +22,9 @@ Partial Public Class PropiedadNombreEquipo
 				m_valor.Remove(m_Tag_ID)
 			End If
 			m_Tag_ID = value
+			If m_tag_ID_estado_1 = value Then m_tag_ID_estado_1 = ""
+			If m_tag_ID_estado_2 = value Then m_tag_ID_estado_2 = ""
+			If m_tag_ID_estado_3 = value Then m_tag_ID_estado_3 = ""
 			' Each tag in use needs an entry in m_valor; a new one starts at 0 and an existing one
 			' keeps its value.
 			If m_valor.ContainsKey(value) = False Then
@@ -77,7 +80,7 @@ Partial Public Class PropiedadNombreEquipo
 			If value <> "" AndAlso m_Tag_ID <> value AndAlso m_tag_ID_estado_1 <> value Then
 				' The previous override's key is removed before the new one is added, so its old
 				' value is not left behind in m_valor.
-				If (m_tag_ID_estado_1 <> "") AndAlso m_valor.ContainsKey(m_tag_ID_estado_1) Then m_valor.Remove(m_tag_ID_estado_1)
+				If (m_tag_ID_estado_1 <> "") AndAlso m_tag_ID_estado_1 <> m_tag_ID_estado_2 AndAlso m_tag_ID_estado_1 <> m_tag_ID_estado_3 AndAlso m_valor.ContainsKey(m_tag_ID_estado_1) Then m_valor.Remove(m_tag_ID_estado_1)
 				m_tag_ID_estado_1 = value
 				If m_valor.ContainsKey(value) = False Then m_valor.Add(value, 0)
 			ElseIf m_Tag_ID = value Then
@@ -160,7 +163,7 @@ Partial Public Class PropiedadNombreEquipo
 		End Get
 		Set(ByVal value As String)
 			If value <> "" AndAlso m_Tag_ID <> value AndAlso m_tag_ID_estado_2 <> value Then
-				If (m_tag_ID_estado_2 <> "") AndAlso m_valor.ContainsKey(m_tag_ID_estado_2) Then m_valor.Remove(m_tag_ID_estado_2)
+				If (m_tag_ID_estado_2 <> "") AndAlso m_tag_ID_estado_2 <> m_tag_ID_estado_1 AndAlso m_tag_ID_estado_2 <> m_tag_ID_estado_3 AndAlso m_valor.ContainsKey(m_tag_ID_estado_2) Then m_valor.Remove(m_tag_ID_estado_2)
 				m_tag_ID_estado_2 = value
 				If m_valor.ContainsKey(value) = False Then m_valor.Add(value, 0)
 			ElseIf m_Tag_ID = value Then
@@ -239,7 +242,7 @@ Partial Public Class PropiedadNombreEquipo
 		End Get
 		Set(ByVal value As String)
 			If value <> "" AndAlso m_Tag_ID <> value AndAlso m_tag_ID_estado_3 <> value Then
-				If (m_tag_ID_estado_3 <> "") AndAlso m_valor.ContainsKey(m_tag_ID_estado_3) Then m_valor.Remove(m_tag_ID_estado_3)
+				If (m_tag_ID_estado_3 <> "") AndAlso m_tag_ID_estado_3 <> m_tag_ID_estado_1 AndAlso m_tag_ID_estado_3 <> m_tag_ID_estado_2 AndAlso m_valor.ContainsKey(m_tag_ID_estado_3) Then m_valor.Remove(m_tag_ID_estado_3)
 				m_tag_ID_estado_3 = value
 				If m_valor.ContainsKey(value) = False Then m_valor.Add(value, 0)
 			ElseIf m_Tag_ID = value Then
