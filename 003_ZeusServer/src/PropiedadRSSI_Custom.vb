@@ -96,6 +96,9 @@ Public Class PropiedadRSSI
                 m_valor.Remove(Me.m_Tag_ID)
             End If
             Me.m_Tag_ID = value
+            If Me.m_tag_ID_estado_1 = value Then Me.m_tag_ID_estado_1 = ""
+            If Me.m_tag_ID_estado_2 = value Then Me.m_tag_ID_estado_2 = ""
+            If Me.m_tag_ID_estado_3 = value Then Me.m_tag_ID_estado_3 = ""
             If Not m_valor.ContainsKey(value) Then
                 m_valor.Add(value, 0)
             End If
@@ -147,7 +150,7 @@ Public Class PropiedadRSSI
             ' main tag's ID clears the override back to "". An empty value otherwise leaves the
             ' override unchanged.
             If value <> "" AndAlso Me.m_Tag_ID <> value AndAlso Me.m_tag_ID_estado_1 <> value Then
-                If Me.m_tag_ID_estado_1 <> "" AndAlso m_valor.ContainsKey(Me.m_tag_ID_estado_1) Then
+                If Me.m_tag_ID_estado_1 <> "" AndAlso Me.m_tag_ID_estado_1 <> Me.m_tag_ID_estado_2 AndAlso Me.m_tag_ID_estado_1 <> Me.m_tag_ID_estado_3 AndAlso m_valor.ContainsKey(Me.m_tag_ID_estado_1) Then
                     m_valor.Remove(Me.m_tag_ID_estado_1)
                 End If
                 Me.m_tag_ID_estado_1 = value
@@ -235,7 +238,7 @@ Public Class PropiedadRSSI
         Set(value As String)
             ' Same rules as estado_1_Tag_ID, applied to state 2.
             If value <> "" AndAlso Me.m_Tag_ID <> value AndAlso Me.m_tag_ID_estado_2 <> value Then
-                If Me.m_tag_ID_estado_2 <> "" AndAlso m_valor.ContainsKey(Me.m_tag_ID_estado_2) Then
+                If Me.m_tag_ID_estado_2 <> "" AndAlso Me.m_tag_ID_estado_2 <> Me.m_tag_ID_estado_1 AndAlso Me.m_tag_ID_estado_2 <> Me.m_tag_ID_estado_3 AndAlso m_valor.ContainsKey(Me.m_tag_ID_estado_2) Then
                     m_valor.Remove(Me.m_tag_ID_estado_2)
                 End If
                 Me.m_tag_ID_estado_2 = value
@@ -321,7 +324,7 @@ Public Class PropiedadRSSI
         Set(value As String)
             ' Same rules as estado_1_Tag_ID, applied to state 3.
             If value <> "" AndAlso Me.m_Tag_ID <> value AndAlso Me.m_tag_ID_estado_3 <> value Then
-                If Me.m_tag_ID_estado_3 <> "" AndAlso m_valor.ContainsKey(Me.m_tag_ID_estado_3) Then
+                If Me.m_tag_ID_estado_3 <> "" AndAlso Me.m_tag_ID_estado_3 <> Me.m_tag_ID_estado_1 AndAlso Me.m_tag_ID_estado_3 <> Me.m_tag_ID_estado_2 AndAlso m_valor.ContainsKey(Me.m_tag_ID_estado_3) Then
                     m_valor.Remove(Me.m_tag_ID_estado_3)
                 End If
                 Me.m_tag_ID_estado_3 = value
