@@ -11,7 +11,7 @@ Partial Module ZeusWeb
 
         Dim idioma As Short = Lang.LangSel
         ' A lang cookie overrides the default language. Its text is read with Val.
-        If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then idioma = Val(cookies("lang"))
 
         Dim usr As String = ""
         ' If no login value is obtained, usr stays empty and the check below fails.

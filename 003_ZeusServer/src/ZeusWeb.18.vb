@@ -15,9 +15,9 @@ Partial Module ZeusWeb
         Dim pagina As New Text.StringBuilder
 
         ' Val gives 0 for a non-numeric cookie and rounds fractions. A value outside the Short
-        ' range throws OverflowException when it is narrowed.
+        ' range is ignored.
         Dim idioma As Short = Lang.LangSel
-        If cookies.ContainsKey("lang") Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             idioma = Val(cookies.Item("lang"))
         End If
 
@@ -163,7 +163,7 @@ Partial Module ZeusWeb
         Dim pagina As New Text.StringBuilder
 
         Dim idioma As Short = Lang.LangSel
-        If cookies.ContainsKey("lang") Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             idioma = Val(cookies.Item("lang"))
         End If
 

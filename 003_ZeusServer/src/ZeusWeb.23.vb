@@ -19,7 +19,7 @@ Partial Module ZeusWeb
         Dim idioma As Short = Lang.LangSel
 
         ' A non-numeric lang cookie gives 0 from Val, which replaces the default language.
-        If cookies.ContainsKey("lang") Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             idioma = Val(cookies("lang"))
         End If
 

@@ -15,7 +15,7 @@ Partial Module ZeusWeb
 
         Dim langSel As Short = Lang.LangSel
         ' Val gives 0 for non-numeric cookie text.
-        If cookies.ContainsKey("lang") Then langSel = CShort(Val(cookies("lang")))
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then langSel = CShort(Val(cookies("lang")))
 
 
         ' This returns before DatosUsuarios is touched. A user without a login gets an empty
@@ -216,7 +216,7 @@ Partial Module ZeusWeb
     Public Async Function DevolverDatosJSONEstadisticas(ByVal parametros_get As Dictionary(Of String, String), ByVal parametros_post As Dictionary(Of String, String), ByVal cookies As Dictionary(Of String, String), mostrar_solo_estadisticas_con_comentarios As Boolean) As Task(Of String)
 
         Dim langSel As Short = Lang.LangSel
-        If cookies.ContainsKey("lang") Then langSel = CShort(Val(cookies("lang")))
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then langSel = CShort(Val(cookies("lang")))
 
 
         Dim entries_count As Integer = 0

@@ -10,7 +10,7 @@ Partial Module ZeusWeb
     Public Async Function DevolverDatosJSONHistoricos(conexion_bd As Object, parametros_get As Dictionary(Of String, String), parametros_post As Dictionary(Of String, String), cookies As Dictionary(Of String, String)) As Task(Of String)
         Dim respuesta As String
         Dim idioma As Short = LangSel
-        If (cookies.ContainsKey("lang")) Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             ' Val returns 0 for a non-numeric cookie, so a malformed "lang" value yields
             ' language 0, not LangSel.
             idioma = Val(cookies("lang"))

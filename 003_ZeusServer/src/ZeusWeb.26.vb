@@ -40,10 +40,9 @@ Partial Module ZeusWeb
                                                             Optional ByVal no_incluir_cabecera_csv As Boolean = False) As Task(Of String)
 
 
-        ' Val turns a non-numeric cookie into 0. A value outside the Short range makes CType throw
-        ' an OverflowException.
+        ' Val turns a non-numeric cookie into 0. A value outside the Short range is ignored.
         Dim nivel_idioma As Short = Lang.LangSel
-        If cookies.ContainsKey("lang") Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             nivel_idioma = CType(Val(cookies("lang")), Short)
         End If
 

@@ -5,7 +5,7 @@ Partial Module ZeusWeb
         Dim cadena_html As New Text.StringBuilder
 
         Dim lang_browser As Int16 = Lang.LangSel
-        If cookies.ContainsKey("lang") Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             lang_browser = Val(cookies("lang"))
         End If
 
