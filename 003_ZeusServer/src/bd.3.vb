@@ -203,6 +203,7 @@ Partial Module bd
         ' is opened and only the source is closed.
         Dim resultado_origen As valores_devueltos_funcion_bd = bd_sqlite.abrir_historicos_SQLite(bd_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "SELECT * FROM Historicos", True, "", "00:00:00", 0).Result
         bd_origen = CType(resultado_origen.base_datos, bd_sqlite.BaseDatos_SQLite)
+        Try
         If resultado_origen.hay_resultados Then
             Dim bd_destino As Object = nueva_variable_bd(Nothing)
             Dim contador_lote As Integer = 0
@@ -210,6 +211,7 @@ Partial Module bd
             bd_destino = resultado.base_datos
             ' The first row is already current after opening, so each pass writes the current row
             ' and then advances.
+            Try
             Do
                 resultado = add_historico_bd(bd_destino, CStr(bd_sqlite.obtener_dato_BD_SQLite(bd_origen, "Estacion")), CDate(bd_sqlite.obtener_dato_BD_SQLite(bd_origen, "Fecha")), CShort(bd_sqlite.obtener_dato_BD_SQLite(bd_origen, "Motivo")), CShort(bd_sqlite.obtener_dato_BD_SQLite(bd_origen, "Canal")), CDbl(bd_sqlite.obtener_dato_BD_SQLite(bd_origen, "Dato")), True).Result
                 bd_destino = resultado.base_datos
@@ -229,9 +231,13 @@ Partial Module bd
                 resultado = bd_sqlite.fila_siguiente_bd_SQLite(bd_origen).Result
                 bd_origen = CType(resultado.base_datos, bd_sqlite.BaseDatos_SQLite)
             Loop While resultado.hay_resultados
+            Finally
             cerrar_base_datos_historicos(bd_destino)
+            End Try
         End If
+        Finally
         bd_sqlite.cerrar_base_datos_historicos_SQLite(bd_origen)
+        End Try
     End Sub
 
     ''' <summary>
@@ -242,10 +248,12 @@ Partial Module bd
         Dim bd_origen As bd_sqlite.BaseDatos_SQLite = Nothing
         Dim resultado_origen As valores_devueltos_funcion_bd = bd_sqlite.abrir_sms_SQLite(bd_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).Result
         bd_origen = CType(resultado_origen.base_datos, bd_sqlite.BaseDatos_SQLite)
+        Try
         If resultado_origen.hay_resultados Then
             Dim bd_destino As Object = nueva_variable_bd(Nothing)
             Dim resultado As valores_devueltos_funcion_bd = abrir_sms(bd_destino, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).Result
             bd_destino = resultado.base_datos
+            Try
             Do
                 ' Same cleanup as the Access SMS import: \p{C} characters and backslashes are
                 ' removed.
@@ -255,20 +263,26 @@ Partial Module bd
                 resultado = bd_sqlite.fila_siguiente_bd_SQLite(bd_origen).Result
                 bd_origen = CType(resultado.base_datos, bd_sqlite.BaseDatos_SQLite)
             Loop While resultado.hay_resultados
+            Finally
             cerrar_base_datos_sms(bd_destino)
+            End Try
         End If
+        Finally
         bd_sqlite.cerrar_base_datos_sms_SQLite(bd_origen)
+        End Try
     End Sub
 
     Public Sub importar_BD_antigua_SQLite_estadisticas(ByRef contador_registros_importados As Long)
         Dim bd_origen As bd_sqlite.BaseDatos_SQLite = Nothing
         Dim resultado_origen As valores_devueltos_funcion_bd = bd_sqlite.abrir_estadisticas_SQLite(bd_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "SELECT * FROM estadisticas_estaciones").Result
         bd_origen = CType(resultado_origen.base_datos, bd_sqlite.BaseDatos_SQLite)
+        Try
         If resultado_origen.hay_resultados Then
             Dim bd_destino As Object = nueva_variable_bd(Nothing)
             Dim contador_lote As Integer = 0
             Dim resultado As valores_devueltos_funcion_bd = abrir_estadisticas(bd_destino, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").Result
             bd_destino = resultado.base_datos
+            Try
             Do
                 ' comentarios is optional. If the column is absent or can't be converted to
                 ' String, an empty comment is used.
@@ -293,9 +307,13 @@ Partial Module bd
                 resultado = bd_sqlite.fila_siguiente_bd_SQLite(bd_origen).Result
                 bd_origen = CType(resultado.base_datos, bd_sqlite.BaseDatos_SQLite)
             Loop While resultado.hay_resultados
+            Finally
             cerrar_base_datos_estadisticas(bd_destino)
+            End Try
         End If
+        Finally
         bd_sqlite.cerrar_base_datos_estadisticas_SQLite(bd_origen)
+        End Try
     End Sub
 
     ''' <summary>
@@ -330,11 +348,13 @@ Partial Module bd
         Dim bd_origen As bd_mysql.BaseDatos_MySQL = Nothing
         Dim resultado_origen As valores_devueltos_funcion_bd = bd_mysql.abrir_historicos_MySQL(bd_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "SELECT * FROM Historicos", True, "", "00:00:00", 0).Result
         bd_origen = CType(resultado_origen.base_datos, bd_mysql.BaseDatos_MySQL)
+        Try
         If resultado_origen.hay_resultados Then
             Dim bd_destino As Object = nueva_variable_bd(Nothing)
             Dim contador_lote As Integer = 0
             Dim resultado As valores_devueltos_funcion_bd = abrir_historicos(bd_destino, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "", True, "", "00:00:00", 0).Result
             bd_destino = resultado.base_datos
+            Try
             Do
                 resultado = add_historico_bd(bd_destino, CStr(bd_mysql.obtener_dato_BD_MySQL(bd_origen, "Estacion")), CDate(bd_mysql.obtener_dato_BD_MySQL(bd_origen, "Fecha")), CShort(bd_mysql.obtener_dato_BD_MySQL(bd_origen, "Motivo")), CShort(bd_mysql.obtener_dato_BD_MySQL(bd_origen, "Canal")), CDbl(bd_mysql.obtener_dato_BD_MySQL(bd_origen, "Dato")), True).Result
                 bd_destino = resultado.base_datos
@@ -350,9 +370,13 @@ Partial Module bd
                 resultado = bd_mysql.fila_siguiente_bd_MySQL(bd_origen).Result
                 bd_origen = CType(resultado.base_datos, bd_mysql.BaseDatos_MySQL)
             Loop While resultado.hay_resultados
+            Finally
             cerrar_base_datos_historicos(bd_destino)
+            End Try
         End If
+        Finally
         bd_mysql.cerrar_base_datos_MySQL(bd_origen)
+        End Try
     End Sub
 
 End Module
