@@ -96,6 +96,12 @@ Public Class ZeusWebTests
             Loop While alarmas.Length < 2 AndAlso Now < limite
             Assert.Equal(2, alarmas.Length)
             Assert.Equal(2, json.Deserialize(Of Object())(Pedir(web & "datos_json_estaciones_admin.html", cookie).cuerpo).Length)
+
+            ' Diez entradas más, una más que el máximo de sesiones por usuario (10): quedan abiertas las 10 más recientes
+            For i As Integer = 1 To 10
+                cookie = Pedir(web & "chklogin.html", formulario:="usrzeus=ana&p=clave-de-ana-1&csrf-token=x").cabeceras("Set-Cookie").Split(";"c)(0)
+            Next
+            Assert.Equal(10, RegularExpressions.Regex.Matches(Pedir(web & "mis-sesiones.html", cookie).cuerpo, "IP:</h5>").Count)
         End Sub)
     End Sub
 
@@ -379,6 +385,10 @@ Public Class ZeusWebTests
             Assert.Matches("21[.,]5", Pedir(web & UrlDeDatos(pagina.cuerpo, "csv_"), cookie).cuerpo)
             Assert.Contains("21.5", Pedir(web & UrlDeDatos(Pedir(web & "grafica.html?estacion=EST1", cookie).cuerpo) & "&draw=1&start=0&length=5", cookie).cuerpo)
             Assert.Equal(403, Pedir(web & "graph-fullscreen.html?estacion=EST9", cookie).codigo)
+            ' Los datos de históricos y de estadísticas de una estación que no es de ana: JSON sin filas
+            For Each datos In {UrlDeDatos(pagina.cuerpo), UrlDeDatos(pagina.cuerpo, "datos_json_e")}
+                Assert.Empty(New Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object()))(Pedir(web & datos.Replace("estacion=EST1", "estacion=EST9"), cookie).cuerpo)("data"))
+            Next
         End Sub)
     End Sub
 
@@ -396,10 +406,17 @@ Public Class ZeusWebTests
             Assert.Equal(200, api.codigo)
             Assert.Contains("user=ana", api.cuerpo)
 
+            Assert.Contains("<h1 class=""font-14"">ana</h1>", Pedir(web & "administracion-estaciones.html?estacion=EST1", cookie).cuerpo)
+
             Dim luis As New DraneVex.Globales.PropiedadesUsuarios With {.nombre = "luis", .contraseña = "clave-de-luis-1", .email = "luis@example.com"}
+            luis.estaciones_a_las_que_tiene_acceso.Add("EST1")
             Dim cookie_luis As String = UsuarioConSesion(web, luis)
             Assert.Equal(403, Pedir(web & "api_credentials.html", cookie_luis).codigo)
             Assert.DoesNotContain("api_credentials.html", Pedir(web & "administracion.html", cookie_luis).cuerpo)
+            ' Las propiedades de su estación, sin los usuarios que tienen acceso a ella: no administra usuarios
+            Dim propiedades_luis As String = Pedir(web & "administracion-estaciones.html?estacion=EST1", cookie_luis).cuerpo
+            Assert.Contains("Deposito norte", propiedades_luis)
+            Assert.DoesNotContain("<h1 class=""font-14"">ana</h1>", propiedades_luis)
         End Sub)
     End Sub
 
