@@ -124,9 +124,9 @@ Partial Module ZeusWeb
         result_builder.AppendLine("")
 
         If cookies.ContainsKey("appIOS") Then
-            ' Indexing cookies("usrzeus") directly throws when an appIOS cookie arrives without
-            ' it. UrlEncode escapes the angle brackets, quotes and ampersands in the value.
-            Dim codigo_jwt As String = HttpUtility.UrlEncode(cookies("usrzeus"))
+            ' When an appIOS cookie arrives without usrzeus, the token is written empty.
+            ' UrlEncode escapes the angle brackets, quotes and ampersands in the value.
+            Dim codigo_jwt As String = HttpUtility.UrlEncode(If(cookies.ContainsKey("usrzeus"), cookies("usrzeus"), ""))
             result_builder.AppendLine("                <div id=""jwt"" style=""display:none;"">" & codigo_jwt & "</div>")
         End If
 
