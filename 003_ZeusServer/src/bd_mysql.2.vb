@@ -142,7 +142,7 @@ Partial Module bd_mysql
 
         stringbuilder_consultas.Append("update canales_estaciones set " & _
                                                    "" & str_nombre_columna & " = " & str_nombre_valor & " " & _
-                                                   "where estacion = '" & If(estacion, "").Replace("'", "''") & "' and id_canal = " & CStr(idCanal) & ";")
+                                                   "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "' and id_canal = " & CStr(idCanal) & ";")
 
     End Sub
 
@@ -158,7 +158,7 @@ Partial Module bd_mysql
                                                                                              ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from tags_sinopticos_estaciones " & _
-                                       "where estacion = '" & If(estacion, "").Replace("'", "''") & "';")
+                                       "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -166,7 +166,7 @@ Partial Module bd_mysql
                                                                                                        ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from vistas_canales_estaciones " & _
-                                       "where estacion = '" & If(estacion, "").Replace("'", "''") & "';")
+                                       "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -174,7 +174,7 @@ Partial Module bd_mysql
                                                                                              ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from hcfx_estaciones " & _
-                                       "where estacion = '" & If(estacion, "").Replace("'", "''") & "';")
+                                       "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -182,7 +182,7 @@ Partial Module bd_mysql
                                                                                                             ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from reles_programables " & _
-                                       "where estacion = '" & If(estacion, "").Replace("'", "''") & "';")
+                                       "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -190,7 +190,7 @@ Partial Module bd_mysql
                                                                                                 ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from canales_estaciones " & _
-                                   "where estacion = '" & If(estacion, "").Replace("'", "''") & "';")
+                                   "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -198,7 +198,7 @@ Partial Module bd_mysql
                                                                                                                  ByRef stringbuilder_consultas As StringBuilder)
 
         stringbuilder_consultas.Append("DELETE from mascara_reenvio_alarmas_cliente " & _
-                                       "where estacion = '" & If(estacion, "").Replace("'", "''") & "';")
+                                       "where estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "';")
 
     End Sub
 
@@ -238,9 +238,9 @@ Partial Module bd_mysql
                                            "canales_estacion" & _
                                            ") " & _
                                            "VALUES " & _
-                                           "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
+                                           "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "','" + _
                                                   escapar_literal_cadena_bd_MySQL(destino_reenvio) + "','" + _
-                                                  If(estacion_reenvio, "").Replace("'", "''") + "','" + _
+                                                  escapar_literal_cadena_bd_MySQL(estacion_reenvio) + "','" + _
                                            String.Join(";", lista_canales.Select(Function(x) x.ToString).ToArray) + _
                                            "');")
 
@@ -258,7 +258,7 @@ Partial Module bd_mysql
                                                    "horario" & _
                                                    ") " & _
                                                    "VALUES " & _
-                                                   "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
+                                                   "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "','" + _
                                                           escapar_literal_cadena_bd_MySQL(destino_reenvio) + "','" + _
                                                           escapar_literal_cadena_bd_MySQL(horario_reenvio) + "'" + _
                                                    ");")
@@ -275,8 +275,8 @@ Partial Module bd_mysql
                                            "estacion" & _
                                            ") " & _
                                            "VALUES " & _
-                                           "('" + If(nombre_usuario, "").Replace("'", "''") + "','" + _
-                                                  If(estacion, "").Replace("'", "''") + "'" + _
+                                           "('" + escapar_literal_cadena_bd_MySQL(nombre_usuario) + "','" + _
+                                                  escapar_literal_cadena_bd_MySQL(estacion) + "'" + _
                                            ");")
 
     End Sub
@@ -308,7 +308,7 @@ Partial Module bd_mysql
 
         stringbuilder_consultas.Append("UPDATE dispositivosPushCliente set " & _
                                            "Fecha = '" + DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") + "'" + _
-                                           " where nombre_de_usuario = '" + If(nombre_de_usuario, "").Replace("'", "''") + "' and id_dispositivo='" + If(id_dispositivo, "").Replace("'", "''") + "'" + _
+                                           " where nombre_de_usuario = '" + escapar_literal_cadena_bd_MySQL(nombre_de_usuario) + "' and id_dispositivo='" + escapar_literal_cadena_bd_MySQL(id_dispositivo) + "'" + _
                                                    ";")
 
     End Sub
