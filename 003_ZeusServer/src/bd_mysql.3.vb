@@ -60,12 +60,12 @@ Partial Module bd_mysql
         "NombrePersonal", _
         "Apellidos"
                 String_campo = campo
-                String_valor = "'" & CStr(If(valor, "").Replace("'", "''")) & "'"
+                String_valor = "'" & CStr(escapar_literal_cadena_bd_MySQL(valor)) & "'"
             Case Else
                 Exit Sub
         End Select
 
-        stringbuilder_consultas.Append("update acceso_zeus set " & String_campo & " = " & String_valor & " where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("update acceso_zeus set " & String_campo & " = " & String_valor & " where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
 
     End Sub
@@ -76,9 +76,9 @@ Partial Module bd_mysql
         stringbuilder_consultas.Append("update acceso_zeus set " & _
                                        "AuthEncrypted = " & "'" & EncryptStringHMAC(DatosUsuarios(usuario).contraseña) & "'" & _
                                        ",AuthEncrypted2 = " & "'" & EncryptString(DatosUsuarios(usuario).contraseña) & "'" & _
-                                       ",email = " & "'" & If(DatosUsuarios(usuario).email, "").Replace("'", "''") & "'" & _
-                                       ",NombrePersonal = " & "'" & If(DatosUsuarios(usuario).nombre_personal, "").Replace("'", "''") & "'" & _
-                                       ",Apellidos = " & "'" & If(DatosUsuarios(usuario).apellidos, "").Replace("'", "''") & "'" & _
+                                       ",email = " & "'" & escapar_literal_cadena_bd_MySQL(DatosUsuarios(usuario).email) & "'" & _
+                                       ",NombrePersonal = " & "'" & escapar_literal_cadena_bd_MySQL(DatosUsuarios(usuario).nombre_personal) & "'" & _
+                                       ",Apellidos = " & "'" & escapar_literal_cadena_bd_MySQL(DatosUsuarios(usuario).apellidos) & "'" & _
                                        ",limite_dias_visualizacion_alarmas = " & DatosUsuarios(usuario).limite_dias_visualizacion_alarmas & _
                                        ",HistorEn = " & If(DatosUsuarios(usuario).HistorEn, 1, 0) & _
                                        ",GraphEn = " & If(DatosUsuarios(usuario).GraphEn, 1, 0) & _
@@ -96,74 +96,74 @@ Partial Module bd_mysql
                                        ",SynopticsOnDashboard = " & If(DatosUsuarios(usuario).sinopticos_en_dashboard, 1, 0) & _
                                        ",MapAsStartScreenApp = " & If(DatosUsuarios(usuario).mapa_en_vez_dashboard_apps, 1, 0) & _
                                        ",AdminUsersEn = " & If(DatosUsuarios(usuario).AdminUsersEn, 1, 0) & _
-                                       " where nombre_de_usuario = " & "'" & If(usuario, "").Replace("'", "''") & "'" & ";")
+                                       " where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(usuario) & "'" & ";")
 
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_informe_usuario_en_stringbuilder_bd_MySQL(ByVal nombre_usuario As String, ByVal nombre_informe As String, ByRef stringbuilder_consultas As StringBuilder)
-        stringbuilder_consultas.Append("DELETE from informes_cliente where nombre_de_usuario = " & "'" & If(nombre_usuario, "").Replace("'", "''") & "'" & " AND nombre_informe = '" & If(nombre_informe, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from informes_cliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_usuario) & "'" & " AND nombre_informe = '" & escapar_literal_cadena_bd_MySQL(nombre_informe) & "'" & ";")
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_usuario_login_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from acceso_zeus where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from acceso_zeus where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_usuario_mascara_reenvio_alarmas_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from mascara_reenvio_alarmas_cliente where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from mascara_reenvio_alarmas_cliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_usuario_horario_reenvio_alarmas_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from horario_reenvio_alarmas_cliente where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from horario_reenvio_alarmas_cliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_rename_estacion_mascara_reenvio_alarmas_en_stringbuilder_bd_MySQL(ByVal nombre_antiguo_estacion As String, ByVal nombre_nuevo_estacion As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("UPDATE mascara_reenvio_alarmas_cliente SET estacion = '" & If(nombre_nuevo_estacion, "").Replace("'", "''") & "'" & _
-                                       " where estacion = " & "'" & If(nombre_antiguo_estacion, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("UPDATE mascara_reenvio_alarmas_cliente SET estacion = '" & escapar_literal_cadena_bd_MySQL(nombre_nuevo_estacion) & "'" & _
+                                       " where estacion = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_antiguo_estacion) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_informes_usuario_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from informes_cliente where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from informes_cliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_usuario_estaciones_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from estaciones_cliente where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from estaciones_cliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_usuario_subusuarios_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from usuarios_cliente where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from usuarios_cliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_usuario_dispositivos_push_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from dispositivosPushCliente where nombre_de_usuario = " & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from dispositivosPushCliente where nombre_de_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & ";")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_delete_estacion_usuarios_en_stringbuilder_bd_MySQL(ByVal nombre_estacion As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from estaciones_cliente where estacion = " & "'" & If(nombre_estacion, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from estaciones_cliente where estacion = " & "'" & escapar_literal_cadena_bd_MySQL(nombre_estacion) & "'" & ";")
 
     End Sub
 
 
     Public Sub escribir_cadena_consulta_delete_subusuario_usuarios_en_stringbuilder_bd_MySQL(ByVal subusuario As String, ByRef stringbuilder_consultas As StringBuilder)
 
-        stringbuilder_consultas.Append("DELETE from usuarios_cliente where sub_usuario = " & "'" & If(subusuario, "").Replace("'", "''") & "'" & ";")
+        stringbuilder_consultas.Append("DELETE from usuarios_cliente where sub_usuario = " & "'" & escapar_literal_cadena_bd_MySQL(subusuario) & "'" & ";")
 
     End Sub
 
@@ -173,35 +173,35 @@ Partial Module bd_mysql
 #Region "cierre_y_reconocimiento_alarmas"
     Public Sub escribir_cadena_consulta_marcar_reconocida_alarma_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByVal dato As String, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", reconocida_por=" & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & _
-                                                  " where Dato = '" & If(dato, "").Replace("'", "''") & "'" & " and reconocida_por='';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", reconocida_por=" & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & _
+                                                  " where Dato = '" & escapar_literal_cadena_bd_MySQL(dato) & "'" & " and reconocida_por='';")
 
     End Sub
 
 
     Public Sub escribir_cadena_consulta_marcar_cerrada_alarma_en_stringbuilder_bd_MySQL(ByVal nombre_de_usuario As String, ByVal dato As String, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", cerrada_por=" & "'" & If(nombre_de_usuario, "").Replace("'", "''") & "'" & _
-                                                  " where Dato = '" & If(dato, "").Replace("'", "''") & "'" & " and cerrada_por='';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", cerrada_por=" & "'" & escapar_literal_cadena_bd_MySQL(nombre_de_usuario) & "'" & _
+                                                  " where Dato = '" & escapar_literal_cadena_bd_MySQL(dato) & "'" & " and cerrada_por='';")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_modificar_comentario_alarma_en_stringbuilder_bd_MySQL(ByVal dato As String, ByRef comentario As String, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set comentarios = " & "'" & If(comentario, "").Replace("'", "''") & "'" & _
-                                                  " where Dato = '" & If(dato, "").Replace("'", "''") & "';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set comentarios = " & "'" & escapar_literal_cadena_bd_MySQL(comentario) & "'" & _
+                                                  " where Dato = '" & escapar_literal_cadena_bd_MySQL(dato) & "';")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_marcar_como_cerrada_todas_alarmas_canal_restaurado_en_stringbuilder_bd_MySQL(ByVal estacion As String, ByVal canal As Integer, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", cerrada_por = '$$_ZEUS__$$' where Estacion = '" & If(estacion, "").Replace("'", "''") & "' and Canal = " & canal & " and cerrada_por = '';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_cerrada = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", cerrada_por = '$$_ZEUS__$$' where Estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "' and Canal = " & canal & " and cerrada_por = '';")
 
     End Sub
 
     Public Sub escribir_cadena_consulta_marcar_como_reconocida_todas_alarmas_canal_restaurado_en_stringbuilder_bd_MySQL(ByVal estacion As String, ByVal canal As Integer, ByRef stringbuilder_consulta_inserciones As StringBuilder)
 
-        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", reconocida_por = '$$_ZEUS__$$' where Estacion = '" & If(estacion, "").Replace("'", "''") & "' and Canal = " & canal & " and reconocida_por = '';")
+        stringbuilder_consulta_inserciones.Append("UPDATE SMS set Fecha_reconocida = " & "'" & System.DateTime.UtcNow.ToString("yyyy-MM-dd HH\:mm\:ss") & "'" & ", reconocida_por = '$$_ZEUS__$$' where Estacion = '" & escapar_literal_cadena_bd_MySQL(estacion) & "' and Canal = " & canal & " and reconocida_por = '';")
 
     End Sub
 #End Region
