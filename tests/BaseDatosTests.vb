@@ -73,6 +73,10 @@ Public Class BaseDatosTests
             ' La importación acaba cuando el servidor vuelve a admitir clientes
             Assert.True(Esperar(Function() comunicaciones_con_ui.mensaje_que_debe_aparecer_en_formulario_ImportarRegistrosDeBDantigua = "CLOSE" AndAlso Not Globales.InstanciaCommsServer.RefuseSoftwareClients.valor, 60))
             Assert.Equal({New Date(2026, 1, 2, 3, 4, 5), New Date(2026, 1, 2, 3, 5, 5)}, (Await Leer(estacion)).ToArray)
+            ' Con límite de registros y el más reciente primero (tabla de históricos de la web) llegan los últimos
+            Dim recientes = Await bd.abrir_historicos(bd.nueva_variable_bd(), bd.LecturaEscritura.Lectura, estacion, bd.MetodoOrdenacionBD.PrimeroMasReciente, "02/01/2026", "00:00:00", "03/01/2026", "00:00:00", Nothing, "", True, "", "00:00:00", 1)
+            Assert.Equal(New Date(2026, 1, 2, 3, 5, 5), CDate(bd.obtener_dato_BD(recientes.base_datos, "Fecha")))
+            bd.cerrar_base_datos_historicos(recientes.base_datos)
             Assert.Equal("MySQL", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", ""))
             Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
             comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("luis" & estacion, "Luis", "", "", "clave2")
