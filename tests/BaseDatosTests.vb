@@ -80,10 +80,14 @@ Public Class BaseDatosTests
             Assert.Equal("MySQL", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", ""))
             Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
             comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("luis" & estacion, "Luis", "", "", "clave2")
+            ' Un usuario de dominio se guarda con su barra invertida
+            comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("EMPRESA\pepe" & estacion, "Pepe", "", "", "clave3")
             ' Como al arrancar: los usuarios se vuelven a leer de MariaDB cuando se han escrito
             Assert.True(Esperar(Function() UsuarioEscritoEnBD("acceso_zeus", "luis" & estacion), 30))
+            Assert.True(Esperar(Function() UsuarioEscritoEnBD("acceso_zeus", "EMPRESA\pepe" & estacion), 30))
             Assert.True(Await GeneralConsole.LoadUsersFromBD())
             Assert.Equal("general.html", Entrar("luis" & estacion, "clave2"))
+            Assert.Equal("general.html", Entrar("EMPRESA\pepe" & estacion, "clave3"))
             Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
             Assert.Equal("index.html?error=1", Entrar("ana" & estacion, "clave2"))
 
