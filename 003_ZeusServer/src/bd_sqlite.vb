@@ -101,7 +101,8 @@ Partial Module bd_sqlite
                     Try
                         base_datos.transaccion.Commit()
                         success = True
-                    Catch
+                    Catch ex As Exception
+                        addtoErrorlog(ex.ToString)
                         success = False
                         System.Threading.Thread.Sleep(30000)
                     End Try
@@ -158,7 +159,8 @@ Partial Module bd_sqlite
                     Try
                         base_datos.transaccion.Commit()
                         success = True
-                    Catch
+                    Catch ex As Exception
+                        addtoErrorlog(ex.ToString)
                         success = False
                         System.Threading.Thread.Sleep(30000)
                     End Try
@@ -219,7 +221,8 @@ Partial Module bd_sqlite
                     Try
                         base_datos.transaccion.Commit()
                         success = True
-                    Catch
+                    Catch ex As Exception
+                        addtoErrorlog(ex.ToString)
                         success = False
                         System.Threading.Thread.Sleep(30000)
                     End Try
@@ -276,7 +279,8 @@ Partial Module bd_sqlite
                     Try
                         base_datos.transaccion.Commit()
                         success = True
-                    Catch
+                    Catch ex As Exception
+                        addtoErrorlog(ex.ToString)
                         success = False
                         System.Threading.Thread.Sleep(30000)
                     End Try
@@ -332,7 +336,8 @@ Partial Module bd_sqlite
                     Try
                         base_datos.transaccion.Commit()
                         success = True
-                    Catch
+                    Catch ex As Exception
+                        addtoErrorlog(ex.ToString)
                         success = False
                         System.Threading.Thread.Sleep(30000)
                     End Try
