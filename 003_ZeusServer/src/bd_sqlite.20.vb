@@ -113,7 +113,7 @@ Partial Module bd_sqlite
 
 
         While Not otro_error
-            Dim transaccion_commandsql As SQLiteCommand
+            Dim transaccion_commandsql As SQLiteCommand = Nothing
 
             Try
 
@@ -152,6 +152,8 @@ Partial Module bd_sqlite
 
 
             Catch excepcion As Exception
+
+                If transaccion_commandsql IsNot Nothing Then transaccion_commandsql.Dispose()
 
                 addtoErrorlog(excepcion.ToString)
                 If hay_que_reintentar = True Then addToSQLErrors(consulta_inserciones_estaciones)
@@ -189,7 +191,7 @@ Partial Module bd_sqlite
 
 
         While Not otro_error
-            Dim transaccion_commandsql As SQLiteCommand
+            Dim transaccion_commandsql As SQLiteCommand = Nothing
 
             Try
 
@@ -230,6 +232,8 @@ Partial Module bd_sqlite
 
 
             Catch excepcion As Exception
+
+                If transaccion_commandsql IsNot Nothing Then transaccion_commandsql.Dispose()
 
 
                 addtoErrorlog(excepcion.ToString)
