@@ -71,6 +71,9 @@ Public Class ComandosTests
                                         Return CLng(New SQLite.SQLiteCommand("SELECT COUNT(*) FROM comandos_encolados_estaciones", conexion).ExecuteScalar()) = 2
                                     End Using
                                 End Function, 15))
+            'El otro arranque abre la BD aunque un arranque interrumpido dejara su archivo de prueba de escritura
+            File.WriteAllText(Path.Combine(carpeta_bd, "tempFile.tmp"), "")
+            Assert.Equal("", Task.Run(Function() ZeusServer.bd.inicializar_base_datos(ZeusServer.bd.tipo_DBMS.SQLite)).Result)
             Dim otro = NuevoServidor(New Dictionary(Of String, String))
             Task.Run(AddressOf otro.LoadConf).Wait()
             Dim guardado = otro.colas_comandos_enviar_estaciones("EST9").ToList
