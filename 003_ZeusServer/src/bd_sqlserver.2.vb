@@ -144,7 +144,7 @@ Partial Module bd_sqlserver
 
         ' The device id is cut to 500 characters. Fecha is the current UTC time to the second,
         ' taken when the statement is built rather than when the batch runs.
-        stringbuilder_consultas.Append("INSERT INTO dispositivosPushCliente (nombre_de_usuario, id_dispositivo, tipo, Fecha) VALUES ('" & If(nombre_usuario, "").Replace("'", "''") & "','" & Left(If(id_dispositivo, "").Replace("'", "''"), 500) & "','" & If(tipo, "").Replace("'", "''") & "','" & Date.UtcNow.ToString("yyyyMMdd HH\:mm\:ss") & "');")
+        stringbuilder_consultas.Append("INSERT INTO dispositivosPushCliente (nombre_de_usuario, id_dispositivo, tipo, Fecha) VALUES ('" & If(nombre_usuario, "").Replace("'", "''") & "','" & Left(If(id_dispositivo, ""), 500).Replace("'", "''") & "','" & If(tipo, "").Replace("'", "''") & "','" & Date.UtcNow.ToString("yyyyMMdd HH\:mm\:ss") & "');")
 
     End Sub
 
