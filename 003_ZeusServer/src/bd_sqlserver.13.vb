@@ -72,16 +72,17 @@ Partial Module bd_sqlserver
 
         Try
 
-            Dim comando As SqlCommand = SQLconnect.CreateCommand
-            ' The primary key must be NONCLUSTERED because a table has only one clustered index,
-            ' and IndiceSMS takes it. UNIQUE (Dato) rejects a repeated Dato, and SQL Server allows
-            ' only one row with a NULL Dato.
-            comando.CommandText = "CREATE TABLE SMS(N_ORDEN INTEGER NOT NULL IDENTITY (1,1) PRIMARY KEY NONCLUSTERED, Estacion varchar(50) NOT NULL, Numero varchar(20) NOT NULL, Fecha datetime NOT NULL, Motivo SMALLINT NOT NULL, Canal SMALLINT NOT NULL, Dato varchar(300), Fecha_reconocida datetime, reconocida_por varchar(100) not null default '$$_ZEUS__$$', Fecha_cerrada datetime, cerrada_por varchar(100) not null default '$$_ZEUS__$$', comentarios varchar(900) not null default '', UNIQUE (Dato));"
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando = SQLconnect.CreateCommand
-            comando.CommandText = "CREATE CLUSTERED INDEX IndiceSMS ON SMS (Estacion, Fecha);"
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando.Dispose()
+            Using comando As SqlCommand = SQLconnect.CreateCommand
+                ' The primary key must be NONCLUSTERED because a table has only one clustered index,
+                ' and IndiceSMS takes it. UNIQUE (Dato) rejects a repeated Dato, and SQL Server allows
+                ' only one row with a NULL Dato.
+                comando.CommandText = "CREATE TABLE SMS(N_ORDEN INTEGER NOT NULL IDENTITY (1,1) PRIMARY KEY NONCLUSTERED, Estacion varchar(50) NOT NULL, Numero varchar(20) NOT NULL, Fecha datetime NOT NULL, Motivo SMALLINT NOT NULL, Canal SMALLINT NOT NULL, Dato varchar(300), Fecha_reconocida datetime, reconocida_por varchar(100) not null default '$$_ZEUS__$$', Fecha_cerrada datetime, cerrada_por varchar(100) not null default '$$_ZEUS__$$', comentarios varchar(900) not null default '', UNIQUE (Dato));"
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
+            Using comando As SqlCommand = SQLconnect.CreateCommand
+                comando.CommandText = "CREATE CLUSTERED INDEX IndiceSMS ON SMS (Estacion, Fecha);"
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
 
         Catch ex As Exception
 
@@ -98,13 +99,14 @@ Partial Module bd_sqlserver
         Try
 
 
-            Dim comando As SqlCommand = SQLconnect.CreateCommand
-            comando.CommandText = "CREATE TABLE estadisticas_estaciones(Estacion varchar(50) NOT NULL, Fecha datetime NOT NULL, num_historicos INTEGER NOT NULL, num_alarmas INTEGER NOT NULL, num_bytes_enviados INTEGER NOT NULL, num_bytes_recibidos INTEGER NOT NULL, nueva_conexion bit NOT NULL default 0, comentarios varchar(300));"
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando = SQLconnect.CreateCommand
-            comando.CommandText = "CREATE CLUSTERED INDEX IndiceEstadisticasEstaciones ON estadisticas_estaciones (Estacion, Fecha);"
-            Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
-            comando.Dispose()
+            Using comando As SqlCommand = SQLconnect.CreateCommand
+                comando.CommandText = "CREATE TABLE estadisticas_estaciones(Estacion varchar(50) NOT NULL, Fecha datetime NOT NULL, num_historicos INTEGER NOT NULL, num_alarmas INTEGER NOT NULL, num_bytes_enviados INTEGER NOT NULL, num_bytes_recibidos INTEGER NOT NULL, nueva_conexion bit NOT NULL default 0, comentarios varchar(300));"
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
+            Using comando As SqlCommand = SQLconnect.CreateCommand
+                comando.CommandText = "CREATE CLUSTERED INDEX IndiceEstadisticasEstaciones ON estadisticas_estaciones (Estacion, Fecha);"
+                Await comando.ExecuteNonQueryAsync.ConfigureAwait(False)
+            End Using
 
         Catch ex As Exception
 
