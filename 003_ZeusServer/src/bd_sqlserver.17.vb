@@ -115,6 +115,7 @@ Partial Module bd_sqlserver
                 acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
+                If cmd3 IsNot Nothing Then cmd3.Dispose()
                 'por ahora añado el error del primer deadlock (el "deadlock will roll back the other transaction" que puede saltar
 
                 If debug_alarmas = "1" Or debug_alarmas = "2" Then addToRequestlog(" -- debug add_batch_alarmas_bd_SQLServer excepcion: " & ex.ToString)
@@ -176,6 +177,7 @@ Partial Module bd_sqlserver
                 acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
+                If cmd3 IsNot Nothing Then cmd3.Dispose()
 
                 addtoErrorlog(ex.ToString & " primer intento = " & hay_deadlock)
 
@@ -232,6 +234,7 @@ Partial Module bd_sqlserver
                 acceso_bd_correcto = exception_guardada Is Nothing
                 cadena_excepcion_guardar = True
             Catch ex As Exception
+                If cmd3 IsNot Nothing Then cmd3.Dispose()
 
                 addtoErrorlog(ex.ToString & " primer intento = " & hay_deadlock)
 
@@ -292,6 +295,7 @@ Partial Module bd_sqlserver
 
                 cadena_excepcion_guardar = True
             Catch ex As Exception
+                If cmd3 IsNot Nothing Then cmd3.Dispose()
 
                 addtoErrorlog(ex.ToString & " primer intento = " & hay_deadlock)
 
