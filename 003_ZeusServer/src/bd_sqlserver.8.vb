@@ -113,8 +113,9 @@ Partial Module bd_sqlserver
                         ' another attempt; any other failure ends it with hay_resultados and
                         ' acceso_bd_correcto False. A retried attempt waits these 5 s plus the 30
                         ' s in Finally, 35 s in all.
-                        bucle_interno = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005") Or ex.ToString.Contains("0x80131904"))
+                        bucle_interno = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005"))
                         If Not bucle_interno Then
+                            cerrar_base_datos_SQLServer(base_datos)
                             Threading.Thread.Sleep(5000)
                         End If
                     End Try
@@ -141,10 +142,9 @@ Partial Module bd_sqlserver
                             End Try
                         End If
                         primer_intento = False
-                        ' Unlike the read branch, 0x80131904 is not in this list, so that error
-                        ' ends the loop at once here.
                         bucle_interno = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005"))
                         If Not bucle_interno Then
+                            cerrar_base_datos_SQLServer(base_datos)
                             Threading.Thread.Sleep(5000)
                         End If
                     End Try
