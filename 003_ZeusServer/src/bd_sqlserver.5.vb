@@ -183,9 +183,9 @@ Partial Module bd_sqlserver
                         End If
 
                         primer_intento = False
-                        ' Only timeouts and these two error codes retry. Any other read error ends
+                        ' Only timeouts and this error code retry. Any other read error ends
                         ' the loop with acceptance false.
-                        terminado = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005") Or ex.ToString().Contains("0x80131904"))
+                        terminado = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005"))
                         If Not hacer_reintentos Then
                             terminado = True
                             acceso_correcto = False
@@ -226,7 +226,6 @@ Partial Module bd_sqlserver
                         End If
 
                         primer_intento = False
-                        ' Unlike the read path, 0x80131904 does not trigger a retry here.
                         terminado = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005"))
                         If Not hacer_reintentos Then
                             terminado = True
