@@ -86,7 +86,7 @@ Partial Module bd_sqlserver
 
                         ' Retry only when the exception text names a timeout or one of these
                         ' codes. Any other error ends the loop with hay_resultados False.
-                        consulta_finalizada = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005") Or ex.ToString().Contains("0x80131904"))
+                        consulta_finalizada = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005"))
                         ' The queued-commands table never retries a failed read.
                         If tabla = "comandos_encolados_estaciones" Then
                             consulta_finalizada = True
@@ -134,7 +134,7 @@ Partial Module bd_sqlserver
 
                         primer_intento = False
 
-                        ' The write path retries on the same markers except 0x80131904.
+                        ' The write path retries on the same markers.
                         consulta_finalizada = Not (ex.ToString().Contains("Timeout") Or ex.ToString().Contains("tiempo de espera") Or ex.ToString().Contains("0x80004005"))
 
                         If Not consulta_finalizada Then
