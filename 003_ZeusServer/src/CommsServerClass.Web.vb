@@ -229,7 +229,7 @@ Partial Public Class CommsServerClass
     Private Function PaginaMapa(usuario As String, parametros_get As Dictionary(Of String, String), cookies As Dictionary(Of String, String), ip As String) As String
         ' DevolverMapa lee Idiom(idioma - 1): sin idioma elegido (0, los textos sin traducir) va el primero, Español
         Dim idioma As Short = If(Lang.LangSel > 0, Lang.LangSel, 1S)
-        If cookies.ContainsKey("lang") AndAlso Val(cookies("lang")) > 0 Then idioma = CShort(Val(cookies("lang")))
+        If cookies.ContainsKey("lang") AndAlso Val(cookies("lang")) > 0 AndAlso Val(cookies("lang")) < Short.MaxValue Then idioma = CShort(Val(cookies("lang")))
         Dim alarmas As Dictionary(Of String, Integer) = ConBDDiccionario(usuario)
         Dim estacion As String = "", longitud As String = "", latitud As String = ""
         parametros_get.TryGetValue("estacion", estacion)
@@ -329,7 +329,7 @@ Partial Public Class CommsServerClass
         If id_informe = "" OrElse Not DatosUsuarios(usuario).Reports.ContainsKey(id_informe) Then Return Texto("404", "Not Found")
         Dim informe As Globales.Reports = DatosUsuarios(usuario).Reports(id_informe)
         Dim idioma As Short = Lang.LangSel
-        If cookies.ContainsKey("lang") AndAlso Val(cookies("lang")) > 0 Then idioma = CShort(Val(cookies("lang")))
+        If cookies.ContainsKey("lang") AndAlso Val(cookies("lang")) > 0 AndAlso Val(cookies("lang")) < Short.MaxValue Then idioma = CShort(Val(cookies("lang")))
         Dim inicio As Date, fin As Date
         ZeusWeb.obtener_fechas_desde_parametros_get(parametros_get, inicio, fin)
         Dim resolucion As Integer = informe.id_resolucion_informe

@@ -16,7 +16,7 @@ Partial Module ZeusWeb
 
     Dim salida As New StringBuilder
     Dim idioma As Short = LangSel
-    If cookies.ContainsKey("lang") Then
+    If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
       idioma = Val(cookies("lang"))
     End If
     Dim usuario As String = ""
@@ -99,7 +99,7 @@ Partial Module ZeusWeb
 
     Dim salida As New StringBuilder
     Dim idioma As Short = LangSel
-    If cookies.ContainsKey("lang") Then
+    If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
       idioma = Val(cookies("lang"))
     End If
     Dim usuario As String = ""
@@ -181,7 +181,7 @@ Partial Module ZeusWeb
   Public Function DevolverDatosJSONUsuariosPropios(ByRef parametros_get As Dictionary(Of String, String), ByRef parametros_post As Dictionary(Of String, String), ByRef cookies As Dictionary(Of String, String)) As String
     Dim salida As New StringBuilder
     Dim idioma As Short = LangSel
-    If cookies.ContainsKey("lang") Then
+    If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
       idioma = Val(cookies("lang"))
     End If
     Dim usuario As String = ""
@@ -244,7 +244,7 @@ Partial Module ZeusWeb
   Public Function DevolverDatosJSONEstacionesDestacadas(ByRef parametros_get As Dictionary(Of String, String), ByRef parametros_post As Dictionary(Of String, String), ByRef cookies As Dictionary(Of String, String)) As String
     Dim salida As New StringBuilder
     Dim idioma As Short = LangSel
-    If cookies.ContainsKey("lang") Then
+    If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
       idioma = Val(cookies("lang"))
     End If
     Dim usuario As String = ""
@@ -269,7 +269,7 @@ Partial Module ZeusWeb
 
     Dim salida As New StringBuilder
     Dim idioma As Short = LangSel
-    If cookies.ContainsKey("lang") Then
+    If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
       idioma = Val(cookies("lang"))
     End If
     Dim usuario As String = ""

@@ -20,9 +20,8 @@ Partial Module ZeusWeb
 
     Dim idioma As Int16 = Lang.LangSel
     ' Val reads the leading number of the cookie and gives 0 when there is none, so "2x" gives 2.
-    ' The Double it returns is narrowed to Int16 under Option Strict Off, so a value outside
-    ' -32768..32767 throws instead of falling back to Lang.LangSel.
-    If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+    ' A value outside the Int16 range is ignored.
+    If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then idioma = Val(cookies("lang"))
 
     ' Starts empty so the lookup below has a key even when the login cookie cannot be read.
     Dim usuario As String = ""

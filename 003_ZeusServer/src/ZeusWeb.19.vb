@@ -11,7 +11,7 @@ Partial Module ZeusWeb
         Dim salida As New System.Text.StringBuilder
         Dim idioma As Int16 = Lang.LangSel
         ' Val yields 0 for a non-numeric cookie, and the result is narrowed to Int16.
-        If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then idioma = Val(cookies("lang"))
 
         Dim usuario As String = ""
         cookiesTryGetLoginValue(cookies, "usrzeus", usuario)

@@ -18,7 +18,7 @@ Partial Module ZeusWeb
         Dim sb As New StringBuilder
 
         Dim langsel = Lang.LangSel
-        If cookies.ContainsKey("lang") Then
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then
             langsel = Val(cookies("lang"))
         End If
 

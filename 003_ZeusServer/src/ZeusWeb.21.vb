@@ -13,8 +13,8 @@ Partial Module ZeusWeb
         Dim sb As New StringBuilder()
         Dim idioma As Int16 = langsel
         ' Val reads only the leading number of the cookie, so "3x" gives 3 and text with no number
-        ' gives 0. A value outside the Int16 range throws OverflowException when converted.
-        If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+        ' gives 0. A value outside the Int16 range is ignored.
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then idioma = Val(cookies("lang"))
         Dim username As String = ""
         cookiesTryGetLoginValue(cookies, "usrzeus", username)
 
@@ -128,7 +128,7 @@ Partial Module ZeusWeb
     Public Async Function DevolverPaginaAdministracionMisSesiones(conexion_bd As Object, parametros_get As Dictionary(Of String, String), cookies As Dictionary(Of String, String)) As Task(Of String)
         Dim sb As New StringBuilder()
         Dim idioma As Int16 = langsel
-        If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then idioma = Val(cookies("lang"))
         Dim username As String = ""
         cookiesTryGetLoginValue(cookies, "usrzeus", username)
 

@@ -12,9 +12,8 @@ Partial Module ZeusWeb
         ' Lang.LangSel is the fallback used when no "lang" cookie is sent.
         Dim langSel As Short = Lang.LangSel
         ' A "lang" cookie overrides the default language. Val returns 0 for non-numeric text, so
-        ' such a cookie selects language 0. A number outside the Short range makes CShort throw
-        ' OverflowException, and the page is not built.
-        If cookies.ContainsKey("lang") Then langSel = CShort(Val(cookies("lang")))
+        ' such a cookie selects language 0. A number outside the Short range is ignored.
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then langSel = CShort(Val(cookies("lang")))
         Dim nombre_usuario = ""
         ' The user name comes from the "usrzeus" login cookie. Whatever value is left in
         ' nombre_usuario is checked against DatosUsuarios on the next line before anything is

@@ -10,10 +10,9 @@ Partial Module ZeusWeb
         Dim res As New Text.StringBuilder
 
         Dim idioma As Short = Lang.LangSel
-        ' Val reads only leading digits, so "2x" gives 2 and a non-numeric cookie gives 0. The
-        ' Double is narrowed to Short, so a value outside -32768..32767 throws OverflowException
-        ' instead of falling back to Lang.LangSel.
-        If cookies.ContainsKey("lang") Then idioma = Val(cookies("lang"))
+        ' Val reads only leading digits, so "2x" gives 2 and a non-numeric cookie gives 0. A value
+        ' outside the Short range is ignored.
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then idioma = Val(cookies("lang"))
 
         Dim usuario As String = ""
         cookiesTryGetLoginValue(cookies, "usrzeus", usuario)

@@ -109,7 +109,7 @@ Partial Module ZeusWeb
 
     ' Idioma de la cookie lang, o el del servidor sin ella
     Private Function IdiomaPagina(cookies As Dictionary(Of String, String)) As Short
-        If cookies.ContainsKey("lang") Then Return CShort(Val(cookies("lang")))
+        If cookies.ContainsKey("lang") AndAlso Math.Abs(Val(cookies("lang"))) < Short.MaxValue Then Return CShort(Val(cookies("lang")))
         Return Lang.LangSel
     End Function
 
