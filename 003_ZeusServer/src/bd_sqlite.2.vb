@@ -144,7 +144,7 @@ Partial Module bd_sqlite
         Dim soporta_microplc_v2_SQL As Short = If(datos_estacion.soporta_microplc_v2 = True, 1, 0)
 
         ' The column list and the VALUES list must stay in the same order, so a new column needs
-        ' its value at the same position. avisar_nivel_bajo_bateria is always written as 1.
+        ' its value at the same position.
         ' Trailing semicolons are trimmed from the sums, so "1", "2", "" gives "1;2". Remarks are
         ' cut to 4000 characters before quotes are doubled. A missing ZEUSDEFVIEW view gives an
         ' empty canales_por_defecto.
@@ -218,7 +218,7 @@ Partial Module bd_sqlite
         fecha_ultimos_valores_conocidos & "'," &
         datos_estacion.Channels_last_known_values.Battery.ToString("0.###", Globalization.CultureInfo.InvariantCulture) & "," &
         datos_estacion.NivelAlarmaBateria.ToString("0.###", Globalization.CultureInfo.InvariantCulture) & "," &
-        "1" & "," &
+        If(datos_estacion.AvisarNivelAlarmaBateriaBajo, "1", "0") & "," &
         RPAutoSQL & "," &
         informes_automaticos_maximos_y_minimos_modo_solo_historico & ",'" &
         If(datos_estacion.RPAuto_header_string, "").Replace("'", "''") & "'," &
