@@ -113,7 +113,7 @@ Partial Module bd_sqlite
                             ' station, not in total. With three stations, up to three times
                             ' limite_registros rows can come back.
                             If limite_registros > 0 Then
-                                consulta_sql &= " LIMIT " & CStr(limite_registros)
+                                consulta_sql &= " ORDER BY Fecha " & direction & " LIMIT " & CStr(limite_registros)
                             End If
 
                             'cerramos la consulta del select
@@ -169,7 +169,7 @@ Partial Module bd_sqlite
                         consulta_sql &= " Fecha BETWEEN '" & h1_convertido & "' AND '" & h2_convertido & "'"
 
                         If limite_registros > 0 Then
-                            consulta_sql &= " LIMIT " & CStr(limite_registros)
+                            consulta_sql &= " ORDER BY Fecha " & direction & " LIMIT " & CStr(limite_registros)
                         End If
 
                         'cerramos la consulta del select

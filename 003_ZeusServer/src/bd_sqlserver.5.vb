@@ -64,14 +64,14 @@ Partial Module bd_sqlserver
                             parametros.Add(nombre_parametro, clave_estacion)
                             indice_estacion += 1
 
-                            cadena_consulta = cadena_consulta & "SELECT" & If(limite_registros > 0, " TOP " & CStr(limite_registros), "") & " Estacion, Fecha, Motivo, Canal, Dato FROM Historicos WITH (NOLOCK) where Estacion = " & nombre_parametro & " AND Canal IN("
+                            cadena_consulta = cadena_consulta & "SELECT * FROM (SELECT" & If(limite_registros > 0, " TOP " & CStr(limite_registros), "") & " Estacion, Fecha, Motivo, Canal, Dato FROM Historicos WITH (NOLOCK) where Estacion = " & nombre_parametro & " AND Canal IN("
                             For Each num As Short In canales_por_estacion(clave_estacion)
                                 cadena_consulta = cadena_consulta & CStr(num) & ","
                             Next
                             ' Drops the trailing comma after the last channel number.
                             cadena_consulta = Left(cadena_consulta, cadena_consulta.Length - 1)
                             cadena_consulta &= ") AND"
-                            cadena_consulta = cadena_consulta & " Fecha BETWEEN @fecha_desde AND @fecha_hasta"
+                            cadena_consulta = cadena_consulta & " Fecha BETWEEN @fecha_desde AND @fecha_hasta" & If(limite_registros > 0, " ORDER BY Fecha " & orden, "") & ") s"
                             cadena_consulta &= " UNION ALL "
                         Next
 
@@ -92,7 +92,7 @@ Partial Module bd_sqlserver
                             ' Comparison rows are shifted by the gap in seconds between the two
                             ' start dates so they line up with the main period. Their channel is
                             ' lowered by 1000 so callers can tell them from main rows.
-                            consulta_comparativa = "SELECT" & If(limite_registros > 0, " TOP " & CStr(limite_registros), "") & " Estacion, Fecha, Motivo, Canal, Dato FROM (" & cadena_consulta & " ) a UNION ALL SELECT Estacion, DATEADD(second, " & (DateTime.ParseExact(fecha_desde, "yyyyMMdd HH\:mm\:ss.FFF", Nothing) - DateTime.ParseExact(fecha_desde_comparativa, "yyyyMMdd HH\:mm\:ss.FFF", Nothing)).TotalSeconds.ToString(Globalization.CultureInfo.InvariantCulture) & ", b.Fecha) As Fecha, Motivo, (b.Canal - 1000) As Canal, Dato FROM (" & cadena_consulta.Replace("@fecha_desde", "@fecha_desde_comparativa").Replace("@fecha_hasta", "@fecha_hasta_comparativa") & ") b"
+                            consulta_comparativa = "SELECT * FROM (SELECT" & If(limite_registros > 0, " TOP " & CStr(limite_registros), "") & " Estacion, Fecha, Motivo, Canal, Dato FROM (" & cadena_consulta & " ) a" & If(limite_registros > 0, " ORDER BY Fecha " & orden, "") & ") a UNION ALL SELECT Estacion, DATEADD(second, " & (DateTime.ParseExact(fecha_desde, "yyyyMMdd HH\:mm\:ss.FFF", Nothing) - DateTime.ParseExact(fecha_desde_comparativa, "yyyyMMdd HH\:mm\:ss.FFF", Nothing)).TotalSeconds.ToString(Globalization.CultureInfo.InvariantCulture) & ", b.Fecha) As Fecha, Motivo, (b.Canal - 1000) As Canal, Dato FROM (" & cadena_consulta.Replace("@fecha_desde", "@fecha_desde_comparativa").Replace("@fecha_hasta", "@fecha_hasta_comparativa") & ") b"
                             cadena_consulta = consulta_comparativa
                         End If
                     Else
