@@ -24,7 +24,7 @@ Partial Module bd_sqlserver
             Try
                 base_datos.transaccion.Commit()
             Catch ex As Exception
-
+                addtoErrorlog(ex.ToString)
             End Try
         End If
 
