@@ -121,9 +121,9 @@ Partial Module bd_sqlserver
                     ' The list is entries joined by "$", each "tipo:id", with colons inside the id
                     ' written as "___dospuntos___". For example,
                     ' "ios:ab___dospuntos___cd$androidFCM:xy" gives {"ab:cd" -> "ios", "xy" ->
-                    ' "androidFCM"}. A repeated id or an entry without ":" throws here, which ends
-                    ' the move in the outer Catch before the column is cleared.
-                    Dim dict As Dictionary(Of String, String) = Split(kvp.Value, "$").Select(Function(kvp2 As String) kvp2.Split(":")).ToDictionary(Function(kvp2 As String()) kvp2(1).Replace("___dospuntos___", ":"), Function(kvp2 As String()) kvp2(0))
+                    ' "androidFCM"}. An entry without ":" is skipped, and a repeated id keeps the
+                    ' type of its last entry.
+                    Dim dict As Dictionary(Of String, String) = Split(kvp.Value, "$").Select(Function(kvp2 As String) kvp2.Split(":")).Where(Function(kvp2 As String()) kvp2.Length > 1).GroupBy(Function(kvp2 As String()) kvp2(1).Replace("___dospuntos___", ":")).ToDictionary(Function(g) g.Key, Function(g) g.Last()(0))
 
                     For Each kvp2 As KeyValuePair(Of String, String) In dict
                         ' Only these two types are kept, with ids of 11 to 499 characters so they
