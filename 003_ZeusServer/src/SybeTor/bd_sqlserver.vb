@@ -77,7 +77,7 @@ Partial Module bd_sqlserver
                         primer_intento = False
                         ' The loop retries only when the exception text carries a timeout marker
                         ' or one of these codes. Any other error ends the loop with nothing read.
-                        error_filas = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005") Or ex.ToString.Contains("0x80131904"))
+                        error_filas = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005"))
                         ' A retry waits 5 s here and then 30 s more in Finally, so 35 s in total.
                         If error_filas = False Then
                             cerrar_base_datos_SQLServer(base_datos)
@@ -107,7 +107,7 @@ Partial Module bd_sqlserver
 
                         End If
                         primer_intento = False
-                        ' Unlike the read path, 0x80131904 does not trigger a retry here.
+                        ' The write path retries on the same markers as the read path.
                         error_filas = Not (ex.ToString.Contains("Timeout") Or ex.ToString.Contains("tiempo de espera") Or ex.ToString.Contains("0x80004005"))
                         If error_filas = False Then
                             cerrar_base_datos_SQLServer(base_datos)
