@@ -8,12 +8,14 @@ Partial Module bd
         ' Every call returns the handle to use next, so the variable is reassigned after each
         ' open, insert and advance.
         MyBD_MySQL_origen = vdfbd.base_datos
+        Try
         If vdfbd.hay_resultados Then
             Dim base_datos_sms = nueva_variable_bd(Nothing)
             vdfbd = abrir_sms(base_datos_sms, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).Result
             base_datos_sms = vdfbd.base_datos
             ' Do...Loop While handles the current row before advancing. This only works because
             ' the open above already reported a first row.
+            Try
             Do
                 ' [\p{C}]+ removes Unicode "Other" characters such as control and format
                 ' characters, and then every backslash is dropped. "Hola\r\n" is stored as "Hola".
@@ -24,19 +26,25 @@ Partial Module bd
                 vdfbd = fila_siguiente_bd_MySQL(MyBD_MySQL_origen).Result
                 MyBD_MySQL_origen = vdfbd.base_datos
             Loop While vdfbd.hay_resultados
+            Finally
             cerrar_base_datos_sms(base_datos_sms)
+            End Try
         End If
+        Finally
         cerrar_base_datos_MySQL(MyBD_MySQL_origen)
+        End Try
     End Sub
     Public Sub importar_BD_antigua_MySQL_estadisticas(ByRef contador_registros_importados As Long)
         Dim MyBD_MySQL_origen As New BaseDatos_MySQL
         Dim vdfbd As valores_devueltos_funcion_bd = abrir_estadisticas_MySQL(MyBD_MySQL_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "SELECT * FROM estadisticas_estaciones").Result
         MyBD_MySQL_origen = vdfbd.base_datos
+        Try
         If vdfbd.hay_resultados Then
             Dim base_datos_e = nueva_variable_bd(Nothing)
             Dim contador_bloques_insercion As Integer = 0
             vdfbd = abrir_estadisticas(base_datos_e, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").Result
             base_datos_e = vdfbd.base_datos
+            Try
             Do
                 Dim comentarios = ""
                 ' Any exception while reading "comentarios" leaves it empty, so the row is still
@@ -65,9 +73,13 @@ Partial Module bd
                 vdfbd = fila_siguiente_bd_MySQL(MyBD_MySQL_origen).Result
                 MyBD_MySQL_origen = vdfbd.base_datos
             Loop While vdfbd.hay_resultados
+            Finally
             cerrar_base_datos_estadisticas(base_datos_e)
+            End Try
         End If
+        Finally
         cerrar_base_datos_MySQL(MyBD_MySQL_origen)
+        End Try
     End Sub
     Public Sub importar_BD_antigua_MySQL_usuarios(ByRef contador_registros_importados As Long)
         ' Only the keys are checked. These two users are left out of both passes.
@@ -97,11 +109,13 @@ Partial Module bd
         Dim MyBD_SQLServer_origen As New BaseDatos_SQLServer
         Dim vdfbd As valores_devueltos_funcion_bd = abrir_historicos_SQLServer(MyBD_SQLServer_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "SELECT * FROM Historicos", True, "", "00:00:00", 0).Result
         MyBD_SQLServer_origen = vdfbd.base_datos
+        Try
         If vdfbd.hay_resultados Then
             Dim base_datos_historicos = nueva_variable_bd(Nothing)
             Dim contador_bloques_insercion As Integer = 0
             vdfbd = abrir_historicos(base_datos_historicos, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", Nothing, "", True, "", "00:00:00", 0).Result
             base_datos_historicos = vdfbd.base_datos
+            Try
             Do
                 vdfbd = add_historico_bd(base_datos_historicos, obtener_dato_BD_SQLServer(MyBD_SQLServer_origen, "Estacion"), obtener_dato_BD_SQLServer(MyBD_SQLServer_origen, "Fecha"), obtener_dato_BD_SQLServer(MyBD_SQLServer_origen, "Motivo"), obtener_dato_BD_SQLServer(MyBD_SQLServer_origen, "Canal"), obtener_dato_BD_SQLServer(MyBD_SQLServer_origen, "Dato"), True).Result
                 base_datos_historicos = vdfbd.base_datos
@@ -121,19 +135,25 @@ Partial Module bd
                 vdfbd = fila_siguiente_bd_SQLServer(MyBD_SQLServer_origen).Result
                 MyBD_SQLServer_origen = vdfbd.base_datos
             Loop While vdfbd.hay_resultados
+            Finally
             cerrar_base_datos_historicos(base_datos_historicos)
+            End Try
         End If
+        Finally
         cerrar_base_datos_SQLServer(MyBD_SQLServer_origen)
+        End Try
     End Sub
     Public Sub importar_BD_antigua_SQLServer_estadisticas(ByRef contador_registros_importados As Long)
         Dim MyBD_SQLServer_origen As New BaseDatos_SQLServer
         Dim vdfbd As valores_devueltos_funcion_bd = abrir_estadisticas_SQLServer(MyBD_SQLServer_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "SELECT * FROM estadisticas_estaciones").Result
         MyBD_SQLServer_origen = vdfbd.base_datos
+        Try
         If vdfbd.hay_resultados Then
             Dim base_datos_e = nueva_variable_bd(Nothing)
             Dim contador_bloques_insercion As Integer = 0
             vdfbd = abrir_estadisticas(base_datos_e, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "00:00:00", "", "00:00:00", "").Result
             base_datos_e = vdfbd.base_datos
+            Try
             Do
                 Dim comentarios = ""
                 ' Same tolerance as the MySQL import: a failed read of "comentarios" stores an
@@ -160,18 +180,24 @@ Partial Module bd
                 vdfbd = fila_siguiente_bd_SQLServer(MyBD_SQLServer_origen).Result
                 MyBD_SQLServer_origen = vdfbd.base_datos
             Loop While vdfbd.hay_resultados
+            Finally
             cerrar_base_datos_estadisticas(base_datos_e)
+            End Try
         End If
+        Finally
         cerrar_base_datos_SQLServer(MyBD_SQLServer_origen)
+        End Try
     End Sub
     Public Sub importar_BD_antigua_SQLServer_SMS(ByRef contador_registros_importados As Long)
         Dim MyBD_SQLServer_origen As New BaseDatos_SQLServer
         Dim vdfbd As valores_devueltos_funcion_bd = abrir_sms_SQLServer(MyBD_SQLServer_origen, LecturaEscritura.Lectura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).Result
         MyBD_SQLServer_origen = vdfbd.base_datos
+        Try
         If vdfbd.hay_resultados Then
             Dim base_datos_sms = nueva_variable_bd(Nothing)
             vdfbd = abrir_sms(base_datos_sms, LecturaEscritura.Escritura, "", MetodoOrdenacionBD.PrimeroMasAntiguo, "", "", "", "", "", True).Result
             base_datos_sms = vdfbd.base_datos
+            Try
             Do
                 ' Same cleanup as the MySQL SMS import. All SMS rows go through one open
                 ' destination with no block cycling.
@@ -182,9 +208,13 @@ Partial Module bd
                 vdfbd = fila_siguiente_bd_SQLServer(MyBD_SQLServer_origen).Result
                 MyBD_SQLServer_origen = vdfbd.base_datos
             Loop While vdfbd.hay_resultados
+            Finally
             cerrar_base_datos_sms(base_datos_sms)
+            End Try
         End If
+        Finally
         cerrar_base_datos_SQLServer(MyBD_SQLServer_origen)
+        End Try
     End Sub
     Public Sub importar_BD_antigua_SQLServer_usuarios(ByRef contador_registros_importados As Long)
         Dim nemos_a_ignorar As New Dictionary(Of String, String)
