@@ -5,6 +5,16 @@ Imports System.Data.SQLite
 
 Partial Module bd_sqlite
 
+    ' A batch whose commit failed is rolled back and a new transaction begun, so the retry
+    ' runs it once and does not add its rows twice.
+    Private Sub DeshacerLoteFallido(transaccion As SQLiteTransaction, ByRef base_datos As BaseDatos_SQLite)
+        Try
+            transaccion.Rollback()
+        Catch
+        End Try
+        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+    End Sub
+
     ''' <summary>
     ''' Runs a prebuilt batch of insert statements in the current transaction, commits it and opens
     ''' the next one. Retries until it succeeds or hits an error that retrying cannot fix.
@@ -27,13 +37,7 @@ Partial Module bd_sqlite
                     Try
                         SQLcommand.Transaction.Commit()
                     Catch ex_t As Exception
-                        ' The batch is rolled back and a new transaction begun, so the retry
-                        ' runs it once and does not add its rows twice.
-                        Try
-                            SQLcommand.Transaction.Rollback()
-                        Catch
-                        End Try
-                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        DeshacerLoteFallido(SQLcommand.Transaction, base_datos)
                         Throw
                     End Try
                 End If
@@ -225,13 +229,7 @@ Partial Module bd_sqlite
                     Try
                         SQLcommand.Transaction.Commit()
                     Catch ex_t As Exception
-                        ' The batch is rolled back and a new transaction begun, so the retry
-                        ' runs it once and does not add its rows twice.
-                        Try
-                            SQLcommand.Transaction.Rollback()
-                        Catch
-                        End Try
-                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        DeshacerLoteFallido(SQLcommand.Transaction, base_datos)
                         Throw
                     End Try
                 End If

@@ -43,13 +43,7 @@ Partial Module bd_sqlite
                     Try
                         transaccion_commandsql.Transaction.Commit()
                     Catch ex As Exception
-                        ' The batch is rolled back and a new transaction begun, so the retry
-                        ' runs it once and does not add its rows twice.
-                        Try
-                            transaccion_commandsql.Transaction.Rollback()
-                        Catch
-                        End Try
-                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        DeshacerLoteFallido(transaccion_commandsql.Transaction, base_datos)
                         Throw
                     End Try
 
@@ -131,13 +125,7 @@ Partial Module bd_sqlite
                     Try
                         transaccion_commandsql.Transaction.Commit()
                     Catch ex As Exception
-                        ' The batch is rolled back and a new transaction begun, so the retry
-                        ' runs it once and does not add its rows twice.
-                        Try
-                            transaccion_commandsql.Transaction.Rollback()
-                        Catch
-                        End Try
-                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        DeshacerLoteFallido(transaccion_commandsql.Transaction, base_datos)
                         Throw
                     End Try
 
@@ -209,13 +197,7 @@ Partial Module bd_sqlite
                     Try
                         transaccion_commandsql.Transaction.Commit()
                     Catch ex As Exception
-                        ' The batch is rolled back and a new transaction begun, so the retry
-                        ' runs it once and does not add its rows twice.
-                        Try
-                            transaccion_commandsql.Transaction.Rollback()
-                        Catch
-                        End Try
-                        base_datos.transaccion = base_datos.SQLconnect.BeginTransaction
+                        DeshacerLoteFallido(transaccion_commandsql.Transaction, base_datos)
                         Throw
                     End Try
 
