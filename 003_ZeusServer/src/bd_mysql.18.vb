@@ -22,13 +22,9 @@ Partial Module bd_mysql
                 ' When no transaction is open the statement has already autocommitted, so there is
                 ' nothing to commit.
                 If Not command.Transaction Is Nothing Then
-                    Try
-                        ' A failed commit is passed on to the outer handler, so the batch is not
-                        ' counted as written.
-                        command.Transaction.Commit()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    ' A failed commit is passed on to the outer handler, so the batch is not
+                    ' counted as written.
+                    command.Transaction.Commit()
                 End If
                 command.Dispose()
                 ' Re-opening here keeps a transaction open between calls, so the next batch and
@@ -92,11 +88,7 @@ Partial Module bd_mysql
 
                 Await command.ExecuteNonQueryAsync.ConfigureAwait(False)
                 If Not command.Transaction Is Nothing Then
-                    Try
-                        command.Transaction.Commit()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    command.Transaction.Commit()
                 End If
                 command.Dispose()
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
@@ -152,11 +144,7 @@ Partial Module bd_mysql
 
                 Await command.ExecuteNonQueryAsync.ConfigureAwait(False)
                 If Not command.Transaction Is Nothing Then
-                    Try
-                        command.Transaction.Commit()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    command.Transaction.Commit()
                 End If
                 command.Dispose()
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
@@ -207,11 +195,7 @@ Partial Module bd_mysql
 
                 Await command.ExecuteNonQueryAsync.ConfigureAwait(False)
                 If Not command.Transaction Is Nothing Then
-                    Try
-                        command.Transaction.Commit()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    command.Transaction.Commit()
                 End If
                 command.Dispose()
                 base_datos.transaccion = base_datos.SQLconnect.BeginTransaction()
