@@ -211,7 +211,7 @@ Module comunicaciones_con_ui
             Dim tempi6 As Integer = 0
 
             Dim temp1 As New CommsServerClass.estadisticaClienteHardware
-            If (Not IsNothing(id_original_estacion) AndAlso Not id_original_estacion = "") AndAlso Nemos.ContainsKey(id_original_estacion) Then
+            If (Not IsNothing(id_original_estacion) AndAlso Not id_original_estacion = "") AndAlso InstanciaCommsServer.estadisticas_clientes_hardware.ContainsKey(id_original_estacion) Then
                 temp1 = InstanciaCommsServer.estadisticas_clientes_hardware.Item(id_original_estacion)
                 temp1.estacion = propiedadesEstacion.ZeusID
             End If
@@ -814,7 +814,7 @@ Module comunicaciones_con_ui
 
         Select Case myCommand
             Case CMD_MESSAGE
-                myPackage = New CommandPackage With {.cmd = CMD_MESSAGE}
+                myPackage = New CommandPackageString With {.cmd = CMD_MESSAGE}
             Case CMD_GET_Users
                 myPackage = New CommandPackage With {.cmd = CMD_GET_Users}
             Case CMD_GET_Nemos
@@ -845,6 +845,8 @@ Module comunicaciones_con_ui
                 myPackage = New CommandPackageNemosChannels With {.cmd = CMD_SET_SingleNemosChannels}
             Case CMD_GET_SingleNemosSumas
                 myPackage = New CommandPackageString With {.cmd = CMD_GET_SingleNemosSumas}
+            Case CMD_SET_SingleNemosSumas
+                myPackage = New CommandPackageNemosSumas With {.cmd = CMD_SET_SingleNemosSumas}
             Case CMD_GET_SingleUser
                 myPackage = New CommandPackageString With {.cmd = CMD_GET_SingleUser}
             Case CMD_GET_SingleNemos
@@ -975,9 +977,11 @@ Module comunicaciones_con_ui
                 End If
             End If
 
+            Dim Socket_tcpClient As Net.Sockets.TcpClient = Nothing
+
             Try
 
-                Dim Socket_tcpClient As New Net.Sockets.TcpClient()
+                Socket_tcpClient = New Net.Sockets.TcpClient()
 
                 Socket_tcpClient.Connect(myHost, myPort)
 
@@ -1004,6 +1008,8 @@ Module comunicaciones_con_ui
                     Case CMD_GET_SingleNemos
                         serializarDatosComprimidosProtobuf(Of CommandPackageString)(serverStream, myPackage)
                     Case CMD_GET_SingleNemosChannels
+                        serializarDatosComprimidosProtobuf(Of CommandPackageString)(serverStream, myPackage)
+                    Case CMD_GET_SingleNemosSumas
                         serializarDatosComprimidosProtobuf(Of CommandPackageString)(serverStream, myPackage)
                     Case CMD_SET_Users
                         serializarDatosComprimidosProtobuf(Of CommandPackageUsers)(serverStream, myPackage)
@@ -1133,6 +1139,7 @@ Module comunicaciones_con_ui
 
             Catch ex As Exception
                 myResult = False
+                If Socket_tcpClient IsNot Nothing Then Socket_tcpClient.Close()
             End Try
 
         End If
@@ -1332,12 +1339,8 @@ Module comunicaciones_con_ui
 
         Dim objetoAserializarBIN As New BinaryFormatter
 
-        Try
-            objetoAserializarBIN.Serialize(StreamAutilizar, objetoSerializado.ToArray())
-            StreamAutilizar.Flush()
-        Catch ex As Exception
-
-        End Try
+        objetoAserializarBIN.Serialize(StreamAutilizar, objetoSerializado.ToArray())
+        StreamAutilizar.Flush()
 
         objetoSerializado.Close()
         objetoSerializado.Dispose()
@@ -1814,7 +1817,7 @@ Module comunicaciones_con_ui
 
         Sub New()
             MyBase.New()
-            Me.cmd = CMD_SET_SingleNemosChannels
+            Me.cmd = CMD_SET_SingleNemosSumas
         End Sub
 
     End Class
@@ -1858,6 +1861,7 @@ Module comunicaciones_con_ui
 
             base_datos = valores_devueltos.base_datos
 
+            Try
             For Each row As DataRow In dt_historicos.Tables("Historicos").Rows
 
                 For cont As Integer = 2 To dt_historicos.Tables("Historicos").Columns.Count - 1
@@ -1890,8 +1894,10 @@ Module comunicaciones_con_ui
                 Next cont
 
             Next row
-
-            bd.cerrar_base_datos_historicos(base_datos)
+            Finally
+                bd.cerrar_base_datos_historicos(base_datos)
+                confirmacion_importacion_desde_csv_terminada_por_server = True
+            End Try
 
         End If
 
