@@ -15,35 +15,46 @@ Public Class CustomCheckBox
 
     Protected Overrides Sub OnPaint(ByVal pEvent As PaintEventArgs)
         MyBase.OnPaintBackground(pEvent)
-        pEvent.Graphics.FillRectangle(New SolidBrush(Me.BackColor), Me.ClientRectangle)
+        Using backBrush As New SolidBrush(Me.BackColor)
+            pEvent.Graphics.FillRectangle(backBrush, Me.ClientRectangle)
+        End Using
         ' A FillImage replaces both the box outline and the check mark; the image itself is drawn
         ' unchanged when disabled.
         If m_Image Is Nothing Then
-            pEvent.Graphics.DrawRectangle(New Pen(If(Me.Enabled, m_Color, Color.DimGray), 2),
-                                          CenterSquare)
+            Using boxPen As New Pen(If(Me.Enabled, m_Color, Color.DimGray), 2)
+                pEvent.Graphics.DrawRectangle(boxPen, CenterSquare)
+            End Using
         End If
         If Me.Enabled = True Then
             If Me.Checked = True Then
                 If m_Image Is Nothing Then
                     ' Point(Integer) packs x in the low 16 bits and y in the high 16, so Point(1)
                     ' is (1, 0) and Point(17) below is (17, 0).
-                    pEvent.Graphics.DrawString("√", New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold),
-                                               New SolidBrush(m_Color), New Point(1))
+                    Using checkFont As New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold),
+                          checkBrush As New SolidBrush(m_Color)
+                        pEvent.Graphics.DrawString("√", checkFont, checkBrush, New Point(1))
+                    End Using
                 Else
                     pEvent.Graphics.DrawImage(Me.m_Image, CenterSquare)
                 End If
             End If
-            pEvent.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), New Point(17))
+            Using textBrush As New SolidBrush(Me.ForeColor)
+                pEvent.Graphics.DrawString(Me.Text, Me.Font, textBrush, New Point(17))
+            End Using
         Else
             If Me.Checked = True Then
                 If m_Image Is Nothing Then
-                    pEvent.Graphics.DrawString("√", New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold),
-                                               New SolidBrush(Color.DimGray), New Point(1))
+                    Using checkFont As New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold),
+                          checkBrush As New SolidBrush(Color.DimGray)
+                        pEvent.Graphics.DrawString("√", checkFont, checkBrush, New Point(1))
+                    End Using
                 Else
                     pEvent.Graphics.DrawImage(Me.m_Image, CenterSquare)
                 End If
             End If
-            pEvent.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Color.DimGray), New Point(17))
+            Using textBrush As New SolidBrush(Color.DimGray)
+                pEvent.Graphics.DrawString(Me.Text, Me.Font, textBrush, New Point(17))
+            End Using
         End If
     End Sub
 
