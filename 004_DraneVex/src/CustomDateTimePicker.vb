@@ -97,33 +97,39 @@ Public Class CustomDateTimePicker
             separador = "/"
         End If
         Dim rocha As Brush
-        ' Widths are rebuilt only when a separator is found; otherwise the previous list stays.
+        ' Widths are rebuilt on every paint; without a separator the whole text is one segment.
         ' The last entry is the 20px arrow: "12/05/2024" gives three segment widths followed by
         ' 20.
         If separador <> "" Then
             ancho_separador = 1
-            Me.anchos_regiones_valores.Clear()
-            For Each item In Split(Me.Value.ToString(format_normalizado), separador)
-                Me.anchos_regiones_valores.Add(e.Graphics.MeasureString(item, Me.Font).Width)
-            Next
-            Me.anchos_regiones_valores.Add(ancho_flecha)
+        End If
+        Me.anchos_regiones_valores.Clear()
+        For Each item In Split(Me.Value.ToString(format_normalizado), separador)
+            Me.anchos_regiones_valores.Add(e.Graphics.MeasureString(item, Me.Font).Width)
+        Next
+        Me.anchos_regiones_valores.Add(ancho_flecha)
+        If region_seleccionada > Me.anchos_regiones_valores.Count Then
+            region_seleccionada = CShort(Me.anchos_regiones_valores.Count)
         End If
         If Me.Enabled Then
             Dim padding_izda_region = 0
             For i As Integer = 0 To region_seleccionada - 2
                 padding_izda_region += (Me.anchos_regiones_valores(i) + Me.ancho_separador)
             Next
-            ' This needs anchos_regiones_valores to hold more than region_seleccionada entries.
-            ' With an empty list, as when no separator has been seen yet, the indexing throws
-            ' ArgumentOutOfRangeException.
-            e.Graphics.FillRectangle(New SolidBrush(Color.LightGray), padding_izda_region, 0, Me.anchos_regiones_valores(region_seleccionada), Me.Height)
+            ' This needs anchos_regiones_valores to hold at least region_seleccionada entries;
+            ' the list is rebuilt above and region_seleccionada is kept within its size.
+            Using relleno As New SolidBrush(Color.LightGray)
+                e.Graphics.FillRectangle(relleno, padding_izda_region, 0, Me.anchos_regiones_valores(Math.Max(region_seleccionada - 1, 0)), Me.Height)
+            End Using
         End If
-        rocha = New SolidBrush(Me.ForeColor)
-        If Not Me.Enabled Then
+        If Me.Enabled Then
+            rocha = New SolidBrush(Me.ForeColor)
+        Else
             rocha = New SolidBrush(Color.Gray)
         End If
         ' This overload takes x, y: the text is drawn at x 0, y 2.
         e.Graphics.DrawString(valor_texto, Me.Font, rocha, 0, Me.padding_izda_texto_valor)
+        rocha.Dispose()
         ' The combo button takes the rightmost 20px, the same width appended to the region list.
         ControlPaint.DrawComboButton(e.Graphics, New Rectangle(Me.ClientRectangle.Left + Me.ClientRectangle.Width - ancho_flecha, Me.ClientRectangle.Top, ancho_flecha, Me.ClientRectangle.Height), ButtonState.Flat)
         ControlPaint.DrawBorder(e.Graphics, Me.DisplayRectangle, Color.Gray, ButtonBorderStyle.Solid)
