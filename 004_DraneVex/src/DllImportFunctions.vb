@@ -44,7 +44,7 @@ Public Module DllImportFunctions
     Public Function GetCursorPos(ByRef pt As POINTAPI) As Integer
     End Function
 
-    <System.Runtime.InteropServices.DllImport("User32.dll")>
+    <System.Runtime.InteropServices.DllImport("User32.dll", EntryPoint:="GetCursorPos")>
     Public Function GetCursor(ByRef pt As POINTAPI) As Integer
     End Function
 
