@@ -193,8 +193,13 @@ Public Class General
         While Not ShutdownEvent.WaitOne(0)
             Try
                 Dim client As TcpClient = listener.AcceptTcpClient
-                Dim t As New Thread(AddressOf JobWorker)
-                t.Start(client)
+                Dim remoto As System.Net.IPAddress = CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address
+                If System.Net.IPAddress.IsLoopback(remoto) OrElse remoto.Equals(System.Net.IPAddress.Parse(Host)) Then
+                    Dim t As New Thread(AddressOf JobWorker)
+                    t.Start(client)
+                Else
+                    client.Close()
+                End If
             Catch ex As Exception
             End Try
         End While
@@ -343,8 +348,7 @@ Public Class General
                             refrescar_listado_estaciones = True
                         End If
 
-                        ' borramos los nemos y actualizamos los valores 
-                        Nemos.Clear()
+                        ' sustituimos los nemos por los valores nuevos
                         Nemos = NemosCopia_Data
 
                         If refrescar_listado_estaciones Then
@@ -397,8 +401,7 @@ Public Class General
                         End If
                     End If
 
-                    ' borramos los nemos y actualizamos los valores 
-                    Nemos.Clear()
+                    ' sustituimos los nemos por los valores nuevos
                     Nemos = NemosCopia_Data
                 Else
 
@@ -500,9 +503,11 @@ Public Class General
                 Dim dPackage As New CommandPackageListString
                 dPackage = deserialized_package
                 logComunicacionesUI = New ConcurrentQueue(Of String)
-                For Each linea In dPackage.data
-                    logComunicacionesUI.Enqueue(linea)
-                Next
+                If Not dPackage.data Is Nothing Then
+                    For Each linea In dPackage.data
+                        logComunicacionesUI.Enqueue(linea)
+                    Next
+                End If
 
             Case "CMD_SET_logMantenimiento"
                 Dim dPackage As New CommandPackageListString
@@ -617,6 +622,7 @@ Public Class General
 
                 Dim dPackage As New CommandPackageListString
                 dPackage = deserialized_package
+                If dPackage.data Is Nothing Then Exit Select
                 For Each estacion In dPackage.data
                     InterfazUsuario.anadir_nodo_en_trees.Enqueue(estacion)
                 Next
@@ -625,6 +631,7 @@ Public Class General
                 ' modificamos el nodo que tenemos ahora 
                 Dim dPackage As New CommandPackageListString
                 dPackage = deserialized_package
+                If dPackage.data Is Nothing Then Exit Select
                 For Each estacion In dPackage.data
                     InterfazUsuario.modificar_nodo_en_trees.Enqueue(estacion)
                 Next
@@ -635,6 +642,7 @@ Public Class General
                 Dim dPackage As New CommandPackageListString
                 dPackage = deserialized_package
 
+                If dPackage.data Is Nothing Then Exit Select
                 Dim nodos_eliminados As New Queue(Of String)
                 For Each nodo In dPackage.data
                     nodos_eliminados.Enqueue(nodo)
@@ -644,6 +652,7 @@ Public Class General
             Case "CMD_SEND_anadir_usuario_en_UI"
                 Dim dPackage As New CommandPackageListString
                 dPackage = deserialized_package
+                If dPackage.data Is Nothing Then Exit Select
                 For Each username In dPackage.data
                     InterfazUsuario.anadir_usuario_en_interfaz.Enqueue(username)
                 Next
@@ -651,6 +660,7 @@ Public Class General
             Case "CMD_SEND_eliminar_usuario_en_UI"
                 Dim dPackage As New CommandPackageListString
                 dPackage = deserialized_package
+                If dPackage.data Is Nothing Then Exit Select
                 For Each username In dPackage.data
                     InterfazUsuario.eliminar_usuario_en_interfaz.Enqueue(username)
                 Next
@@ -759,15 +769,17 @@ Public Class General
                 dPackage = deserialized_package
 
                 Dim paquetes_avisos_en_interfaz_usuario As New ConcurrentQueue(Of AvisoInterfazUsuario)
-                For Each paquete In dPackage.data
-                    Dim nuevo_aviso As New AvisoInterfazUsuario
-                    nuevo_aviso.objetos = New HashSet(Of Object) ' inicializamos el hashset
-                    nuevo_aviso.tipo = paquete.tipo
-                    nuevo_aviso.objetos.Add(paquete.objetos.item1String)
-                    nuevo_aviso.objetos.Add(paquete.objetos.item2String)
-                    nuevo_aviso.objetos.Add(paquete.objetos.item3Single)
-                    paquetes_avisos_en_interfaz_usuario.Enqueue(nuevo_aviso)
-                Next
+                If Not dPackage.data Is Nothing Then
+                    For Each paquete In dPackage.data
+                        Dim nuevo_aviso As New AvisoInterfazUsuario
+                        nuevo_aviso.objetos = New HashSet(Of Object) ' inicializamos el hashset
+                        nuevo_aviso.tipo = paquete.tipo
+                        nuevo_aviso.objetos.Add(paquete.objetos.item1String)
+                        nuevo_aviso.objetos.Add(paquete.objetos.item2String)
+                        nuevo_aviso.objetos.Add(paquete.objetos.item3Single)
+                        paquetes_avisos_en_interfaz_usuario.Enqueue(nuevo_aviso)
+                    Next
+                End If
                 avisos_encolados_interfaz_usuario = paquetes_avisos_en_interfaz_usuario
 
 
@@ -783,13 +795,11 @@ Public Class General
 
                     Case "RUNNING"
                         TextMenuItem(PararReanudarServicioToolStripMenuItem, Lang.Translate("Parar Servicio", -1))
-                        PararReanudarServicioToolStripMenuItem.Text = Lang.Translate("Parar Servicio", -1)
-                        IconoBandejaZeus.Icon = IconoFuncionandoBandejaZeus.Icon
+                        Me.BeginInvoke(DirectCast(Sub() IconoBandejaZeus.Icon = IconoFuncionandoBandejaZeus.Icon, MethodInvoker))
 
                     Case "STOPPED"
                         TextMenuItem(PararReanudarServicioToolStripMenuItem, Lang.Translate("Reanudar Servicio", -1))
-                        PararReanudarServicioToolStripMenuItem.Text = Lang.Translate("Reanudar Servicio", -1)
-                        IconoBandejaZeus.Icon = IconoStopBandejaZeus.Icon
+                        Me.BeginInvoke(DirectCast(Sub() IconoBandejaZeus.Icon = IconoStopBandejaZeus.Icon, MethodInvoker))
                 End Select
 
             Case "CMD_SET_CacheData"
