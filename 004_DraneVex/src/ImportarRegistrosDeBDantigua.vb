@@ -47,6 +47,7 @@ Public Class ImportarRegistrosDeBDantigua
     ' While the counter text still equals this stop message, each tick shows no count, only the
     ' server message.
     texto_contador = Lang.Translate("Parando comunicaciones", -1) & "..."
+    importacion_terminada = False
 
   End Sub
 
