@@ -75,7 +75,7 @@ Module IniTools
     ilength = GetPrivateProfileSection(sSection, sBuffer, sBuffer.Length, sFileName)
 
     If ilength > 0 Then
-      sBuffer = sBuffer.Substring(0, ilength - 2).TrimEnd
+      sBuffer = sBuffer.Substring(0, ilength - 1).TrimEnd
       ' Splitting on nulls and equals signs gives one flat array with keys and values alternating.
       strCStr = sBuffer.Split(ControlChars.NullChar, "="c)
     End If
