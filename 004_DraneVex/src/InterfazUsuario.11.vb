@@ -88,7 +88,7 @@ Partial Public Class InterfazUsuario
                 Try
                     ' Data is replaced by an empty record that keeps only ZeusID, Group, alias and
                     ' Model, so no old values show while the server reply is pending. Any
-                    ' exception is swallowed and no request is sent.
+                    ' exception is shown to the user and the cursor is reset.
                     Dim station_data As TPNemos = NewEmptyNemos()
                     station_data.ZeusID = Nemos(station_id).ZeusID
                     station_data.Group = Nemos(station_id).Group
@@ -97,7 +97,8 @@ Partial Public Class InterfazUsuario
                     Nemos(station_id).Data = station_data
                     SendStationComplete(station_id)
                 Catch ex As Exception
-
+                    Me.Cursor = Cursors.Default
+                    MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End If
