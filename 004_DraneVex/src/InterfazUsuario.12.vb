@@ -338,6 +338,8 @@ Partial Public Class InterfazUsuario
                     ' The position in the split array decides which field a value fills. Inserting
                     ' or reordering fields in the stored string shifts every later field.
                     Dim cont_campo_IDAE As Integer = 0
+                    listbox_aux_con_canales_disponibles_propios_estacion = New ListBox
+                    LoadChannelsList(listbox_aux_con_canales_disponibles_propios_estacion, EstructuraEstacion.ZeusID, EstructuraEstacion.Model)
                     For Each parametro As String In EstructuraEstacion.AutoExportIDAE.Split("|"c)
                         Select Case cont_campo_IDAE
                             Case 0
