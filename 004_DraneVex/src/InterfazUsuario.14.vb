@@ -550,7 +550,7 @@ Partial Public Class InterfazUsuario
             TabCanalesExpansion.TabPages("TabPage64_95").Enabled = True
         Else
             TabCanalesExpansion_TabPageSelector3.Enabled = False
-            TabCanalesExpansion.TabPages("TabPage64_95").Enabled = True
+            TabCanalesExpansion.TabPages("TabPage64_95").Enabled = False
 
         End If
         If canales_modbus >= 128 Then
@@ -558,7 +558,7 @@ Partial Public Class InterfazUsuario
             TabCanalesExpansion.TabPages("TabPage96_127").Enabled = True
         Else
             TabCanalesExpansion_TabPageSelector4.Enabled = False
-            TabCanalesExpansion.TabPages("TabPage96_127").Enabled = True
+            TabCanalesExpansion.TabPages("TabPage96_127").Enabled = False
 
         End If
 
