@@ -55,7 +55,7 @@ Partial Public Class InterfazUsuario
             For i As Integer = 0 To Num_Dig_In
                 new_nemo.Channels_configuration(21 + i)(True) = GetFromINI("DIGITAL " + i.ToString, "NOMBRE", Path)
             Next
-            Dim Num_Flow_In As Integer = GetModelFlowMeterInputNum(new_nemo.Model)
+            Dim Num_Flow_In As Integer = GetModelFlowMeterInputNum(new_nemo.Model) - 1
             For i As Integer = 0 To Num_Flow_In
                 ' Each CAUDAL section feeds two slots: NOMBRE at 12 + i and TOTALNOMBRE at 4 + i.
                 ' Only the flow slot gets a unit. With eight flows, totals fill 4 to 11 and flows
@@ -120,7 +120,7 @@ Partial Public Class InterfazUsuario
             For i As Integer = 0 To Num_Dig_In
                 new_nemo.Channels_configuration(21 + i)(True) = GetFromINI("DIGITAL " + i.ToString, "NOMBRE", Path)
             Next
-            Dim Num_Flow_In As Integer = GetModelFlowMeterInputNum(new_nemo.Model)
+            Dim Num_Flow_In As Integer = GetModelFlowMeterInputNum(new_nemo.Model) - 1
             For i As Integer = 0 To Num_Flow_In
                 new_nemo.Channels_configuration(12 + i)(True) = GetFromINI("CAUDAL " + i.ToString, "NOMBRE", Path)
                 new_nemo.Channels_configuration(4 + i)(True) = GetFromINI("CAUDAL " + i.ToString, "TOTALNOMBRE", Path)
@@ -172,7 +172,7 @@ Partial Public Class InterfazUsuario
             For i As Integer = 0 To Num_Dig_In
                 new_nemo.Channels_configuration(21 + i)(True) = GetFromINI("DIGITAL " + i.ToString, "NOMBRE", Path)
             Next
-            Dim Num_Flow_In As Integer = GetModelFlowMeterInputNum(new_nemo.Model)
+            Dim Num_Flow_In As Integer = GetModelFlowMeterInputNum(new_nemo.Model) - 1
             For i As Integer = 0 To Num_Flow_In
                 new_nemo.Channels_configuration(12 + i)(True) = GetFromINI("CAUDAL " + i.ToString, "NOMBRE", Path)
                 new_nemo.Channels_configuration(4 + i)(True) = GetFromINI("CAUDAL " + i.ToString, "TOTALNOMBRE", Path)
@@ -628,8 +628,8 @@ Partial Public Class InterfazUsuario
                 new_nemo.Channels_configuration(213 + i - 8)(True) = GetFromINI("MATH " + i.ToString, "NOMBRE", Path)
                 new_nemo.Channels_configuration(213 + i - 8).unit = GetFromINI("MATH " + i.ToString, "UNIDAD", Path)
             Next
-            ' A value of -1 in either variable skips the matching loop below, since both loops run
-            ' only for values above zero.
+            ' A value of -1 in either variable skips the matching loop below, since the first loop
+            ' runs only for values of zero or more and the second only for values above zero.
             Dim Poll_Splitchannel As Int16 = -1
             Dim Poll_damvel_MIN As Int16 = -1
 
@@ -665,7 +665,7 @@ Partial Public Class InterfazUsuario
 
             End If
 
-            If Poll_Splitchannel > 0 Then
+            If Poll_Splitchannel >= 0 Then
 
                 For i As Integer = 0 To Poll_Splitchannel
                     If i <= 31 Then 'Old Modbus no ital RTU 1
