@@ -114,8 +114,10 @@ Partial Public Class InterfazUsuario
             Next
             ' The new name is the original alias, "-", the translated copy word and the number,
             ' e.g. "Pozo1-copia3".
-            nombre_nueva_estacion = Nemos(Estacion_a_duplicar).nombre_alias + "-" + Lang.Translate("copia", -1) & num_copia
-            Nemos.TryAdd(nombre_nueva_estacion, New TPNemosNew(ClonarEstacion(Nemos(Estacion_a_duplicar).Data)))
+            Do
+                nombre_nueva_estacion = Nemos(Estacion_a_duplicar).nombre_alias + "-" + Lang.Translate("copia", -1) & num_copia
+                num_copia += 1
+            Loop Until Nemos.TryAdd(nombre_nueva_estacion, New TPNemosNew(ClonarEstacion(Nemos(Estacion_a_duplicar).Data)))
 
             ' ZeusID and alias are both set to the new name, so the tree node gets no " | ZeusID"
             ' suffix.
