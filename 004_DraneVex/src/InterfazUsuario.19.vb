@@ -230,8 +230,8 @@ Partial Public Class InterfazUsuario
         'lo primero que hay que hacer es actualizar la contraseña antes de nada en DatosUsuarios 
         'por si hubiera conexiones activas de ese usuario que tendran el DatosUsuarios(i).nombre = al user antiguo al que se le ha cambiado la contraseña
 
-        If emailsUsuarios.ContainsKey(emailUsuario.Text) AndAlso emailsUsuarios(emailUsuario.Text) <> ListaUsuarios.SelectedItem Then
-            MsgBox(Lang.Translate("Error, ese email ya pertenece al usuario", -1) & " " & emailsUsuarios(emailUsuario.Text))
+        If emailsUsuarios.ContainsKey(emailUsuario.Text.Trim) AndAlso emailsUsuarios(emailUsuario.Text.Trim) <> ListaUsuarios.SelectedItem Then
+            MsgBox(Lang.Translate("Error, ese email ya pertenece al usuario", -1) & " " & emailsUsuarios(emailUsuario.Text.Trim))
             Exit Sub
         ElseIf emailUsuario.Text.Trim.Length > 0 Then
             Try
