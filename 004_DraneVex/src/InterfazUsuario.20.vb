@@ -40,13 +40,15 @@ Partial Public Class InterfazUsuario
 
         Cursor = Cursors.WaitCursor
 
-        GraficarEstadistica(estacion, inicio, fin)
+        Try
+            GraficarEstadistica(estacion, inicio, fin)
+        Finally
+            Cursor = Cursors.Default
 
-        Cursor = Cursors.Default
+            Panel_cargando_grafica_estadistica_estacion.Visible = False
 
-        Panel_cargando_grafica_estadistica_estacion.Visible = False
-
-        Tree.Enabled = True
+            Tree.Enabled = True
+        End Try
 
     End Sub
 
@@ -183,7 +185,7 @@ Partial Public Class InterfazUsuario
 
         If Tree.SelectedNode IsNot Nothing Then
 
-            CommonDialogSave.FileName = If(Tree.SelectedNode IsNot Nothing, Nemos(Split(Tree.SelectedNode.Text, " | ").Last).nombre_alias, "")
+            CommonDialogSave.FileName = If(Tree.SelectedNode IsNot Nothing AndAlso Nemos.ContainsKey(Split(Tree.SelectedNode.Text, " | ").Last), Nemos(Split(Tree.SelectedNode.Text, " | ").Last).nombre_alias, "")
 
             If CommonDialogSave.ShowDialog = Windows.Forms.DialogResult.OK AndAlso CommonDialogSave.FileName <> "" Then
                 Cursor = Cursors.WaitCursor
@@ -265,7 +267,7 @@ Partial Public Class InterfazUsuario
 
         ' Draws a separator under every row except the last.
         If TableLayoutPanelAvisosPrioridad1.RowCount > 0 AndAlso e.Row < TableLayoutPanelAvisosPrioridad1.RowCount - 1 Then
-            e.Graphics.DrawLine(New Pen(Color.Gray), New Point(e.CellBounds.Left, e.CellBounds.Bottom), New Point(e.CellBounds.Right, e.CellBounds.Bottom))
+            e.Graphics.DrawLine(Pens.Gray, New Point(e.CellBounds.Left, e.CellBounds.Bottom), New Point(e.CellBounds.Right, e.CellBounds.Bottom))
         End If
 
     End Sub
@@ -273,7 +275,7 @@ Partial Public Class InterfazUsuario
     Private Sub TableLayoutPanelAvisosPrioridad2_CellPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.TableLayoutCellPaintEventArgs) Handles TableLayoutPanelAvisosPrioridad2.CellPaint
 
         If TableLayoutPanelAvisosPrioridad2.RowCount > 0 AndAlso e.Row < TableLayoutPanelAvisosPrioridad2.RowCount - 1 Then
-            e.Graphics.DrawLine(New Pen(Color.Gray), New Point(e.CellBounds.Left, e.CellBounds.Bottom), New Point(e.CellBounds.Right, e.CellBounds.Bottom))
+            e.Graphics.DrawLine(Pens.Gray, New Point(e.CellBounds.Left, e.CellBounds.Bottom), New Point(e.CellBounds.Right, e.CellBounds.Bottom))
         End If
 
     End Sub
@@ -281,7 +283,7 @@ Partial Public Class InterfazUsuario
     Private Sub TableLayoutPanelAvisosPrioridad3_CellPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.TableLayoutCellPaintEventArgs) Handles TableLayoutPanelAvisosPrioridad3.CellPaint
 
         If TableLayoutPanelAvisosPrioridad3.RowCount > 0 AndAlso e.Row < TableLayoutPanelAvisosPrioridad3.RowCount - 1 Then
-            e.Graphics.DrawLine(New Pen(Color.Gray), New Point(e.CellBounds.Left, e.CellBounds.Bottom), New Point(e.CellBounds.Right, e.CellBounds.Bottom))
+            e.Graphics.DrawLine(Pens.Gray, New Point(e.CellBounds.Left, e.CellBounds.Bottom), New Point(e.CellBounds.Right, e.CellBounds.Bottom))
         End If
 
     End Sub
