@@ -57,7 +57,7 @@ Partial Public Class InterfazUsuario
             c = TableLayoutPanel_ref.GetControlFromPosition(columna, fila_borrado)
 
             If c IsNot Nothing Then
-                For Each ctrl As Object In c.Controls
+                For Each ctrl As Object In c.Controls.Cast(Of Control)().ToList()
                     ctrl.Dispose()
                 Next
 
@@ -414,7 +414,7 @@ Partial Public Class InterfazUsuario
     Public Iterator Function TreeNodesToInumerableDesenrollado(treeViewRootNode As TreeNode) As IEnumerable(Of TreeNode)
 
         Dim cola As New Queue(Of TreeNode)
-        cola.Enqueue(treeViewRootNode)
+        Yield treeViewRootNode
 
         For Each nodo_hijo As TreeNode In treeViewRootNode.Nodes
             cola.Enqueue(nodo_hijo)
