@@ -595,10 +595,10 @@ Partial Public Class InterfazUsuario
         ' Vacia la lista con los mensajes en la cola de la propiedad
         avisos_mostrados_previamente_prioridad_3.Clear()
 
-        ' RowCount was reset to 0 a few lines above, and this count adds 1 to it. The plural word
+        ' RowCount was reset to 0 a few lines above, and this count reads it as is. The plural word
         ' is chosen whenever the resulting number is not exactly 1.
-        BtnAlertas.Text = CStr(TableLayoutPanelAvisosPrioridad1.RowCount + 1) & " " & If(TableLayoutPanelAvisosPrioridad1.RowCount + 1 <> 1, Lang.Translate("alertas"), Lang.Translate("alerta"))
-        BtnAvisos.Text = CStr(TableLayoutPanelAvisosPrioridad2.RowCount + TableLayoutPanelAvisosPrioridad3.RowCount + 1) & " " & If(TableLayoutPanelAvisosPrioridad2.RowCount + TableLayoutPanelAvisosPrioridad3.RowCount + 1 <> 1, Lang.Translate("avisos"), Lang.Translate("aviso"))
+        BtnAlertas.Text = CStr(TableLayoutPanelAvisosPrioridad1.RowCount) & " " & If(TableLayoutPanelAvisosPrioridad1.RowCount <> 1, Lang.Translate("alertas"), Lang.Translate("alerta"))
+        BtnAvisos.Text = CStr(TableLayoutPanelAvisosPrioridad2.RowCount + TableLayoutPanelAvisosPrioridad3.RowCount) & " " & If(TableLayoutPanelAvisosPrioridad2.RowCount + TableLayoutPanelAvisosPrioridad3.RowCount <> 1, Lang.Translate("avisos"), Lang.Translate("aviso"))
 
 
     End Sub
