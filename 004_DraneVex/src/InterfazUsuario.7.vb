@@ -20,6 +20,7 @@ Partial Public Class InterfazUsuario
             ' cannot start a second tick over this one. It is turned back on at the end of the
             ' tick.
             TimerRefrescarUI.Enabled = False
+            Try
 
             If nuevo_listado_sinopticos.Count > 0 Then
                 ' Stays True through Clear, refill and DoEvents, so the selection changes caused
@@ -400,7 +401,9 @@ Partial Public Class InterfazUsuario
                 mensaje_inicializacion_bd = ""
             End If
 
-            TimerRefrescarUI.Enabled = True
+            Finally
+                TimerRefrescarUI.Enabled = True
+            End Try
         End If
 
     End Sub
