@@ -261,12 +261,13 @@ Partial Public Class InterfazUsuario
                 ' Overwrites any earlier certificate under the fixed name SSLcertificate.pfx.
                 File.Copy(CommonDialogOpen.FileName, System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & ApplicationDataPath & "\SSLcertificate.pfx", True)
                 ' The .pfx password is encrypted twice and asked for only when all three
-                ' encryption values exist. Any failure, including the copy, is dropped without a
+                ' encryption values exist. Any failure, including the copy, is shown in a
                 ' message.
                 If Not String.IsNullOrWhiteSpace(UIDEncrypt) And Not String.IsNullOrWhiteSpace(PassEncrypt) And Not String.IsNullOrWhiteSpace(keyHMACEncrypt) Then
                     SaveSetting(MANUFACTURER, PNAME, "SSLPassPfx", EncryptStringToRegistry(Encrypt(InputBox(Translate("Introduzca la contraseña para abrir el .pfx", -1), Translate("Contraseña", -1), ""), "SSL_PFX_KEY_PLACEHOLDER")))
                 End If
             Catch ex As Exception
+                MsgBox(Translate("ERROR: No se pudo instalar el certificado", -1) & vbCrLf & ex.Message)
             End Try
 
         End If
