@@ -4,8 +4,8 @@ Public Class MantenimientoBBDD
     Dim cerrar_sin_aviso As Boolean = False
     Dim hay_algun_error As Boolean = False
     Private Sub MantenimientoBBDD_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Every close attempt, BtnCerrar included, is cancelled with this message until the clean
-        ' end sets cerrar_sin_aviso.
+        ' Every close attempt, BtnCerrar included, is cancelled with this message until the end
+        ' marker sets cerrar_sin_aviso.
         If Not Me.cerrar_sin_aviso Then
             MsgBox(Lang.Translate("Por favor, espere a que se termine el mantenimiento de las bases de datos.", -1))
             e.Cancel = True
@@ -37,6 +37,7 @@ Public Class MantenimientoBBDD
         ' the end marker and no "ERROR" was seen; otherwise it stays open.
         Select Case mensaje_log
             Case Lang.Translate("MANTENIMIENTO TERMINADO", -1)
+                Me.cerrar_sin_aviso = True
                 If Not Me.hay_algun_error Then
                     ' A fresh queue discards anything left behind the end marker.
                     comunicaciones_con_server.logMantenimiento = New Concurrent.ConcurrentQueue(Of String)
