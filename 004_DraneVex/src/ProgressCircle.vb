@@ -39,7 +39,9 @@ Public Class ProgressCircle
         Dim textPoint As New Point(CInt(ClientRectangle.Left + (ClientRectangle.Width / 2) - textLength.Width / 2),
                                    CInt(ClientRectangle.Top + (ClientRectangle.Height / 2) - textLength.Height / 2))
 
-        pEvent.Graphics.DrawString(str, Font, New SolidBrush(ForeColor), textPoint)
+        Using textBrush As New SolidBrush(ForeColor)
+            pEvent.Graphics.DrawString(str, Font, textBrush, textPoint)
+        End Using
     End Sub
 
     Public Property RemainderColor() As Color
