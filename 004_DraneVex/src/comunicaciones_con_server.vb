@@ -474,14 +474,10 @@ Module comunicaciones_con_server
         ProtoBuf.Serializer.SerializeWithLengthPrefix(Of T)(zipBuffer_temporal, objeto_a_enviar, PrefixStyle.Base128)
         zipBuffer_temporal.Close() '//para cerrar el gzipstream, hay que cerrar al uso primero de bufer
         Dim formatter As New BinaryFormatter
-        Try
-            ' ToArray still works after ms_temp was closed along with the gzip stream, and it
-            ' returns the complete gzip data including its trailer.
-            formatter.Serialize(StreamAutilizar, ms_temp.ToArray())
-            StreamAutilizar.Flush()
-        Catch ex As Exception
-
-        End Try
+        ' ToArray still works after ms_temp was closed along with the gzip stream, and it
+        ' returns the complete gzip data including its trailer.
+        formatter.Serialize(StreamAutilizar, ms_temp.ToArray())
+        StreamAutilizar.Flush()
 
     End Sub
     ''' <summary>
@@ -577,7 +573,7 @@ Module comunicaciones_con_server
                 MyCommandPackage = New CommandPackageString()
                 MyCommandPackage.cmd = CMD_GET_SingleNemosSumas
             Case CMD_SET_SingleNemosSumas
-                MyCommandPackage = New CommandPackageNemosChannels()
+                MyCommandPackage = New CommandPackageNemosSumas()
                 MyCommandPackage.cmd = CMD_SET_SingleNemosSumas
             Case CMD_GET_SingleUser
                 MyCommandPackage = New CommandPackageString()
@@ -746,6 +742,7 @@ Module comunicaciones_con_server
                     MyCommandPackage.data = myObject '//esto evita tener que configurarle un tipo si ya hemos instanciado el paquete.
                 End If
             End If
+            Dim clientsocket As System.Net.Sockets.TcpClient = Nothing
             Try
                 ' AndAlso keeps data from being compared to a string for the other package types.
                 ' A channel request for the literal "esta estación" goes to the Catch and returns
@@ -753,7 +750,7 @@ Module comunicaciones_con_server
                 If MyCommandPackage.cmd = CMD_GET_SingleNemosChannels AndAlso MyCommandPackage.data = "esta estación" Then
                     Throw New Exception("Se ha intentado traer esta estación.")
                 End If
-                Dim clientsocket As New System.Net.Sockets.TcpClient()
+                clientsocket = New System.Net.Sockets.TcpClient()
                 ' Connect blocks until the connection succeeds or fails. A failure lands in the
                 ' Catch below.
                 clientsocket.Connect(myHost, myPort)
@@ -794,7 +791,7 @@ Module comunicaciones_con_server
                     Case CMD_SET_SingleNemosChannels
                         serializarDatosComprimidosProtobuf(Of CommandPackageNemosChannels)(serverstream, MyCommandPackage)
                     Case CMD_SET_SingleNemosSumas
-                        serializarDatosComprimidosProtobuf(Of CommandPackageNemosChannels)(serverstream, MyCommandPackage)
+                        serializarDatosComprimidosProtobuf(Of CommandPackageNemosSumas)(serverstream, MyCommandPackage)
                     Case CMD_SET_LogComunicacionesUI
                         serializarDatosComprimidosProtobuf(Of CommandPackageListString)(serverstream, MyCommandPackage)
                     Case CMD_SET_logMantenimiento
@@ -901,6 +898,8 @@ Module comunicaciones_con_server
             Catch ex As Exception
                 Console.WriteLine(ex.ToString)
                 successSending = False
+            Finally
+                If clientsocket IsNot Nothing Then clientsocket.Close()
             End Try
 
         End If
@@ -1245,7 +1244,7 @@ Module comunicaciones_con_server
         <ProtoMember(2)> _
         Public data As New KeyValuePair(Of String, List(Of String))
         Public Sub New()
-            Me.cmd = CMD_SET_SingleNemosChannels
+            Me.cmd = CMD_SET_SingleNemosSumas
         End Sub
     End Class
 
