@@ -469,7 +469,7 @@ Public Class General
 
             Case "CMD_SET_SingleNemosSumas"
 
-                Dim NemosChannelsPackage As New CommandPackageNemosChannels
+                Dim NemosChannelsPackage As New CommandPackageNemosSumas
                 NemosChannelsPackage = deserialized_package
 
                 If Not IsNothing(NemosChannelsPackage.data) Then
@@ -491,7 +491,7 @@ Public Class General
 
                         End If
 
-                        Nemos(NemosChannelsPackage.data.Key).Data.Channels_configuration = NemosChannelsPackage.data.Value.ToArray()
+                        Nemos(NemosChannelsPackage.data.Key).Data.Sumas = NemosChannelsPackage.data.Value.ToArray()
                     End If
                 End If
 
