@@ -138,6 +138,13 @@ Public Class DraneVexTests
         interfaz.GridTags.Focus()
         GetType(DraneVex.InterfazUsuario).GetMethod("LoadFormWith", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(interfaz, {estacion})
         Assert.Equal({"T1", "T2", "T3"}, interfaz.GridTags.Rows.Cast(Of DataGridViewRow).Where(Function(f) Not f.IsNewRow).Select(Function(f) CStr(f.Cells(0).Value)))
+
+        ' La exportación IDAE guardada ofrece en su celda de canal los canales de esta estación
+        estacion.AutoExportIDAE = "Mensual|ruta|Instalacion|Empresa|temperatura_exterior:0"
+        DraneVex.Globales.Nemos("EST1") = New DraneVex.Globales.TPNemosNew(estacion)
+        GetType(DraneVex.InterfazUsuario).GetMethod("LoadFormWith", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(interfaz, {estacion})
+        Dim celda_canal = CType(interfaz.GridIDAE.Rows(0).Cells(1), DataGridViewComboBoxCell)
+        Assert.Equal(DraneVex.Globales.GetChannelsList("HERMES_M100").Count, celda_canal.Items.Count)
         ventana.Close()
     End Sub
 
