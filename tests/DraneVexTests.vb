@@ -90,7 +90,7 @@ Public Class DraneVexTests
     Public Sub ImportarHcfLeeLasClavesDelIni()
         DraneVex.Globales.NEMOS_ALIAS = "NEMOS"
         Dim hcf As String = IO.Path.Combine(IO.Path.GetTempPath(), "estacion_prueba.hcf")
-        IO.File.WriteAllLines(hcf, {"[general]", "VERSION=NEMOS", "nombre = Pozo Norte", "ZID=ZN01", "LAT=0", "[ANALOG 0]", "NOMBRE=""Nivel""", "UNIDAD=m"})
+        IO.File.WriteAllLines(hcf, {"[general]", "VERSION=NEMOS", "nombre = Pozo Norte", "ZID=ZN01", "LAT=0", "[ANALOG 0]", "NOMBRE=""Nivel""", "UNIDAD=m", "[CAUDAL 0]", "NOMBRE=Entrada"})
         Dim interfaz As New DraneVex.InterfazUsuario
         Dim estacion As DraneVex.Globales.TPNemos = GetType(DraneVex.InterfazUsuario).GetMethod("ImportHCF", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(interfaz, {hcf})
 
@@ -100,6 +100,8 @@ Public Class DraneVexTests
         Assert.Equal("", estacion.GEO_LAT)
         Assert.Equal("", estacion.Phone_Num)
         Assert.Equal("m", estacion.Channels_configuration(0).unit)
+        ' NEMOS tiene ocho caudales: el nombre del caudal 0 va al canal 12
+        Assert.Equal("Entrada", estacion.Channels_configuration(12)(False))
     End Sub
 
     <Fact>
