@@ -61,6 +61,18 @@ Public Class DraneVexTests
         espera.Dispose()
     End Sub
 
+    ' Terminado con un error la ventana sigue abierta para leer el log, y el botón la cierra
+    <Fact>
+    Public Sub MantenimientoTerminadoConErrorSeCierraConSuBoton()
+        Dim ventana As New DraneVex.MantenimientoBBDD
+        ventana.Show()
+        DraneVex.comunicaciones_con_server.logMantenimiento = New System.Collections.Concurrent.ConcurrentQueue(Of String)({"ERROR: tabla dañada", DraneVex.Lang.Translate("MANTENIMIENTO TERMINADO", -1)})
+        GetType(DraneVex.MantenimientoBBDD).GetMethod("TimerProgreso_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ventana, {Nothing, EventArgs.Empty})
+        Assert.True(ventana.Visible)
+        Assert.Equal(0, CerrandoMensajes(Sub() Pulsar(ventana.BtnCerrar)))
+        Assert.False(ventana.Visible)
+    End Sub
+
     <Fact>
     Public Sub MoreLogAbreElLogAmpliadoYCerrarloLoApaga()
         Dim interfaz As New DraneVex.InterfazUsuario
