@@ -14,38 +14,50 @@ Public Class CustomRadioButton
 
     Protected Overrides Sub OnPaint(ByVal pEvent As PaintEventArgs)
         MyBase.OnPaintBackground(pEvent)
-        pEvent.Graphics.FillRectangle(New SolidBrush(Me.BackColor), Me.ClientRectangle)
+        Using backBrush As New SolidBrush(Me.BackColor)
+            pEvent.Graphics.FillRectangle(backBrush, Me.ClientRectangle)
+        End Using
         ' Antialiasing is set after the background fill, so it only smooths the ring and dot.
         pEvent.Graphics.SmoothingMode = SmoothingMode.AntiAlias
         ' A FillImage replaces both the ring and the dot, and it is not greyed out when the
         ' control is disabled.
         If m_Image Is Nothing Then
-            pEvent.Graphics.DrawEllipse(New Pen(If(Me.Enabled, m_Color, Color.DimGray), 2), CenterSquare)
+            Using ringPen As New Pen(If(Me.Enabled, m_Color, Color.DimGray), 2)
+                pEvent.Graphics.DrawEllipse(ringPen, CenterSquare)
+            End Using
         End If
         If Me.Enabled = True Then
             If Me.Checked = True Then
                 If m_Image Is Nothing Then
                     ' The dot is inset 3px on each side: the 12x12 box gives a 6x6 dot at (5, 5).
-                    pEvent.Graphics.FillEllipse(New SolidBrush(m_Color),
-                                                New Rectangle(CenterSquare.X + 3, CenterSquare.Y + 3,
-                                                              CenterSquare.Width - 6, CenterSquare.Height - 6))
+                    Using dotBrush As New SolidBrush(m_Color)
+                        pEvent.Graphics.FillEllipse(dotBrush,
+                                                    New Rectangle(CenterSquare.X + 3, CenterSquare.Y + 3,
+                                                                  CenterSquare.Width - 6, CenterSquare.Height - 6))
+                    End Using
                 Else
                     pEvent.Graphics.DrawImage(Me.m_Image, CenterSquare)
                 End If
             End If
             ' Point(17) is (17, 0): the text starts just right of the 12px circle at x 2.
-            pEvent.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), New Point(17))
+            Using textBrush As New SolidBrush(Me.ForeColor)
+                pEvent.Graphics.DrawString(Me.Text, Me.Font, textBrush, New Point(17))
+            End Using
         Else
             If Me.Checked = True Then
                 If m_Image Is Nothing Then
-                    pEvent.Graphics.FillEllipse(New SolidBrush(Color.DimGray),
-                                                New Rectangle(CenterSquare.X + 3, CenterSquare.Y + 3,
-                                                              CenterSquare.Width - 6, CenterSquare.Height - 6))
+                    Using dotBrush As New SolidBrush(Color.DimGray)
+                        pEvent.Graphics.FillEllipse(dotBrush,
+                                                    New Rectangle(CenterSquare.X + 3, CenterSquare.Y + 3,
+                                                                  CenterSquare.Width - 6, CenterSquare.Height - 6))
+                    End Using
                 Else
                     pEvent.Graphics.DrawImage(Me.m_Image, CenterSquare)
                 End If
             End If
-            pEvent.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Color.DimGray), New Point(17))
+            Using textBrush As New SolidBrush(Color.DimGray)
+                pEvent.Graphics.DrawString(Me.Text, Me.Font, textBrush, New Point(17))
+            End Using
         End If
     End Sub
 
