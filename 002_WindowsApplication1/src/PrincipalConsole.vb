@@ -198,8 +198,8 @@ Module PrincipalConsole
     End Sub
 
     Private Sub reiniciar_servicio_zeus_server()
-        Dim serviceList__1 As ServiceController() = ServiceController.GetServices()
-        If serviceList__1.Any(Function(serviceController__1) serviceController__1.ServiceName.Equals("ZeusService")) Then
+        Dim serviceList As ServiceController() = ServiceController.GetServices()
+        If serviceList.Any(Function(servicio) servicio.ServiceName.Equals("ZeusService")) Then
             'existe el servicio.
 
             Dim serviceController As New ServiceController("ZeusService")
