@@ -20,7 +20,7 @@ Public Class General
     Public Shared UserCredential As Boolean = False
     Public Shared UserName As String = Environment.UserName
     Public Shared UserPass As String = ""
-    Public Shared DomainMachine As String = WindowsIdentity.GetCurrent.Name.ToString
+    Public Shared DomainMachine As String = WindowsIdentity.GetCurrent.Name
     Private Shared Options As String = ""
 
     ''' <summary>
