@@ -152,7 +152,7 @@ Public Class AlarmasSMSTests
                                 End Function, 60), "La alarma del SMS no llega a la BD")
             Assert.Equal("+34600111222 #FF260304050607,2,1,EST1,ALARMA,Nivel alto 5.3", dato)
             ' Módem registrado (GsmReady) con el nivel de señal del sustituto, y sus comandos AT en el log de GSMDebug
-            Assert.True(Esperar(Function() recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageGSMData).Any(Function(p) p.data.GsmStatus = 8 AndAlso p.data.GsmSignalLevel = 20), 10))
+            Assert.True(Esperar(Function() recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageGSMData).Any(Function(p) p.data.GsmStatus = DraneVex.comunicaciones_con_server.GsmStatusCode.GsmReady AndAlso p.data.GsmSignalLevel = 20), 10))
             Assert.Contains(recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageListString).Where(Function(p) p.cmd = "CMD_SET_logDebugGSM").SelectMany(Function(p) p.data), Function(l) l = "RxGsm: +CSQ: 20,99")
 
             ' Un SMS de la API (SendMsg con sendBySMS) de un usuario dado de alta desde DraneVex: la respuesta espera al envío del módem
