@@ -60,7 +60,7 @@ Partial Module bd_mysql
         "NombrePersonal", _
         "Apellidos"
                 String_campo = campo
-                String_valor = "'" & CStr(escapar_literal_cadena_bd_MySQL(valor)) & "'"
+                String_valor = "'" & escapar_literal_cadena_bd_MySQL(valor) & "'"
             Case Else
                 Exit Sub
         End Select

@@ -143,7 +143,7 @@ Partial Module bd_mysql
         'escribimos la consulta de actualizacion de fecha y bateria de la estacion y termina la consulta de canales
         Dim fecha_null As New DateTime(1900, 1, 1, 0, 0, 0)
         stringbuilder_consulta_inserciones.Append("update estaciones set fecha_ultimos_valores_conocidos = '" & If(Nemos(estacion).Channels_last_known_values.DateOfValues > fecha_null, Nemos(estacion).Channels_last_known_values.DateOfValues, fecha_null).ToString("yyyy-MM-dd HH\:mm\:ss.fff") _
-                                                  & "', nivel_bateria = " & CSng(Nemos(estacion).Channels_last_known_values.Battery).ToString("0.###", System.Globalization.CultureInfo.InvariantCulture) & ", avisar_nivel_bajo_bateria = " & If(Nemos(estacion).AvisarNivelAlarmaBateriaBajo, 1, 0) & " " _
+                                                  & "', nivel_bateria = " & Nemos(estacion).Channels_last_known_values.Battery.ToString("0.###", System.Globalization.CultureInfo.InvariantCulture) & ", avisar_nivel_bajo_bateria = " & If(Nemos(estacion).AvisarNivelAlarmaBateriaBajo, 1, 0) & " " _
                                                         & " where nombre = '" & texto_literal_sql_mysql(estacion) & "';" & concatenador_inserciones_valores_canales.ToString)
 
         'devolvemos el numero de insercciones
