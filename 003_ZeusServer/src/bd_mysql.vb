@@ -73,7 +73,7 @@ Partial Module bd_mysql
 
         Dim i As Integer
 
-        For i = 0 To 236
+        For i = 0 To Channel_IDs.CHANNEL_LAST
             Dim valor As Single = Nemos(estacion).Channels_last_known_values.Value(i)
 
             Dim valuevalid As Boolean = True
@@ -161,7 +161,7 @@ Partial Module bd_mysql
             If Nemos.ContainsKey(estacion) Then
                 Dim relay, interval As Integer
 
-                For relay = 0 To 236
+                For relay = 0 To Channel_IDs.CHANNEL_LAST
 
                     For interval = 0 To 15
 
