@@ -83,13 +83,13 @@ Partial Module bd
     End Sub
     Public Sub importar_BD_antigua_MySQL_usuarios(ByRef contador_registros_importados As Long)
         ' Only the keys are checked. These two users are left out of both passes.
-        Dim nemos_a_ignorar As New Dictionary(Of String, String)
-        nemos_a_ignorar.Add("OPC UA Data Access", "PLACEHOLDER_PASSWORD_1")
-        nemos_a_ignorar.Add("OPC UA Historical Data Access", "PLACEHOLDER_PASSWORD_2")
+        Dim usuarios_excluidos As New Dictionary(Of String, String)
+        usuarios_excluidos.Add("OPC UA Data Access", "PLACEHOLDER_PASSWORD_1")
+        usuarios_excluidos.Add("OPC UA Historical Data Access", "PLACEHOLDER_PASSWORD_2")
         ' The first pass queues every login entry before any full save is queued, so in channel
         ' order no user is saved before all logins have been added.
         For Each elemento As KeyValuePair(Of String, PropiedadesUsuarios) In DatosUsuarios
-            If Not nemos_a_ignorar.ContainsKey(elemento.Key) Then
+            If Not usuarios_excluidos.ContainsKey(elemento.Key) Then
                 InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("anadir_usuario_login;" & elemento.Key)
             End If
         Next
@@ -97,7 +97,7 @@ Partial Module bd
         ' affect this pass. Only this pass is counted, once per queued save, whatever TryWrite
         ' returns.
         For Each elemento As KeyValuePair(Of String, PropiedadesUsuarios) In DatosUsuarios.ToList
-            If Not nemos_a_ignorar.ContainsKey(elemento.Key) Then
+            If Not usuarios_excluidos.ContainsKey(elemento.Key) Then
                 InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("guardar_usuario_entero;" & elemento.Key)
                 contador_registros_importados += 1
             End If
@@ -217,16 +217,16 @@ Partial Module bd
         End Try
     End Sub
     Public Sub importar_BD_antigua_SQLServer_usuarios(ByRef contador_registros_importados As Long)
-        Dim nemos_a_ignorar As New Dictionary(Of String, String)
-        nemos_a_ignorar.Add("OPC UA Data Access", "PLACEHOLDER_PASSWORD_1")
-        nemos_a_ignorar.Add("OPC UA Historical Data Access", "PLACEHOLDER_PASSWORD_2")
+        Dim usuarios_excluidos As New Dictionary(Of String, String)
+        usuarios_excluidos.Add("OPC UA Data Access", "PLACEHOLDER_PASSWORD_1")
+        usuarios_excluidos.Add("OPC UA Historical Data Access", "PLACEHOLDER_PASSWORD_2")
         For Each elemento As KeyValuePair(Of String, PropiedadesUsuarios) In DatosUsuarios
-            If Not nemos_a_ignorar.ContainsKey(elemento.Key) Then
+            If Not usuarios_excluidos.ContainsKey(elemento.Key) Then
                 InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("anadir_usuario_login;" & elemento.Key)
             End If
         Next
         For Each elemento As KeyValuePair(Of String, PropiedadesUsuarios) In DatosUsuarios.ToList
-            If Not nemos_a_ignorar.ContainsKey(elemento.Key) Then
+            If Not usuarios_excluidos.ContainsKey(elemento.Key) Then
                 InstanciaCommsServer.ChannelEscrituraBDusuarios.Writer.TryWrite("guardar_usuario_entero;" & elemento.Key)
                 contador_registros_importados += 1
             End If

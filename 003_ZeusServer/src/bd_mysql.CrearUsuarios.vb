@@ -134,31 +134,31 @@ Partial Module bd_mysql
 
                 'tabla dispositivos push cliente
                 Dim SQLcommand_lectura As New MySqlCommand("SELECT nombre_de_usuario, DispositivosPush from acceso_zeus", SQLconnect)
-                Dim readerxxxx As MySqlConnector.MySqlDataReader = Await SQLcommand_lectura.ExecuteReaderAsync(System.Threading.CancellationToken.None).ConfigureAwait(False)
+                Dim SQLreader_lectura As MySqlConnector.MySqlDataReader = Await SQLcommand_lectura.ExecuteReaderAsync(System.Threading.CancellationToken.None).ConfigureAwait(False)
 
                 ' All rows are read into memory and the reader is closed before any INSERT runs.
                 ' MySqlConnector allows only one open reader per connection, and the inserts use
                 ' the same connection.
                 Dim dispositivos_push_usuarios As New Dictionary(Of String, String)
-                While readerxxxx.Read
-                    Dim nombreUsuario As String = CStr(readerxxxx("nombre_de_usuario"))
+                While SQLreader_lectura.Read
+                    Dim nombreUsuario As String = CStr(SQLreader_lectura("nombre_de_usuario"))
                     Dim DispositivoPush As String = ""
                     ' CStr on a NULL column throws, so a NULL DispositivosPush stays as an empty
                     ' string and the user is skipped.
                     Try
-                        DispositivoPush = CStr(readerxxxx("DispositivosPush"))
+                        DispositivoPush = CStr(SQLreader_lectura("DispositivosPush"))
                     Catch ex As Exception
 
                     End Try
                     ' Values of 10 characters or fewer are treated as holding no devices.
                     If DispositivoPush.Length > 10 Then
                         ' If a user name appears more than once, only its first row is converted.
-                        If Not dispositivos_push_usuarios.ContainsKey(CStr(readerxxxx("nombre_de_usuario"))) Then
-                            dispositivos_push_usuarios.Add(CStr(readerxxxx("nombre_de_usuario")), CStr(readerxxxx("DispositivosPush")))
+                        If Not dispositivos_push_usuarios.ContainsKey(CStr(SQLreader_lectura("nombre_de_usuario"))) Then
+                            dispositivos_push_usuarios.Add(CStr(SQLreader_lectura("nombre_de_usuario")), CStr(SQLreader_lectura("DispositivosPush")))
                         End If
                     End If
                 End While
-                readerxxxx.Close()
+                SQLreader_lectura.Close()
                 SQLcommand_lectura.Dispose()
 
 

@@ -210,29 +210,29 @@ Partial Module bd_mysql
                 lista_canales_a_importar_como_historicos = Nemos(estacion).Views("ZEUSDEFVIEW")
             End If
 
-            Dim primer_y_unico_indice As Integer
-            For primer_y_unico_indice = 0 To bloque_historicos.Count - 1
-                If bloque_historicos(primer_y_unico_indice).RegTime > fecha_limite_minima_historicos_insertados AndAlso bloque_historicos(primer_y_unico_indice).RegTime < fecha_limite_maxima_historicos_insertados AndAlso Not Double.IsNaN(bloque_historicos(primer_y_unico_indice).Data) AndAlso Not Double.IsInfinity(bloque_historicos(primer_y_unico_indice).Data) _
-                    AndAlso (estacion_es_generacion2 OrElse lista_canales_a_importar_como_historicos.Contains(CStr(bloque_historicos(primer_y_unico_indice).Channel))) Then 'todos los historicos con fechas fuera de rango del año 2000 son fechas erroneas y no se insertan
+            Dim indice_historico As Integer
+            For indice_historico = 0 To bloque_historicos.Count - 1
+                If bloque_historicos(indice_historico).RegTime > fecha_limite_minima_historicos_insertados AndAlso bloque_historicos(indice_historico).RegTime < fecha_limite_maxima_historicos_insertados AndAlso Not Double.IsNaN(bloque_historicos(indice_historico).Data) AndAlso Not Double.IsInfinity(bloque_historicos(indice_historico).Data) _
+                    AndAlso (estacion_es_generacion2 OrElse lista_canales_a_importar_como_historicos.Contains(CStr(bloque_historicos(indice_historico).Channel))) Then 'todos los historicos con fechas fuera de rango del año 2000 son fechas erroneas y no se insertan
                     num_insercciones_en_esta_consulta += 1
 
-                    If setting_historasalarms = "1" AndAlso bloque_historicos(primer_y_unico_indice).Reason <> 0 AndAlso bloque_historicos(primer_y_unico_indice).Reason <> 8 AndAlso bloque_historicos(primer_y_unico_indice).Reason <> 7 AndAlso bloque_historicos(primer_y_unico_indice).Reason <> 10 AndAlso bloque_historicos(primer_y_unico_indice).Reason <> 11 Then
-                        InstanciaCommsServer.CatchHistorAlarm(bloque_historicos(primer_y_unico_indice), estacion, Nemos(estacion).Phone_Num)
+                    If setting_historasalarms = "1" AndAlso bloque_historicos(indice_historico).Reason <> 0 AndAlso bloque_historicos(indice_historico).Reason <> 8 AndAlso bloque_historicos(indice_historico).Reason <> 7 AndAlso bloque_historicos(indice_historico).Reason <> 10 AndAlso bloque_historicos(indice_historico).Reason <> 11 Then
+                        InstanciaCommsServer.CatchHistorAlarm(bloque_historicos(indice_historico), estacion, Nemos(estacion).Phone_Num)
                     End If
 
-                    DateLastHistorn = bloque_historicos(primer_y_unico_indice).RegTime
-                    fecha_ultimo_historico = bloque_historicos(primer_y_unico_indice).RegTime.ToString("yyyy-MM-dd HH\:mm\:ss.fff")
+                    DateLastHistorn = bloque_historicos(indice_historico).RegTime
+                    fecha_ultimo_historico = bloque_historicos(indice_historico).RegTime.ToString("yyyy-MM-dd HH\:mm\:ss.fff")
 
                     stringbuilder_consulta_insercion_bloque_historicos.Append("INSERT INTO Historicos (Estacion, Fecha, Motivo, Canal, Dato) VALUES ('")
                     stringbuilder_consulta_insercion_bloque_historicos.Append(texto_literal_sql_mysql(estacion))
                     stringbuilder_consulta_insercion_bloque_historicos.Append("','")
                     stringbuilder_consulta_insercion_bloque_historicos.Append(fecha_ultimo_historico)
                     stringbuilder_consulta_insercion_bloque_historicos.Append("',")
-                    stringbuilder_consulta_insercion_bloque_historicos.Append(CStr(bloque_historicos(primer_y_unico_indice).Reason))
+                    stringbuilder_consulta_insercion_bloque_historicos.Append(CStr(bloque_historicos(indice_historico).Reason))
                     stringbuilder_consulta_insercion_bloque_historicos.Append(",")
-                    stringbuilder_consulta_insercion_bloque_historicos.Append(CStr(bloque_historicos(primer_y_unico_indice).Channel))
+                    stringbuilder_consulta_insercion_bloque_historicos.Append(CStr(bloque_historicos(indice_historico).Channel))
                     stringbuilder_consulta_insercion_bloque_historicos.Append(",")
-                    stringbuilder_consulta_insercion_bloque_historicos.Append((bloque_historicos(primer_y_unico_indice).Data).ToString("0.###", System.Globalization.CultureInfo.InvariantCulture))
+                    stringbuilder_consulta_insercion_bloque_historicos.Append((bloque_historicos(indice_historico).Data).ToString("0.###", System.Globalization.CultureInfo.InvariantCulture))
                     stringbuilder_consulta_insercion_bloque_historicos.Append(");")
                 End If
             Next
