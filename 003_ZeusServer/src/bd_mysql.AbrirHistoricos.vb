@@ -77,7 +77,6 @@ Partial Module bd_mysql
                         consulta_MySQL = Left(consulta_MySQL, consulta_MySQL.Length - 11)
 
                         If fecha_inicio_comparativa <> "" Then
-                            Dim consulta_MySQL_2 As String = ""
                             Dim fechahora As String = Mid(fecha_inicio_comparativa, 7, 4) & "-" & Mid(fecha_inicio_comparativa, 4, 2) & "-" & Mid(fecha_inicio_comparativa, 1, 2) & " " & hora_inicio_comparativa & If(hora_inicio_comparativa.Contains(".") = False, ".000", "")
                             ' The comparison window has the same length as the main window. For
                             ' example, a 2-day main window with a comparison start S ends at S
@@ -90,8 +89,7 @@ Partial Module bd_mysql
                             ' is 864000000 ms, giving 864000000000 MICROSECOND. Their channel is
                             ' lowered by 1000 to tell them apart. Only the date parameters are
                             ' renamed, so station parameters are shared by both halves.
-                            consulta_MySQL_2 = "SELECT Estacion, Fecha, Motivo, Canal, Dato FROM (" & consulta_MySQL & " ) a UNION ALL SELECT Estacion, DATE_ADD(b.Fecha, INTERVAL " & (DateTime.ParseExact(fechahora1, "yyyy-MM-dd HH\:mm\:ss.FFF", Nothing) - DateTime.ParseExact(fechahora, "yyyy-MM-dd HH\:mm\:ss.FFF", Nothing)).TotalMilliseconds * 1000 & " MICROSECOND) As Fecha, Motivo, (b.Canal - 1000) As Canal, Dato FROM (" & consulta_MySQL.Replace("@fechahora1", "@fechahora_comparativa1").Replace("@fechahora2", "@fechahora_comparativa2") & ") b"
-                            consulta_MySQL = consulta_MySQL_2
+                            consulta_MySQL = "SELECT Estacion, Fecha, Motivo, Canal, Dato FROM (" & consulta_MySQL & " ) a UNION ALL SELECT Estacion, DATE_ADD(b.Fecha, INTERVAL " & (DateTime.ParseExact(fechahora1, "yyyy-MM-dd HH\:mm\:ss.FFF", Nothing) - DateTime.ParseExact(fechahora, "yyyy-MM-dd HH\:mm\:ss.FFF", Nothing)).TotalMilliseconds * 1000 & " MICROSECOND) As Fecha, Motivo, (b.Canal - 1000) As Canal, Dato FROM (" & consulta_MySQL.Replace("@fechahora1", "@fechahora_comparativa1").Replace("@fechahora2", "@fechahora_comparativa2") & ") b"
 
                         End If
                     Else

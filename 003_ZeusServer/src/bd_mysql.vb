@@ -294,22 +294,18 @@ Partial Module bd_mysql
     End Sub
 
     Sub escribir_cadena_consulta_add_tag_estacion_en_stringbuilder_bd_MySQL(estacion As String, nombre_tag As String, tipo_tag As String, valor As String, ByRef stringbuilder_consultas As StringBuilder)
-        Dim sql As String = "INSERT INTO tags_sinopticos_estaciones (estacion, nombre_tag, tipo_tag, valor) VALUES ('" & texto_literal_sql_mysql(estacion) & "','" & texto_literal_sql_mysql(nombre_tag) & "','" & texto_literal_sql_mysql(tipo_tag) & "','" & texto_literal_sql_mysql(valor) & "');"
-        stringbuilder_consultas.Append(sql)
+        stringbuilder_consultas.Append("INSERT INTO tags_sinopticos_estaciones (estacion, nombre_tag, tipo_tag, valor) VALUES ('" & texto_literal_sql_mysql(estacion) & "','" & texto_literal_sql_mysql(nombre_tag) & "','" & texto_literal_sql_mysql(tipo_tag) & "','" & texto_literal_sql_mysql(valor) & "');")
     End Sub
 
     Sub escribir_cadena_consulta_add_comando_estacion_en_stringbuilder_bd_MySQL(estacion As String, MsgID As Integer, usuario As String, comando As String, fecha As DateTime, ByRef stringbuilder_consultas As StringBuilder)
-        Dim sql As String = "INSERT INTO comandos_encolados_estaciones (MsgID, estacion, usuario, comando, fecha) VALUES (" & MsgID & ",'" & texto_literal_sql_mysql(estacion) & "','" & texto_literal_sql_mysql(usuario) & "','" & texto_literal_sql_mysql(comando) & "','" & fecha.ToString("yyyy-MM-dd HH\:mm\:ss") & "');"
-        stringbuilder_consultas.Append(sql)
+        stringbuilder_consultas.Append("INSERT INTO comandos_encolados_estaciones (MsgID, estacion, usuario, comando, fecha) VALUES (" & MsgID & ",'" & texto_literal_sql_mysql(estacion) & "','" & texto_literal_sql_mysql(usuario) & "','" & texto_literal_sql_mysql(comando) & "','" & fecha.ToString("yyyy-MM-dd HH\:mm\:ss") & "');")
     End Sub
     Sub escribir_cadena_consulta_delete_comando_estacion_en_stringbuilder_bd_MySQL(estacion As String, MsgID As Integer, ByRef stringbuilder_consultas As StringBuilder)
-        Dim sql As String = "DELETE from comandos_encolados_estaciones where MsgID = " & MsgID & ";"
-        stringbuilder_consultas.Append(sql)
+        stringbuilder_consultas.Append("DELETE from comandos_encolados_estaciones where MsgID = " & MsgID & ";")
     End Sub
 
     Sub escribir_cadena_consulta_add_vista_canal_estacion_en_stringbuilder_bd_MySQL(estacion As String, nombre_vista As String, canales_vista As List(Of String), ByRef stringbuilder_consultas As StringBuilder)
-        Dim sql As String = "INSERT INTO vistas_canales_estaciones (estacion, nombre_vista, canales_vista) VALUES ('" & texto_literal_sql_mysql(estacion) & "','" & texto_literal_sql_mysql(nombre_vista) & "','" & texto_literal_sql_mysql(String.Join(";", canales_vista.ToArray)) & "');"
-        stringbuilder_consultas.Append(sql)
+        stringbuilder_consultas.Append("INSERT INTO vistas_canales_estaciones (estacion, nombre_vista, canales_vista) VALUES ('" & texto_literal_sql_mysql(estacion) & "','" & texto_literal_sql_mysql(nombre_vista) & "','" & texto_literal_sql_mysql(String.Join(";", canales_vista.ToArray)) & "');")
     End Sub
 
 End Module
