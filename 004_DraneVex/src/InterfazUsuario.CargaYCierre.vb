@@ -207,12 +207,12 @@ Partial Class InterfazUsuario
 
         ' En esta versión se adapta el servidor para que atienda peticiones por varias IPs, pero su representación queda pendiente.
         ' Si solo hay 1 IP todo irá bien y no hará falta más trabajo.
-        IPLocal.Text = GetSetting(MANUFACTURER, PNAME, "TCPIPLocalIP", CStr(System.Net.Dns.Resolve(System.Environment.MachineName).AddressList(0).ToString))
+        IPLocal.Text = GetSetting(MANUFACTURER, PNAME, "TCPIPLocalIP", System.Net.Dns.Resolve(System.Environment.MachineName).AddressList(0).ToString)
 
         ' In automatic mode, or when the stored IP is empty or "0", the first address resolved for
         ' the machine name replaces the stored one.
         If GetSetting(MANUFACTURER, PNAME, "CustomLocalIP", "0") = "0" Or IPLocal.Text = "" Or IPLocal.Text = "0" Then
-            IPLocal.Text = CStr(System.Net.Dns.Resolve(System.Environment.MachineName).AddressList(0).ToString)
+            IPLocal.Text = System.Net.Dns.Resolve(System.Environment.MachineName).AddressList(0).ToString
         End If
 
 
@@ -227,7 +227,7 @@ Partial Class InterfazUsuario
         ' used in the private URL.
         LabelInformacionIpLocal.Text = Lang.Translate("Dirección IP Local", -1) & ":  " & Split(IPLocal.Text, ",")(0)
         LabelInformacionIpPublica.Text = Lang.Translate("Dirección IP Pública", -1) & ":  " & IP_publica
-        LabelInformacionPuerto.Text = Lang.Translate("Puerto", -1) & ": " & CStr(Puertotextbox.Text)
+        LabelInformacionPuerto.Text = Lang.Translate("Puerto", -1) & ": " & Puertotextbox.Text
         ' With UseSSL "1" the URL uses https and PuertoSSL; otherwise it uses http and
         ' Puertotextbox. With the defaults this gives ":4040" or ":3030".
         LabelInformacionURLprivadaZeusWeb.Text = "http" & If(GetSetting(MANUFACTURER, PNAME, "UseSSL", "0") = "1", "s", "") & "://" & Split(IPLocal.Text, ",")(0) & ":" & If(CBool(GetSetting(MANUFACTURER, PNAME, "UseSSL", "0")), PuertoSSL.Text, Puertotextbox.Text)
