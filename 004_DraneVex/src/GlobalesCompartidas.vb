@@ -1126,9 +1126,7 @@ Partial Module Globales
         csvFile.TextFieldType = FileIO.FieldType.Delimited
         csvFile.SetDelimiters(listSeparator)
 
-        Dim cadena As String = csvFile.ReadFields()(0)
-
-        Return cadena
+        Return csvFile.ReadFields()(0)
 
     End Function
 
