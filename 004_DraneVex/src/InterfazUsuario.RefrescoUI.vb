@@ -257,30 +257,30 @@ Partial Public Class InterfazUsuario
             ' to 8 leaves the previous text in place.
             If GsmStatus <> GsmStatus_anterior Or idioma_anterior <> Lang.LangSel Then
                 Select Case GsmStatus
-                    Case 0
+                    Case GsmStatusCode.GsmInvalidPort
                         StatusBarPanel1.Text = Lang.Translate("Puerto módem GSM incorrecto", -1)
-                    Case 1
+                    Case GsmStatusCode.GsmNotPresent
                         StatusBarPanel1.Text = Lang.Translate("Sin módem GSM", -1)
-                    Case 2
+                    Case GsmStatusCode.GsmInit
                         StatusBarPanel1.Text = Lang.Translate("Inicializando módem GSM", -1)
-                    Case 3
+                    Case GsmStatusCode.GsmSIMNotPresent
                         StatusBarPanel1.Text = Lang.Translate("SIM no insertada en módem GSM", -1)
-                    Case 4
+                    Case GsmStatusCode.GsmPINLocked
                         StatusBarPanel1.Text = Lang.Translate("Bloqueo PIN en módem GSM", -1)
-                    Case 5
+                    Case GsmStatusCode.GsmPUKLocked
                         StatusBarPanel1.Text = Lang.Translate("Bloqueo PUK en módem GSM", -1)
-                    Case 6
+                    Case GsmStatusCode.GsmSIMError
                         StatusBarPanel1.Text = Lang.Translate("Error en SIM de módem GSM", -1)
-                    Case 7
+                    Case GsmStatusCode.GsmNotRegistered
                         StatusBarPanel1.Text = Lang.Translate("Módem GSM no registrado", -1)
-                    Case 8
+                    Case GsmStatusCode.GsmReady
                         StatusBarPanel1.Text = Lang.Translate("Módem GSM preparado", -1)
                 End Select
             End If
 
             If GsmStatus <> GsmStatus_anterior Or GsmDataConectted <> GsmDataConectted_anterior Or idioma_anterior <> Lang.LangSel Then 'UI GsmStatusBarPanel2
                 ' Call state and signal are shown only when the modem is ready (status 8).
-                If GsmStatus = 8 Then
+                If GsmStatus = GsmStatusCode.GsmReady Then
                     StatusBarPanel2.Visible = True
                     If GsmDataConectted = True Then
                         StatusBarPanel2.Text = Lang.Translate("Llamada de datos en curso", -1)
@@ -295,7 +295,7 @@ Partial Public Class InterfazUsuario
             End If
 
             If GsmStatus <> GsmStatus_anterior Or GsmSignalLevel <> GsmSignalLevel_anterior Or idioma_anterior <> Lang.LangSel Then 'UI GsmStatusBarPanel3
-                If GsmStatus = 8 Then
+                If GsmStatus = GsmStatusCode.GsmReady Then
                     StatusBarPanel3.Visible = True
                     Dim icono_bateria_seleccionado As Int16 = 0
                     ' Signal level to icon: 0 gives 0, 1 to 10 give 1, 11 to 20 give 2, 21 to 30
