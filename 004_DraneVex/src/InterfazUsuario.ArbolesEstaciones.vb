@@ -359,7 +359,7 @@ Partial Public Class InterfazUsuario
     Private Sub SumaAddBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SumaAddBut.Click
         If ListEstacionesSuma.SelectedIndex <> -1 And ListCanalesSuma.SelectedIndex <> -1 Then
             ' Sums and subtractions share this 32-entry limit.
-            If CanalesSeleccionadosSumas.Items.Count < 32 Then
+            If CanalesSeleccionadosSumas.Items.Count < MAX_SUMAS Then
                 ' Entries look like "station:channel:sign". The station is the text after the last
                 ' " | ". For example, "Alias | ZID1" with channel "Temp" gives "ZID1:Temp:+".
                 CanalesSeleccionadosSumas.Items.Add(Split(ListEstacionesSuma.SelectedItem.ToString, " | ").Last & ":" & ListCanalesSuma.SelectedItem.ToString & ":+")
@@ -367,7 +367,7 @@ Partial Public Class InterfazUsuario
                 ' channel again until one is chosen.
                 ListCanalesSuma.SelectedIndex = -1
             Else
-                MsgBox(Translate("No se pueden añadir más de") & Str(32) & Translate(" canales"))
+                MsgBox(Translate("No se pueden añadir más de") & Str(MAX_SUMAS) & Translate(" canales"))
             End If
 
         End If
@@ -375,12 +375,12 @@ Partial Public Class InterfazUsuario
 
     Private Sub RestaAddBut_Click(sender As Object, e As EventArgs) Handles RestaAddBut.Click
         If ListEstacionesSuma.SelectedIndex <> -1 And ListCanalesSuma.SelectedIndex <> -1 Then
-            If CanalesSeleccionadosSumas.Items.Count < 32 Then
+            If CanalesSeleccionadosSumas.Items.Count < MAX_SUMAS Then
                 ' Same format and limit as a sum, with a "-" sign.
                 CanalesSeleccionadosSumas.Items.Add(Split(ListEstacionesSuma.SelectedItem.ToString, " | ").Last & ":" & ListCanalesSuma.SelectedItem.ToString & ":-")
                 ListCanalesSuma.SelectedIndex = -1
             Else
-                MsgBox(Translate("No se pueden añadir más de") & Str(32) & Translate(" canales"))
+                MsgBox(Translate("No se pueden añadir más de") & Str(MAX_SUMAS) & Translate(" canales"))
             End If
 
         End If
