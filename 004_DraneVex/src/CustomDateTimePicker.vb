@@ -96,7 +96,7 @@ Public Class CustomDateTimePicker
         ElseIf valor_texto.Contains("/") Then
             separador = "/"
         End If
-        Dim rocha As Brush
+        Dim brocha As Brush
         ' Widths are rebuilt on every paint; without a separator the whole text is one segment.
         ' The last entry is the 20px arrow: "12/05/2024" gives three segment widths followed by
         ' 20.
@@ -123,13 +123,13 @@ Public Class CustomDateTimePicker
             End Using
         End If
         If Me.Enabled Then
-            rocha = New SolidBrush(Me.ForeColor)
+            brocha = New SolidBrush(Me.ForeColor)
         Else
-            rocha = New SolidBrush(Color.Gray)
+            brocha = New SolidBrush(Color.Gray)
         End If
         ' This overload takes x, y: the text is drawn at x 0, y 2.
-        e.Graphics.DrawString(valor_texto, Me.Font, rocha, 0, Me.padding_izda_texto_valor)
-        rocha.Dispose()
+        e.Graphics.DrawString(valor_texto, Me.Font, brocha, 0, Me.padding_izda_texto_valor)
+        brocha.Dispose()
         ' The combo button takes the rightmost 20px, the same width appended to the region list.
         ControlPaint.DrawComboButton(e.Graphics, New Rectangle(Me.ClientRectangle.Left + Me.ClientRectangle.Width - ancho_flecha, Me.ClientRectangle.Top, ancho_flecha, Me.ClientRectangle.Height), ButtonState.Flat)
         ControlPaint.DrawBorder(e.Graphics, Me.DisplayRectangle, Color.Gray, ButtonBorderStyle.Solid)

@@ -1135,8 +1135,8 @@ Partial Public Class InterfazUsuario
                             ' Without usable data for the referenced station, a
                             ' ChannelConfigurationClass built from the index alone supplies the
                             ' name, so the cell still shows "<index> - <name>".
-                            Dim ccc As ChannelConfigurationClass = New ChannelConfigurationClass(CShort(Val(channel_index)))
-                            GridTags.Rows(index).Cells(3).Value = channel_index & " - " & ccc(True)
+                            Dim configuracion_canal As ChannelConfigurationClass = New ChannelConfigurationClass(CShort(Val(channel_index)))
+                            GridTags.Rows(index).Cells(3).Value = channel_index & " - " & configuracion_canal(True)
                         End If
 
                     Case "B"

@@ -11,59 +11,59 @@ Partial Public Class InterfazUsuario
 
     Private Sub GridIDAE_DefaultValuesNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles GridIDAE.DefaultValuesNeeded
         Dim nueva_fila As DataGridViewRow = e.Row
-        Dim novalor As DataGridViewComboBoxCell
-        Dim nunombre As DataGridViewComboBoxCell
+        Dim celda_identificador As DataGridViewComboBoxCell
+        Dim celda_canal As DataGridViewComboBoxCell
 
         Try
-            novalor = New DataGridViewComboBoxCell
-            novalor.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-            novalor.Items.Add("energía_total_generada")
-            novalor.Items.Add("energía_aportada_por_instalación_convencional")
-            novalor.Items.Add("energía_aportada_por_instalación_biomasa")
-            novalor.Items.Add("energía_aportada_por_instalación_solar_térmica")
-            novalor.Items.Add("energía_aportada_por_instalación_geotérmica")
-            novalor.Items.Add("energía_consumida_por_BCG")
-            novalor.Items.Add("energía_aportada_para_ACS")
-            novalor.Items.Add("energía_aportada_para_calefacción")
-            novalor.Items.Add("energía_aportada_para_refrigeración")
-            novalor.Items.Add("energía_aportada_para_piscina")
-            novalor.Items.Add("temperatura_impulsión")
-            novalor.Items.Add("temperatura_retorno")
-            novalor.Items.Add("temperatura_depósito_inercia")
-            novalor.Items.Add("temperatura_exterior")
-            novalor.Items.Add("temperatura_salida_humos")
-            novalor.Items.Add("temperatura_depósito_acumulación_ACS")
-            novalor.Items.Add("temperatura_depósito_acumulación_calefacción")
-            novalor.Items.Add("temperatura_depósito_acumulación_refrigeración")
-            novalor.Items.Add("temperatura_salida_captador")
-            novalor.Items.Add("temperatura_impulsión_primario_intercambiador")
-            novalor.Items.Add("temperatura_retorno_primario_intercambiador")
-            novalor.Items.Add("temperatura_impulsión_a_piscina")
-            novalor.Items.Add("temperatura_impulsión_a_circuito_refrigeración")
-            novalor.Items.Add("temperatura_salida_BCG")
-            novalor.Items.Add("temperatura_pozos")
-            novalor.Items.Add("radiación_solar_en_zona_captación")
-            novalor.Items.Add("rendimiento_BCG")
-            novalor.Items.Add("alarma fuera_de_servicio")
-            novalor.Items.Add("alarma parada_inesperada_de_caldera")
-            novalor.Items.Add("alarma sobretemperatura_de_caldera")
-            novalor.Items.Add("alarma retorno_de_llama")
+            celda_identificador = New DataGridViewComboBoxCell
+            celda_identificador.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+            celda_identificador.Items.Add("energía_total_generada")
+            celda_identificador.Items.Add("energía_aportada_por_instalación_convencional")
+            celda_identificador.Items.Add("energía_aportada_por_instalación_biomasa")
+            celda_identificador.Items.Add("energía_aportada_por_instalación_solar_térmica")
+            celda_identificador.Items.Add("energía_aportada_por_instalación_geotérmica")
+            celda_identificador.Items.Add("energía_consumida_por_BCG")
+            celda_identificador.Items.Add("energía_aportada_para_ACS")
+            celda_identificador.Items.Add("energía_aportada_para_calefacción")
+            celda_identificador.Items.Add("energía_aportada_para_refrigeración")
+            celda_identificador.Items.Add("energía_aportada_para_piscina")
+            celda_identificador.Items.Add("temperatura_impulsión")
+            celda_identificador.Items.Add("temperatura_retorno")
+            celda_identificador.Items.Add("temperatura_depósito_inercia")
+            celda_identificador.Items.Add("temperatura_exterior")
+            celda_identificador.Items.Add("temperatura_salida_humos")
+            celda_identificador.Items.Add("temperatura_depósito_acumulación_ACS")
+            celda_identificador.Items.Add("temperatura_depósito_acumulación_calefacción")
+            celda_identificador.Items.Add("temperatura_depósito_acumulación_refrigeración")
+            celda_identificador.Items.Add("temperatura_salida_captador")
+            celda_identificador.Items.Add("temperatura_impulsión_primario_intercambiador")
+            celda_identificador.Items.Add("temperatura_retorno_primario_intercambiador")
+            celda_identificador.Items.Add("temperatura_impulsión_a_piscina")
+            celda_identificador.Items.Add("temperatura_impulsión_a_circuito_refrigeración")
+            celda_identificador.Items.Add("temperatura_salida_BCG")
+            celda_identificador.Items.Add("temperatura_pozos")
+            celda_identificador.Items.Add("radiación_solar_en_zona_captación")
+            celda_identificador.Items.Add("rendimiento_BCG")
+            celda_identificador.Items.Add("alarma fuera_de_servicio")
+            celda_identificador.Items.Add("alarma parada_inesperada_de_caldera")
+            celda_identificador.Items.Add("alarma sobretemperatura_de_caldera")
+            celda_identificador.Items.Add("alarma retorno_de_llama")
 
             ' Each new row gets its own combo cells, replacing the column's default cells, and
             ' starts on the first list item.
-            nueva_fila.Cells(0) = novalor
-            nueva_fila.Cells(0).Value = novalor.Items(0).ToString()
+            nueva_fila.Cells(0) = celda_identificador
+            nueva_fila.Cells(0).Value = celda_identificador.Items(0).ToString()
 
-            nunombre = New DataGridViewComboBoxCell
-            nunombre.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+            celda_canal = New DataGridViewComboBoxCell
+            celda_canal.FlatStyle = System.Windows.Forms.FlatStyle.Flat
 
             For Each Canal_AIDA In listbox_aux_con_canales_disponibles_propios_estacion.Items
-                nunombre.Items.Add(Canal_AIDA)
+                celda_canal.Items.Add(Canal_AIDA)
             Next
-            nueva_fila.Cells(1) = nunombre
+            nueva_fila.Cells(1) = celda_canal
             ' If the station has no available channels, Items(0) throws. The empty Catch then
             ' leaves this cell and the delete image cell unset.
-            nueva_fila.Cells(1).Value = nunombre.Items(0).ToString()
+            nueva_fila.Cells(1).Value = celda_canal.Items(0).ToString()
 
             nueva_fila.Cells(2).Value = ImagenBorrarFila.Image
         Catch ex As Exception
@@ -222,7 +222,7 @@ Partial Public Class InterfazUsuario
 
     Private Sub ComboUserDefinedChannelGroups_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboUserDefinedChannelGroups.SelectedIndexChanged
         Try
-            Dim Prueba As New TPNemos
+            Dim estacion_por_defecto As New TPNemos
             ButtonRemoveUserChannelGroup.Enabled = True
             CanalesSeleccionadosVistas.Items.Clear()
             If new_channel_views IsNot Nothing AndAlso new_channel_views.Count > 0 Then
@@ -242,7 +242,7 @@ Partial Public Class InterfazUsuario
                     Catch ex As Exception
                         ' When the station is unknown or its lookup throws, the label comes from a
                         ' fresh TPNemos instead.
-                        CanalesSeleccionadosVistas.Items.Add(Canal & " - " & Prueba.Channels_configuration(chn)(True))
+                        CanalesSeleccionadosVistas.Items.Add(Canal & " - " & estacion_por_defecto.Channels_configuration(chn)(True))
                     End Try
                 Next
             End If

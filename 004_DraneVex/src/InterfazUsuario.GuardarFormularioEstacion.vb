@@ -884,20 +884,20 @@ Partial Public Class InterfazUsuario
             ' are left out. For example, {"3", "ST02:7", "12"} becomes [3, 12]. A view made only
             ' of such entries gets no key at all. Val converts each entry to a Short, so text that
             ' is not a number becomes 0.
-            Dim hhhh As New Dictionary(Of String, List(Of Short))
+            Dim vistas_personalizadas As New Dictionary(Of String, List(Of Short))
             For Each kvp In new_channel_views
                 If kvp.Key <> "ZEUSDEFVIEW" Then
                     For Each elem In new_channel_views(kvp.Key)
                         If Not elem.Contains(":") Then
-                            If Not hhhh.ContainsKey(kvp.Key) Then
-                                hhhh.Add(kvp.Key, New List(Of Short))
+                            If Not vistas_personalizadas.ContainsKey(kvp.Key) Then
+                                vistas_personalizadas.Add(kvp.Key, New List(Of Short))
                             End If
-                            hhhh(kvp.Key).Add(Val(elem))
+                            vistas_personalizadas(kvp.Key).Add(Val(elem))
                         End If
                     Next
                 End If
             Next
-            nemo.CustomChannelViews = hhhh
+            nemo.CustomChannelViews = vistas_personalizadas
         End If
         ' The form is cleared only once the record is complete. The duplicate-ID exit above leaves
         ' it filled.

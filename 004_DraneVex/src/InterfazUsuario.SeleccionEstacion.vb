@@ -146,8 +146,8 @@ Partial Public Class InterfazUsuario
             Else
                 'uso una instancia creada sin estacion seleccionada
                 For Each cfg As Short In GetChannelsList(modelo)
-                    Dim ll As New ChannelConfigurationClass(cfg)
-                    mylistbox.Items.Add(cfg & " - " & ll.ID)
+                    Dim configuracion_canal As New ChannelConfigurationClass(cfg)
+                    mylistbox.Items.Add(cfg & " - " & configuracion_canal.ID)
                 Next
             End If
         End If
