@@ -408,7 +408,7 @@ Partial Public Module GeneralConsole
                         Dim user_name As String = ""
                         Dim date_accepted As String = ""
                         Try
-                            user_name = Split(CStr(line).Replace("[USER: ", ""), " ACCEPTED FROM IP: ")(0)
+                            user_name = Split(line.Replace("[USER: ", ""), " ACCEPTED FROM IP: ")(0)
                             date_accepted = Split(Split(line, " ACCEPTED FROM IP: ")(1), " on ")(0)
                             InstanciaCommsServer.lista_usuarios_aceptaron_general_warning.TryAdd(user_name, date_accepted)
                         Catch ex As Exception

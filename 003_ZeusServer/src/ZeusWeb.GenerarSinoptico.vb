@@ -83,9 +83,9 @@ Partial Module ZeusWeb
                                 If sinoptico_version_antigua = True Then
                                     sb_body.AppendLine("<div id=""mensaje_sinoptico_antiguo"" style=""width: 100%; z-index: 1000; top: 100px; left; 0px; position: absolute; text-align:center; font-size: 30px; font-family:Arial; color: orange;"">" & Lang.Translate("Este sinóptico necesita ser guardado con la última versión de Zeus Synoptic Builder para poder ser visualizado.", -1) & "</div>")
                                 End If
-                                sb_body.AppendLine("<div id=""contenedor_area_trabajo"" style=""width:" & datos_sinopticos_web(sinoptico).ancho & "px; height:" & datos_sinopticos_web(sinoptico).alto & "px; overflow: hidden; display: " & CStr(If(sinoptico_version_antigua = True, "none", "block")) & ";"">")
+                                sb_body.AppendLine("<div id=""contenedor_area_trabajo"" style=""width:" & datos_sinopticos_web(sinoptico).ancho & "px; height:" & datos_sinopticos_web(sinoptico).alto & "px; overflow: hidden; display: " & If(sinoptico_version_antigua = True, "none", "block") & ";"">")
                             End If
-                            sb_body.AppendLine("<div id=""contenedor_vista_" & id_vista & """ style=""width:" & datos_sinopticos_web(sinoptico).ancho & "px; height:" & datos_sinopticos_web(sinoptico).alto & "px; overflow: hidden; display: " & CStr(If(id_vista = 1, "block", "none")) & "; background: " & CStr(objXDoc.Root.Attribute("backcolor")) & CStr(If(url_imagen_fondo <> "", " url('" & url_imagen_fondo & "') no-repeat center center; background-size: contain;", "")) & ";"">")
+                            sb_body.AppendLine("<div id=""contenedor_vista_" & id_vista & """ style=""width:" & datos_sinopticos_web(sinoptico).ancho & "px; height:" & datos_sinopticos_web(sinoptico).alto & "px; overflow: hidden; display: " & If(id_vista = 1, "block", "none") & "; background: " & CStr(objXDoc.Root.Attribute("backcolor")) & If(url_imagen_fondo <> "", " url('" & url_imagen_fondo & "') no-repeat center center; background-size: contain;", "") & ";"">")
                             For Each definicion_i As System.Xml.Linq.XElement In objXDoc.Descendants("object")
                                 Dim Objeto As Object
                                 If CStr(definicion_i.Attribute("type")).ToLower.Contains(".png") Or CStr(definicion_i.Attribute("type")).ToLower.Contains(".jpg") Or CStr(definicion_i.Attribute("type")).ToLower.Contains(".gif") Or CStr(definicion_i.Attribute("type")).ToLower.Contains(".bmp") Then
@@ -187,11 +187,11 @@ Partial Module ZeusWeb
 
                                         End Try
                                     End If
-                                    dic_sk.Add(objeto_definitivo.Name, CStr(If(CType(objeto_definitivo, Boton).pass <> "", Sha256OfString(CType(objeto_definitivo, Boton).pass), CStr(If(CType(objeto_definitivo, Boton).ask_confirmation = True, "true", "false")))))
+                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Boton).pass <> "", Sha256OfString(CType(objeto_definitivo, Boton).pass), If(CType(objeto_definitivo, Boton).ask_confirmation = True, "true", "false")))
                                 ElseIf (objeto_definitivo.GetType Is GetType(Rele_programable)) Then
                                     tipo_js = "program-relay"
                                     hay_que_refrescar_valores_reles_programables = True
-                                    dic_sk.Add(objeto_definitivo.Name, CStr(If(CType(objeto_definitivo, Rele_programable).pass <> "", Sha256OfString(CType(objeto_definitivo, Rele_programable).pass), "false")))
+                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Rele_programable).pass <> "", Sha256OfString(CType(objeto_definitivo, Rele_programable).pass), "false"))
                                     dic_num_periodos.Add(objeto_definitivo.Name, CType(objeto_definitivo, Rele_programable).numero_periodos)
                                     dic_salidas.Add(objeto_definitivo.Name, CType(objeto_definitivo, Rele_programable).salida)
                                     If CType(objeto_definitivo, Rele_programable).m_tipo_periodos = Lang.Translate("salidas consecutivas", 2) Then
@@ -225,7 +225,7 @@ Partial Module ZeusWeb
                                 End If
                                 dic_tipos.Add(objeto_definitivo.Name, tipo_js)
                                 dic_coloreo_inicial.Add(objeto_definitivo.Name, objeto_definitivo.m_color_estado_inicial)
-                                dic_visible_inicial.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado__inicial_visible, "true", "false")))
+                                dic_visible_inicial.Add(objeto_definitivo.Name, If(objeto_definitivo.estado__inicial_visible, "true", "false"))
                                 If (hay_que_refrescar = True) Then
                                     lista_id_sinoptics_auto_refrescables.Add(objeto_definitivo.Name)
                                     dic_tagid_inicial.Add(objeto_definitivo.Name, objeto_definitivo.Tag_ID)
@@ -233,20 +233,20 @@ Partial Module ZeusWeb
                                     dic_tipo_condicion_estado_1.Add(objeto_definitivo.Name, objeto_definitivo.m_condicion_estado_1)
                                     dic_valor_condicion_estado_1.Add(objeto_definitivo.Name, objeto_definitivo.estado_1_valor_condicion.ToString("R", System.Globalization.CultureInfo.InvariantCulture).Replace(",", "."))
                                     dic_coloreo_estado_1.Add(objeto_definitivo.Name, objeto_definitivo.m_color_estado_1)
-                                    dic_parpadeo_estado_1.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado_1_parpadeo, "true", "false")))
-                                    dic_visible_estado_1.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado_1_visible, "true", "false")))
+                                    dic_parpadeo_estado_1.Add(objeto_definitivo.Name, If(objeto_definitivo.estado_1_parpadeo, "true", "false"))
+                                    dic_visible_estado_1.Add(objeto_definitivo.Name, If(objeto_definitivo.estado_1_visible, "true", "false"))
                                     dic_tagid_estado_2.Add(objeto_definitivo.Name, objeto_definitivo.estado_2_Tag_ID)
                                     dic_tipo_condicion_estado_2.Add(objeto_definitivo.Name, objeto_definitivo.m_condicion_estado_2)
                                     dic_valor_condicion_estado_2.Add(objeto_definitivo.Name, objeto_definitivo.estado_2_valor_condicion.ToString("R", System.Globalization.CultureInfo.InvariantCulture).Replace(",", "."))
                                     dic_coloreo_estado_2.Add(objeto_definitivo.Name, objeto_definitivo.m_color_estado_2)
-                                    dic_parpadeo_estado_2.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado_2_parpadeo, "true", "false")))
-                                    dic_visible_estado_2.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado_2_visible, "true", "false")))
+                                    dic_parpadeo_estado_2.Add(objeto_definitivo.Name, If(objeto_definitivo.estado_2_parpadeo, "true", "false"))
+                                    dic_visible_estado_2.Add(objeto_definitivo.Name, If(objeto_definitivo.estado_2_visible, "true", "false"))
                                     dic_tagid_estado_3.Add(objeto_definitivo.Name, objeto_definitivo.estado_3_Tag_ID)
                                     dic_tipo_condicion_estado_3.Add(objeto_definitivo.Name, objeto_definitivo.m_condicion_estado_3)
                                     dic_valor_condicion_estado_3.Add(objeto_definitivo.Name, objeto_definitivo.estado_3_valor_condicion.ToString("R", System.Globalization.CultureInfo.InvariantCulture).Replace(",", "."))
                                     dic_coloreo_estado_3.Add(objeto_definitivo.Name, objeto_definitivo.m_color_estado_3)
-                                    dic_parpadeo_estado_3.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado_3_parpadeo, "true", "false")))
-                                    dic_visible_estado_3.Add(objeto_definitivo.Name, CStr(If(objeto_definitivo.estado_3_visible, "true", "false")))
+                                    dic_parpadeo_estado_3.Add(objeto_definitivo.Name, If(objeto_definitivo.estado_3_parpadeo, "true", "false"))
+                                    dic_visible_estado_3.Add(objeto_definitivo.Name, If(objeto_definitivo.estado_3_visible, "true", "false"))
                                 End If
                                 objeto_definitivo.Dispose()
                             Next
@@ -458,7 +458,7 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("    xmlhttp.onerror = function(){")
                     sb_head.AppendLine("      console.log('Request valores_tagsid.html failed. Network error.');")
                     sb_head.AppendLine("    };")
-                    sb_head.AppendLine("    xmlhttp.open('POST','valores_tagsid.html?treal=' + (primer_refresco_valores || refrescar_conexion_permanente).toString()" & CStr(If(hay_que_refrescar_valores_reles_programables = True, " + ((primer_refresco_valores) ? '&reles_program=1' : '')", "")) & " + ((primer_refresco_valores) ? '&nombres_entradas=1' : ''),true);")
+                    sb_head.AppendLine("    xmlhttp.open('POST','valores_tagsid.html?treal=' + (primer_refresco_valores || refrescar_conexion_permanente).toString()" & If(hay_que_refrescar_valores_reles_programables = True, " + ((primer_refresco_valores) ? '&reles_program=1' : '')", "") & " + ((primer_refresco_valores) ? '&nombres_entradas=1' : ''),true);")
                     sb_head.AppendLine("    xmlhttp.setRequestHeader('Content-type', 'application/x-www-form-urlencoded');")
                     sb_head.AppendLine("    xmlhttp.send(params);")
                     sb_head.AppendLine("}catch(err){}")

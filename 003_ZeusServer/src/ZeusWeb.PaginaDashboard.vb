@@ -133,7 +133,7 @@ Partial Module ZeusWeb
         'resumen de lo que hay 
         result_builder.AppendLine("        <div class=""row mb-0"">")
         result_builder.AppendLine("            <div class=""col-12 no-hay-alarmas-ni-estaciones-sin-conexion-col-lg-0 hay-alguna-alarma-o-estacion-sin-conexion-col-lg-4 hay-alguna-alarma-o-estacion-sin-conexion-col-xl-3" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_fallo_conexion = 0, " col-lg-0", " col-lg-4 col-xl-3") & """>")
-        Dim contiene_texto_estaciones_en_fallo_conexion As String = CShort(num_estaciones_sin_conexion) & " " & Lang.Translate("estaciones", idioma)
+        Dim contiene_texto_estaciones_en_fallo_conexion As String = num_estaciones_sin_conexion & " " & Lang.Translate("estaciones", idioma)
 
         ' The desktop orange card appears only when at least one station is disconnected. It keeps
         ' rounded top corners only when no alarm card sits below it; otherwise it gets bottom
@@ -212,7 +212,7 @@ Partial Module ZeusWeb
         result_builder.AppendLine("                </div>")
         result_builder.AppendLine("")
 
-        Dim contiene_texto_estaciones_que_revisar_alarma As String = CShort(num_estaciones_fallo_conexion) & " " & Lang.Translate("estaciones", idioma)
+        Dim contiene_texto_estaciones_que_revisar_alarma As String = num_estaciones_fallo_conexion & " " & Lang.Translate("estaciones", idioma)
         result_builder.AppendLine("                <div class=""d-none hay-alguna-alarma-d-lg-block hay-alguna-alarma-border-radius-20-superior" & If(num_estaciones_fallo_conexion > 0, " d-lg-block border-radius-20-superior", "") & " card card-style gradient-red mb-0"" data-card-height=""70"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
         result_builder.AppendLine("                    <div class=""card-top pt-3 ps-3 ms-2 mt-n1"">")
         result_builder.AppendLine("                        <a href=""alarms.html""><h2 class=""color-white font-21"">" & Lang.Translate("Hay alarmas", idioma) & "</h2></a>")
@@ -553,7 +553,7 @@ Partial Module ZeusWeb
         result_builder.AppendLine("        <div class=""menu-title mb-0"">")
         ' ToLower uses the current thread culture, not idioma. For example, "3 Estaciones sin
         ' conexión" becomes "3 estaciones sin conexión".
-        result_builder.AppendLine("            <h1 class=""font-800 font-18 color-white contiene_texto_estaciones_en_fallo_conexion"" style=""line-height: 17px !important; margin-top: 6px;"">" & (CShort(num_estaciones_sin_conexion) & " " & Lang.Translate("Estaciones sin conexión", idioma)).ToLower() & "</h1>")
+        result_builder.AppendLine("            <h1 class=""font-800 font-18 color-white contiene_texto_estaciones_en_fallo_conexion"" style=""line-height: 17px !important; margin-top: 6px;"">" & (num_estaciones_sin_conexion & " " & Lang.Translate("Estaciones sin conexión", idioma)).ToLower() & "</h1>")
         result_builder.AppendLine("            <a href=""#"" class=""close-menu""><i class=""fa fa-times-circle color-white""></i></a>")
         result_builder.AppendLine("        </div>")
 
