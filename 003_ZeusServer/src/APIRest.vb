@@ -1271,7 +1271,7 @@ Module APIRest
                 If Not _listaEstacionesTieneAcceso.Contains(stationID) Then
                     _APIResultRespond = New APIResultRespond("404", "The user does not have access to the station.")
                 Else
-                    If [out] < 0 Or [out] > 236 Then
+                    If [out] < 0 Or [out] > Channel_IDs.CHANNEL_LAST Then
                         _APIResultRespond = New APIResultRespond("404", "Invalid out parameter.")
                     Else
                         Dim listadoPeriodosProgramables As New List(Of ProgrammableRelayPeriod)

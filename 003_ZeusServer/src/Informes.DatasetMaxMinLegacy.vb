@@ -167,8 +167,8 @@ Partial Module Informes
 
             ' A single 237 is expanded through the station's channel group. FiltroCanales then
             ' stays empty, so the query is not limited by channel.
-            If CanalesParaVer.Count = 1 AndAlso CanalesParaVer(0) = 237 Then
-                Canales = Globales.ChannelGroupToChannelList(Estacion, 237, False).Select(Function(x) CShort(x)).ToArray
+            If CanalesParaVer.Count = 1 AndAlso CanalesParaVer(0) = TipoGrupoCanales.DEFAULT_VIEW Then
+                Canales = Globales.ChannelGroupToChannelList(Estacion, TipoGrupoCanales.DEFAULT_VIEW, False).Select(Function(x) CShort(x)).ToArray
             Else
                 Canales = CanalesParaVer
                 FiltroCanales = " AND ("
@@ -214,8 +214,8 @@ Partial Module Informes
 
             ' Both arrays are indexed by channel number, so every channel here and every
             ' channel returned by the query must be within 0 to 236.
-            Dim UmbralesAltos(236) As String
-            Dim UmbralesBajos(236) As String
+            Dim UmbralesAltos(Channel_IDs.CHANNEL_LAST) As String
+            Dim UmbralesBajos(Channel_IDs.CHANNEL_LAST) As String
             Dim Umbral As String
 
             Dim HayUmbralAlto As Boolean = False

@@ -810,7 +810,7 @@ Partial Module ZeusWeb
             ' no half entry is left behind.
             Try
                 If reles_program_key Or nombres_entradas_key Then
-                    For a As Integer = 0 To 236
+                    For a As Integer = 0 To Channel_IDs.CHANNEL_LAST
                         ' Names are sent for channels 0–236 whatever the model. The cleaning order
                         ' matters. First control characters are removed (\p{C}, which includes
                         ' newlines and tabs). Then backslashes are removed. Only then does each "
@@ -830,7 +830,7 @@ Partial Module ZeusWeb
                 ' 237 channels × 16 slots × 3 pairs gives 11376 extra entries per request, by far
                 ' the largest part of the response.
                 If reles_program_key Then
-                    For a As Integer = 0 To 236
+                    For a As Integer = 0 To Channel_IDs.CHANNEL_LAST
                         For b As Integer = 0 To 15
                             ' Slots are numbered 0–15 for every channel. The time is sent as a
                             ' quoted string. Unlike the update time, its ":" is not escaped, so it
