@@ -63,7 +63,7 @@ Partial Module ZeusWeb
 
         End If
 
-        Dim num_estaciones_fallo_conexion As Short = 0
+        Dim num_estaciones_con_alarmas As Short = 0
         Dim num_estaciones_sin_conexion As Short = 0
 
         ' A value of -1 marks a station with no connection. Every other value is ignored for this
@@ -89,9 +89,9 @@ Partial Module ZeusWeb
             lista_estaciones_con_alarmas.Add(estacion)
         Next
 
-        ' From here on, num_estaciones_fallo_conexion holds the number of distinct stations that
+        ' From here on, num_estaciones_con_alarmas holds the number of distinct stations that
         ' appear in any alarm. It does not count stations with connection failures.
-        num_estaciones_fallo_conexion = lista_estaciones_con_alarmas.Count
+        num_estaciones_con_alarmas = lista_estaciones_con_alarmas.Count
 
         result_builder.AppendLine(DevolverCabecera(idioma, "", False))
         result_builder.AppendLine("<body class=""theme-light"">")
@@ -110,9 +110,9 @@ Partial Module ZeusWeb
         ' Throughout the page, each long marker class is always emitted. The short Bootstrap class
         ' after it is added only when the condition named by the marker holds on this render, so
         ' the marker and its condition must be changed together.
-        result_builder.AppendLine("            <h1 class=""d-none d-lg-block no-hay-alarmas-ni-estaciones-sin-conexion-me-5" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_fallo_conexion = 0, " me-5", "") & """>" & Lang.Translate("Resumen", idioma) & "</h1>")
+        result_builder.AppendLine("            <h1 class=""d-none d-lg-block no-hay-alarmas-ni-estaciones-sin-conexion-me-5" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_con_alarmas = 0, " me-5", "") & """>" & Lang.Translate("Resumen", idioma) & "</h1>")
 
-        result_builder.AppendLine("            <a href=""alarms.html"" class=""d-none no-hay-alarmas-ni-estaciones-sin-conexion-d-lg-block" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_fallo_conexion = 0, " d-lg-block", "") & " btn btn-xxl me-auto mt-n2 mb-1 rounded-m font-700 shadow-s gradient-grass"" style=""font-size: 23px !important;padding-left: 24px !important;padding-top:26px !important;padding-right: 24px !important;zoom: 64%;""><span>" & Lang.Translate("No hay alarmas", idioma) & "</span><span class=""icon icon-xxl bg-white color-grass-light float-end mt-n2 ms-3 rounded-m""><i class=""fa fa-check color-grass-light font-36""></i></span></a>")
+        result_builder.AppendLine("            <a href=""alarms.html"" class=""d-none no-hay-alarmas-ni-estaciones-sin-conexion-d-lg-block" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_con_alarmas = 0, " d-lg-block", "") & " btn btn-xxl me-auto mt-n2 mb-1 rounded-m font-700 shadow-s gradient-grass"" style=""font-size: 23px !important;padding-left: 24px !important;padding-top:26px !important;padding-right: 24px !important;zoom: 64%;""><span>" & Lang.Translate("No hay alarmas", idioma) & "</span><span class=""icon icon-xxl bg-white color-grass-light float-end mt-n2 ms-3 rounded-m""><i class=""fa fa-check color-grass-light font-36""></i></span></a>")
         If usuario_app Then
             result_builder.AppendLine("            <a href=""administracion.html"" class=""btn btn-xs rounded-m font-600 bg-highlight mt-1 mb-2 me-3"" style=""white-space: nowrap; max-height: 34px;""><i class=""fa fa-cog me-2""></i>" & Lang.Translate("Administración", idioma) & "</a>")
         Else
@@ -132,13 +132,13 @@ Partial Module ZeusWeb
 
         'resumen de lo que hay 
         result_builder.AppendLine("        <div class=""row mb-0"">")
-        result_builder.AppendLine("            <div class=""col-12 no-hay-alarmas-ni-estaciones-sin-conexion-col-lg-0 hay-alguna-alarma-o-estacion-sin-conexion-col-lg-4 hay-alguna-alarma-o-estacion-sin-conexion-col-xl-3" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_fallo_conexion = 0, " col-lg-0", " col-lg-4 col-xl-3") & """>")
+        result_builder.AppendLine("            <div class=""col-12 no-hay-alarmas-ni-estaciones-sin-conexion-col-lg-0 hay-alguna-alarma-o-estacion-sin-conexion-col-lg-4 hay-alguna-alarma-o-estacion-sin-conexion-col-xl-3" & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_con_alarmas = 0, " col-lg-0", " col-lg-4 col-xl-3") & """>")
         Dim contiene_texto_estaciones_en_fallo_conexion As String = num_estaciones_sin_conexion & " " & Lang.Translate("estaciones", idioma)
 
         ' The desktop orange card appears only when at least one station is disconnected. It keeps
         ' rounded top corners only when no alarm card sits below it; otherwise it gets bottom
         ' spacing instead.
-        result_builder.AppendLine("                <div class=""d-none hay-alguna-estacion-sin-conexion-d-lg-block" & If(num_estaciones_sin_conexion > 0, " d-lg-block", "") & " card card-style bg-orange-light no-hay-ninguna-alarma-border-radius-20-superior hay-alguna-alarma-mb-3" & If(num_estaciones_fallo_conexion = 0, " border-radius-20-superior", " mb-3") & """ data-card-height=""70"" data-menu=""popup-estaciones-sin-conexion"" style=""cursor: pointer;"">")
+        result_builder.AppendLine("                <div class=""d-none hay-alguna-estacion-sin-conexion-d-lg-block" & If(num_estaciones_sin_conexion > 0, " d-lg-block", "") & " card card-style bg-orange-light no-hay-ninguna-alarma-border-radius-20-superior hay-alguna-alarma-mb-3" & If(num_estaciones_con_alarmas = 0, " border-radius-20-superior", " mb-3") & """ data-card-height=""70"" data-menu=""popup-estaciones-sin-conexion"" style=""cursor: pointer;"">")
         result_builder.AppendLine("                    <div class=""card-top pt-3 ps-3 ms-2 mt-n1"">")
         result_builder.AppendLine("                        <a href=""#"" data-menu=""popup-estaciones-sin-conexion""><h2 class=""color-white font-21"">" & Lang.Translate("Sin conexión", idioma) & "</h2></a>")
         result_builder.AppendLine("                        <a href=""#"" data-menu=""popup-estaciones-sin-conexion""><h4 class=""color-white opacity-50 mt-n2 contiene_texto_estaciones_en_fallo_conexion"">" & contiene_texto_estaciones_en_fallo_conexion & "</h4></a>")
@@ -161,7 +161,7 @@ Partial Module ZeusWeb
         ' The full desktop list of disconnected stations is shown only when no station has alarms.
         ' When there are alarms, that column holds the alarm list, and disconnected stations are
         ' reached through the popup.
-        result_builder.AppendLine("                <div class=""d-none no-hay-ninguna-alarma-pero-si-estacion-sin-conexion-d-lg-block" & If(num_estaciones_fallo_conexion = 0 AndAlso num_estaciones_sin_conexion > 0, " d-lg-block", "") & " card card-style gradient-orange"" data-card-height=""479"" style=""overflow: scroll; cursor: pointer; border-radius:0px 0px 20px 20px !important;"">")
+        result_builder.AppendLine("                <div class=""d-none no-hay-ninguna-alarma-pero-si-estacion-sin-conexion-d-lg-block" & If(num_estaciones_con_alarmas = 0 AndAlso num_estaciones_sin_conexion > 0, " d-lg-block", "") & " card card-style gradient-orange"" data-card-height=""479"" style=""overflow: scroll; cursor: pointer; border-radius:0px 0px 20px 20px !important;"">")
         result_builder.AppendLine("                    <div class=""content mb-0 ms-2 me-0 mt-0"">")
         result_builder.AppendLine("                        <div class=""todo-list list-group list-custom-large contiene-listado-estaciones-sin-conexion"">")
         For Each kvp As KeyValuePair(Of String, Integer) In hay_estaciones_en_fallo_conexion
@@ -212,8 +212,8 @@ Partial Module ZeusWeb
         result_builder.AppendLine("                </div>")
         result_builder.AppendLine("")
 
-        Dim contiene_texto_estaciones_que_revisar_alarma As String = num_estaciones_fallo_conexion & " " & Lang.Translate("estaciones", idioma)
-        result_builder.AppendLine("                <div class=""d-none hay-alguna-alarma-d-lg-block hay-alguna-alarma-border-radius-20-superior" & If(num_estaciones_fallo_conexion > 0, " d-lg-block border-radius-20-superior", "") & " card card-style gradient-red mb-0"" data-card-height=""70"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
+        Dim contiene_texto_estaciones_que_revisar_alarma As String = num_estaciones_con_alarmas & " " & Lang.Translate("estaciones", idioma)
+        result_builder.AppendLine("                <div class=""d-none hay-alguna-alarma-d-lg-block hay-alguna-alarma-border-radius-20-superior" & If(num_estaciones_con_alarmas > 0, " d-lg-block border-radius-20-superior", "") & " card card-style gradient-red mb-0"" data-card-height=""70"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
         result_builder.AppendLine("                    <div class=""card-top pt-3 ps-3 ms-2 mt-n1"">")
         result_builder.AppendLine("                        <a href=""alarms.html""><h2 class=""color-white font-21"">" & Lang.Translate("Hay alarmas", idioma) & "</h2></a>")
         result_builder.AppendLine("                        <a href=""alarms.html""><h4 class=""color-white opacity-50 mt-n2 contiene_texto_estaciones_que_revisar_alarma"">" & contiene_texto_estaciones_que_revisar_alarma & "</h4></a>")
@@ -223,7 +223,7 @@ Partial Module ZeusWeb
         result_builder.AppendLine("                    </div>")
         result_builder.AppendLine("                </div>")
 
-        result_builder.AppendLine("                <div class=""no-hay-ninguna-alarma-d-none" & If(num_estaciones_fallo_conexion = 0, " d-none", "") & " d-lg-none card card-style gradient-red"" data-card-height=""114"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
+        result_builder.AppendLine("                <div class=""no-hay-ninguna-alarma-d-none" & If(num_estaciones_con_alarmas = 0, " d-none", "") & " d-lg-none card card-style gradient-red"" data-card-height=""114"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
         result_builder.AppendLine("                    <div class=""card-top pt-3 ps-3 ms-2 mt-2"">")
         result_builder.AppendLine("                        <a href=""alarms.html""><h1 class=""color-white font-26"">" & Lang.Translate("Hay alarmas", idioma) & "</h1></a>")
         result_builder.AppendLine("                        <a href=""alarms.html""><h4 class=""color-white opacity-50 contiene_texto_estaciones_que_revisar_alarma"">" & contiene_texto_estaciones_que_revisar_alarma & "</h4></a>")
@@ -233,7 +233,7 @@ Partial Module ZeusWeb
         result_builder.AppendLine("                    </div>")
         result_builder.AppendLine("                </div>")
 
-        result_builder.AppendLine("                <div class=""hay-alguna-alarma-o-estacion-sin-conexion-d-none" & If(num_estaciones_fallo_conexion <> 0 Or num_estaciones_sin_conexion <> 0, " d-none", "") & " d-lg-none card card-style gradient-grass"" data-card-height=""90"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
+        result_builder.AppendLine("                <div class=""hay-alguna-alarma-o-estacion-sin-conexion-d-none" & If(num_estaciones_con_alarmas <> 0 Or num_estaciones_sin_conexion <> 0, " d-none", "") & " d-lg-none card card-style gradient-grass"" data-card-height=""90"" style=""cursor: pointer;"" onclick=""window.location='alarms.html';"">")
         result_builder.AppendLine("                    <div class=""card-top pt-4 ps-3 ms-2"">")
         result_builder.AppendLine("                        <a href=""alarms.html""><h1 class=""color-white font-26"">" & Lang.Translate("No hay alarmas", idioma) & "</h1></a>")
         result_builder.AppendLine("                    </div>")
@@ -245,7 +245,7 @@ Partial Module ZeusWeb
 
         ' The alarm list is 480 tall when no station is disconnected, and 395 when the orange card
         ' takes part of the column.
-        result_builder.AppendLine("                <div class=""d-none hay-alguna-alarma-d-lg-block" & If(num_estaciones_fallo_conexion > 0, " d-lg-block", "") & " card card-style gradient-red no-hay-ninguna-estacion-sin-conexion-height-480 hay-alguna-estacion-sin-conexion-height-395" & If(num_estaciones_sin_conexion = 0, " height-480", " height-395") & """ style=""overflow: scroll; cursor: pointer; border-radius:0px 0px 20px 20px !important;"">")
+        result_builder.AppendLine("                <div class=""d-none hay-alguna-alarma-d-lg-block" & If(num_estaciones_con_alarmas > 0, " d-lg-block", "") & " card card-style gradient-red no-hay-ninguna-estacion-sin-conexion-height-480 hay-alguna-estacion-sin-conexion-height-395" & If(num_estaciones_sin_conexion = 0, " height-480", " height-395") & """ style=""overflow: scroll; cursor: pointer; border-radius:0px 0px 20px 20px !important;"">")
         result_builder.AppendLine("                    <div class=""content mb-0 ms-2 me-0 mt-0"">")
         result_builder.AppendLine("                        <div class=""todo-list list-group list-custom-large contiene-listado-alarmas-activas"">")
         ' DatosUsuarios is indexed by usuario without a check. The caller must only reach this
@@ -316,7 +316,7 @@ Partial Module ZeusWeb
         result_builder.AppendLine("            </div>")
 
         'grafica de la estacion 
-        result_builder.AppendLine("            <div class=""" & If(DatosUsuarios(usuario).sinopticos_en_dashboard AndAlso DatosUsuarios(usuario).RealTEn = True, "", "d-none d-lg-block ") & "no-hay-alarmas-ni-estaciones-sin-conexion-col-lg-12 hay-alguna-alarma-o-estacion-sin-conexion-col-lg-8 hay-alguna-alarma-o-estacion-sin-conexion-col-xl-9" & If(usuario_app = False, " hay-alguna-alarma-o-estacion-sin-conexion-ps-0", "") & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_fallo_conexion = 0, " col-lg-12", " col-lg-8 col-xl-9" & If(usuario_app = False, " ps-0", "")) & """>")
+        result_builder.AppendLine("            <div class=""" & If(DatosUsuarios(usuario).sinopticos_en_dashboard AndAlso DatosUsuarios(usuario).RealTEn = True, "", "d-none d-lg-block ") & "no-hay-alarmas-ni-estaciones-sin-conexion-col-lg-12 hay-alguna-alarma-o-estacion-sin-conexion-col-lg-8 hay-alguna-alarma-o-estacion-sin-conexion-col-xl-9" & If(usuario_app = False, " hay-alguna-alarma-o-estacion-sin-conexion-ps-0", "") & If(num_estaciones_sin_conexion = 0 AndAlso num_estaciones_con_alarmas = 0, " col-lg-12", " col-lg-8 col-xl-9" & If(usuario_app = False, " ps-0", "")) & """>")
 
         Dim estaciones_recepcion_devices As New List(Of String)
         Dim diccionario As Dictionary(Of String, List(Of String))
@@ -419,7 +419,7 @@ Partial Module ZeusWeb
             Next
         Else
             ' No src is set on the map iframe; its URL is carried only in data-url-mapa.
-            result_builder.AppendLine("                <div class=""card card-style hay-alguna-alarma-o-estacion-sin-conexion-ms-0" & If(num_estaciones_sin_conexion <> 0 Or num_estaciones_fallo_conexion <> 0, " ms-0", "") & """ data-card-height=""550"">")
+            result_builder.AppendLine("                <div class=""card card-style hay-alguna-alarma-o-estacion-sin-conexion-ms-0" & If(num_estaciones_sin_conexion <> 0 Or num_estaciones_con_alarmas <> 0, " ms-0", "") & """ data-card-height=""550"">")
             result_builder.AppendLine("                    <div class=""card-top text-end ps-2 pe-3 pt-4 show-on-theme-light"" style=""width:auto; right:0px !important; left: initial;background-color:white; height:35px; cursor: pointer; padding-top:5px !important; border-bottom-left-radius:10px !important;"" onclick=""window.location='map-fullscreen.html';"">")
             result_builder.AppendLine("                    <a href=""#"" class=""show-on-theme-light""><h4 class=""font-16 color-highlight""><i class=""fa fa-arrow-alt-circle-right pe-2""></i>" & Lang.Translate("Ampliar", idioma) & "</h4></a></div>")
             result_builder.AppendLine("                    <div class=""card-top text-end ps-2 pe-3 pt-4 show-on-theme-dark"" style=""width:auto; right:0px !important; left: initial;background-color:#0f1117; height:35px; cursor: pointer; padding-top:5px !important; border-bottom-left-radius:10px !important;"" onclick=""window.location='map-fullscreen.html?oscuro=true';"">")
