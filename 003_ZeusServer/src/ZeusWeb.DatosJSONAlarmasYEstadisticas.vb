@@ -8,7 +8,7 @@ Partial Module ZeusWeb
     ''' </summary>
     Public Async Function DevolverDatosJSONAlarmas(conexion_bd As Object, ByVal parametros_get As Dictionary(Of String, String), ByVal cookies As Dictionary(Of String, String)) As Task(Of String)
 
-        Dim html_respuesta As New Text.StringBuilder
+        Dim json_respuesta As New Text.StringBuilder
         Dim LoginUsuario As String = ""
 
         cookiesTryGetLoginValue(cookies, "usrzeus", LoginUsuario)
@@ -20,7 +20,7 @@ Partial Module ZeusWeb
 
         ' This returns before DatosUsuarios is touched. A user without a login gets an empty
         ' string.
-        If LoginUsuario = "" Then Return html_respuesta.ToString
+        If LoginUsuario = "" Then Return json_respuesta.ToString
 
         Try
 
@@ -35,7 +35,7 @@ Partial Module ZeusWeb
             obtener_fechas_desde_parametros_get(parametros_get, FechaDesde, FechaHasta)
 
 
-            html_respuesta.AppendLine("{""data"":[")
+            json_respuesta.AppendLine("{""data"":[")
 
             If DatosUsuarios.ContainsKey(LoginUsuario) Then
                 If DatosUsuarios(LoginUsuario).estaciones_a_las_que_tiene_acceso.Count > 0 Then
@@ -181,7 +181,7 @@ Partial Module ZeusWeb
 
                             ' Rows of hidden stations are still read but not written. Each row has
                             ' 12 fields, and the last one is always empty.
-                            If ocultar_estacion = False Then html_respuesta.AppendLine("[""" & fecha_alama & """,""" & EscaparCadenaJSON(nombre_estac) & """,""" & EscaparCadenaJSON(grupo_estac) & """,""" & EscaparCadenaJSON(alarm_text) & """, """ & EscaparCadenaJSON(ContenidoSMS) & """,""" & FechaReconocida & """,""" & EscaparCadenaJSON(ReconocidaPor) & """,""" & FechaCerrada & """,""" & EscaparCadenaJSON(CerradaPor) & """,""" & EscaparCadenaJSON(comentarios) & """,""" & EscaparCadenaJSON(Nemo) & """,""""],")
+                            If ocultar_estacion = False Then json_respuesta.AppendLine("[""" & fecha_alama & """,""" & EscaparCadenaJSON(nombre_estac) & """,""" & EscaparCadenaJSON(grupo_estac) & """,""" & EscaparCadenaJSON(alarm_text) & """, """ & EscaparCadenaJSON(ContenidoSMS) & """,""" & FechaReconocida & """,""" & EscaparCadenaJSON(ReconocidaPor) & """,""" & FechaCerrada & """,""" & EscaparCadenaJSON(CerradaPor) & """,""" & EscaparCadenaJSON(comentarios) & """,""" & EscaparCadenaJSON(Nemo) & """,""""],")
 
                             Dim valores_siguientes = Await fila_siguiente_bd(base_datos_query).ConfigureAwait(False)
                             base_datos_query = valores_siguientes.base_datos
@@ -201,13 +201,13 @@ Partial Module ZeusWeb
             ' AppendLine ends every row with "," and Environment.NewLine, so this turns them and the
             ' "]" after the last row into "]". With no rows the result is {"data":[ then a line break, then
             ' ]}.
-            html_respuesta.Append("]}").Replace("," & Environment.NewLine & "]", "]")
+            json_respuesta.Append("]}").Replace("," & Environment.NewLine & "]", "]")
         Catch ex As Exception
             addtoErrorlog("ERROR JsonAlarmas usuario" & LoginUsuario & ":" & ex.ToString)
-            html_respuesta.Clear().Append("{""data"":[]}")
+            json_respuesta.Clear().Append("{""data"":[]}")
         End Try
 
-        Return html_respuesta.ToString
+        Return json_respuesta.ToString
     End Function
 
     ''' <summary>
