@@ -702,7 +702,7 @@ Partial Public Module Globales
 
 #End Region
 
-#Region "Funciones del servidor que DraneVex tiene en otra forma (InterfazUsuario.11.vb, Globales.vb)"
+#Region "Funciones del servidor que DraneVex tiene en otra forma (InterfazUsuario.SeleccionEstacion.vb, Globales.vb)"
 
 #End Region
 
