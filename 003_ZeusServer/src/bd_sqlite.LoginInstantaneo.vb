@@ -13,11 +13,10 @@ Partial Module bd_sqlite
 
         Dim consulta As String = ""
         Dim consulta_correcta As Boolean = True
-        Dim campo_consulta As String = campo
         Dim campo_db As String = ""
         Dim valor_db As Object = Nothing
 
-        Select Case campo_consulta
+        Select Case campo
             Case "limite_dias_visualizacion_alarmas", "Idioma", "AlarmBeep", "HistorEn", "GraphEn", "ModifyGraphs", "RealTEn", "SendSMSEn", "ResendAlarmsEn",
                  "ReportsEn", "DataCallEn", "SuperUserEn", "AdminStationsEn", "RequiresPassVerificationForAdministration", "EditStationsInfoEn", "EditAlarmsEn",
                  "SynopticsOnDashboard", "MapAsStartScreenApp", "AdminUsersEn", "MapsPercentVisible", "MapType"

@@ -733,9 +733,8 @@ Partial Module bd_sqlserver
 
         Catch ex As Exception
 
-            Dim exc As Exception = ex
             ' Errors are only logged here, and the function still returns a result.
-            Globales.addtoErrorlog(exc.ToString)
+            Globales.addtoErrorlog(ex.ToString)
 
         End Try
 
