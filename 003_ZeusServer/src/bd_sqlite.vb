@@ -412,7 +412,7 @@ Partial Module bd_sqlite
     Public Function escribir_cadena_consulta_insercion_ultimos_valores_conocidos_en_stringbuilder_bd_SQLite(ByVal estacion As String, ByRef stringbuilder_consulta_inserciones As StringBuilder) As Integer
         Dim inserts As Integer = 0
         Dim stb As New StringBuilder
-        For i As Integer = 0 To 236
+        For i As Integer = 0 To Channel_IDs.CHANNEL_LAST
             Dim this_value As Single = Nemos(estacion).Channels_last_known_values.Value(i)
             Dim this_value_is_valid As Boolean = True
             Try
@@ -514,7 +514,7 @@ Partial Module bd_sqlite
     Public Function escribir_cadena_consulta_save_programmable_relays_en_stringbuilder_bd_SQLite(ByVal estacion As String, ByRef stringbuilder_consultas As StringBuilder) As Integer
         Dim inserts As Integer = 0
         If estacion IsNot Nothing AndAlso estacion <> "" AndAlso Nemos.ContainsKey(estacion) Then
-            For r As Integer = 0 To 236
+            For r As Integer = 0 To Channel_IDs.CHANNEL_LAST
                 For i As Integer = 0 To 15
                     Try
                         ' A slot is saved only when both duracion and week are non-zero. Any

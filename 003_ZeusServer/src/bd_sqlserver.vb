@@ -196,7 +196,7 @@ Partial Module bd_sqlserver
 
         If estacion IsNot Nothing AndAlso estacion <> "" AndAlso Nemos.ContainsKey(estacion) Then
 
-            For rele As Integer = 0 To 236
+            For rele As Integer = 0 To Channel_IDs.CHANNEL_LAST
                 For cuenta As Integer = 0 To 15
                     Try
                         If Nemos(estacion).Channels_last_known_values.OutputTimers(rele).duracion(cuenta) <> 0 AndAlso Nemos(estacion).Channels_last_known_values.OutputTimers(rele).week(cuenta) <> 0 Then
