@@ -18,17 +18,17 @@ Partial Module bd_sqlite
         Dim fecha_formateada As String = ""
         Dim fecha_mas_reciente_historicos_pasados_al_desmodulador As DateTime = Nothing
         Dim estacion_modificada As String = ""
-        Dim num_historicos_guardados_en_mysql As Integer = 0
+        Dim num_historicos_guardados As Integer = 0
 
         ' An empty block appends nothing, queues nothing and returns 0.
         If bloque_historicos.Count > 0 Then
             ' The station comes from the first reading only and every row is written under it, so
             ' a block must hold readings of a single station.
             estacion_modificada = bloque_historicos(0).Station.Replace("$$$MODIFY$$$", "")
-            ' Despite its name, this upper bound is two days after the current local time.
+            ' This upper bound is two days after the current local time.
             ' Readings dated later are dropped, as are readings at or before the lower bound
             ' below.
-            Dim Epoch2037 As DateTime = DateAndTime.Now().AddDays(2.0)
+            Dim fecha_maxima As DateTime = DateAndTime.Now().AddDays(2.0)
             ' The comparison is strictly greater, so a reading stamped exactly at this instant is
             ' dropped. The escaped separators keep the parse independent of the current culture.
             Dim fecha20000101 As DateTime = DateTime.ParseExact("01/01/2000 00:00:00", "dd\/MM\/yyyy HH\:mm\:ss", Nothing) '01/01/2000 0:00:00
@@ -47,9 +47,9 @@ Partial Module bd_sqlite
             End If
 
             For i = 0 To bloque_historicos.Count - 1
-                If bloque_historicos(i).RegTime > fecha20000101 AndAlso bloque_historicos(i).RegTime < Epoch2037 AndAlso Not (Double.IsNaN(bloque_historicos(i).Data)) AndAlso Not (Double.IsInfinity(bloque_historicos(i).Data)) Then
+                If bloque_historicos(i).RegTime > fecha20000101 AndAlso bloque_historicos(i).RegTime < fecha_maxima AndAlso Not (Double.IsNaN(bloque_historicos(i).Data)) AndAlso Not (Double.IsInfinity(bloque_historicos(i).Data)) Then
                     If estacion_es_2g OrElse lista_canales_grabar.Contains(bloque_historicos(i).Channel) Then
-                        num_historicos_guardados_en_mysql += 1
+                        num_historicos_guardados += 1
                         ' Alarms are raised only when the setting is exactly "1"; it defaults to
                         ' "0".
                         If HistorAsAlarm = "1" Then
@@ -89,14 +89,14 @@ Partial Module bd_sqlite
 
         End If
 
-        If num_historicos_guardados_en_mysql > 0 Then
+        If num_historicos_guardados > 0 Then
             ' Only one entry is queued per block, and only when at least one row was written.
             ' Fields are joined with ";" and the station name goes in unescaped. The date keeps
             ' seconds but drops milliseconds.
             cola_comandos_actualizaciones_fechas_ultimo_historico_estaciones.Enqueue("guardar_fecha_ultima_descarga_historico;" & estacion_modificada & ";" & fecha_mas_reciente_historicos_pasados_al_desmodulador.ToString("dd\/MM\/yyyy HH\:mm\:ss"))
         End If
         ' Equals the number of INSERT statements appended by this call.
-        Return num_historicos_guardados_en_mysql
+        Return num_historicos_guardados
     End Function
 
     ''' <summary>
