@@ -154,7 +154,7 @@ Partial Module bd_sqlite
 
     Public Async Function add_usuario_login_bd_SQLite_instantaneo(ByVal base_datos As BaseDatos_SQLite, ByVal nombre_usuario As String, ByVal AuthEncrypted As String, ByVal AuthEncrypted2 As String, ByVal ZeusID As String) As Task(Of bd.valores_devueltos_funcion_bd)
         Dim consulta As String = ""
-        Dim yield_est As Boolean = True
+        Dim primer_intento As Boolean = True
         Dim added As Boolean = False
         Dim sqlite_cmd As SQLiteCommand = Nothing
         ' Loops until the insert succeeds or the error text contains "SQL logic error" or
@@ -185,9 +185,9 @@ Partial Module bd_sqlite
                     addtoErrorlog(ex.ToString())
                     ' The query text goes to the SQL error log only on the first failed attempt;
                     ' later failures log just the exception.
-                    If yield_est = True Then addToSQLErrors(consulta)
+                    If primer_intento = True Then addToSQLErrors(consulta)
                 End If
-                yield_est = False
+                primer_intento = False
                 ' A duplicate row ("constraint failed") counts as added, so storing an existing
                 ' login ends the loop without error.
                 added = ex.ToString.Contains("SQL logic error") Or ex.ToString.Contains("constraint failed")
