@@ -11,12 +11,12 @@ Partial Module bd
     ''' se separan por el carácter de salto de línea.
     ''' </summary>
     ''' <param name="base_datos">Abierta o cerrada</param>
-    ''' <param name="consulta_inserciones_estaciones">Valor del tipo String con la/s consulta/s de usuario a actualizar junto a sus valores.
+    ''' <param name="consulta_inserciones_usuarios">Valor del tipo String con la/s consulta/s de usuario a actualizar junto a sus valores.
     ''' La última inserción debe acabar en ";" aunque sean varias líneas.
     ''' </param>
     ''' <returns>Un valor de la estructura <see cref="valores_devueltos_funcion_bd"/></returns>
     ''' <remarks>Excepciones capturadas</remarks>
-    Public Async Function add_inserciones_modificaciones_usuarios_bd(base_datos As Object, consulta_inserciones_estaciones As String) As Task(Of valores_devueltos_funcion_bd)
+    Public Async Function add_inserciones_modificaciones_usuarios_bd(base_datos As Object, consulta_inserciones_usuarios As String) As Task(Of valores_devueltos_funcion_bd)
 
         ' MyDBMS is read again on every call, so one base_datos object only fits while the
         ' configured engine stays the same.
@@ -27,11 +27,11 @@ Partial Module bd
                 ' non-null type makes CType throw InvalidCastException before the engine routine
                 ' runs, so the error reaches the caller through the returned task and not in the
                 ' result.
-                Return Await add_batch_modificaciones_usuarios_bd_MySQL(CType(base_datos, BaseDatos_MySQL), consulta_inserciones_estaciones).ConfigureAwait(False)
+                Return Await add_batch_modificaciones_usuarios_bd_MySQL(CType(base_datos, BaseDatos_MySQL), consulta_inserciones_usuarios).ConfigureAwait(False)
             Case tipo_DBMS.SQLServer
-                Return Await add_batch_modificaciones_usuarios_bd_SQLServer(CType(base_datos, BaseDatos_SQLServer), consulta_inserciones_estaciones).ConfigureAwait(False)
+                Return Await add_batch_modificaciones_usuarios_bd_SQLServer(CType(base_datos, BaseDatos_SQLServer), consulta_inserciones_usuarios).ConfigureAwait(False)
             Case tipo_DBMS.SQLite
-                Return Await add_batch_modificaciones_usuarios_bd_SQLite(CType(base_datos, BaseDatos_SQLite), consulta_inserciones_estaciones).ConfigureAwait(False)
+                Return Await add_batch_modificaciones_usuarios_bd_SQLite(CType(base_datos, BaseDatos_SQLite), consulta_inserciones_usuarios).ConfigureAwait(False)
             Case Else
                 ' An unrecognised engine raises no exception. The caller gets its own base_datos
                 ' back unchanged with acceso_bd_correcto False, so it must check that flag.

@@ -179,7 +179,7 @@ Partial Module bd_mysql
     ''' Same rules as add_batch_modificaciones_estaciones_bd_MySQL. The parameter name is shared
     ''' with that function, but here it carries the user changes batch.
     ''' </summary>
-    Public Async Function add_batch_modificaciones_usuarios_bd_MySQL(base_datos As BaseDatos_MySQL, consulta_inserciones_estaciones As String) As Task(Of valores_devueltos_funcion_bd)
+    Public Async Function add_batch_modificaciones_usuarios_bd_MySQL(base_datos As BaseDatos_MySQL, consulta_inserciones_usuarios As String) As Task(Of valores_devueltos_funcion_bd)
 
         Dim primer_intento As Boolean = True
         Dim acceso_bd_correcto As Boolean = False
@@ -191,7 +191,7 @@ Partial Module bd_mysql
 
                 command = base_datos.SQLconnect.CreateCommand()
                 command.Transaction = base_datos.transaccion
-                command.CommandText = consulta_inserciones_estaciones
+                command.CommandText = consulta_inserciones_usuarios
 
                 Await command.ExecuteNonQueryAsync.ConfigureAwait(False)
                 If Not command.Transaction Is Nothing Then
@@ -205,7 +205,7 @@ Partial Module bd_mysql
 
                 addtoErrorlog(ex.ToString)
                 If primer_intento Then
-                    addToSQLErrors(consulta_inserciones_estaciones)
+                    addToSQLErrors(consulta_inserciones_usuarios)
                 End If
                 primer_intento = False
                 continuar_intentos = Not ex.ToString.Contains("Timeout")

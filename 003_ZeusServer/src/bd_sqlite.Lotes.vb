@@ -169,10 +169,9 @@ Partial Module bd_sqlite
 
 
     ''' <summary>
-    ''' Same flow as the station batch. Here the parameter consulta_inserciones_estaciones carries
-    ''' the user statements.
+    ''' Same flow as the station batch.
     ''' </summary>
-    Public Async Function add_batch_modificaciones_usuarios_bd_SQLite(base_datos As BaseDatos_SQLite, consulta_inserciones_estaciones As String) As Task(Of bd.valores_devueltos_funcion_bd)
+    Public Async Function add_batch_modificaciones_usuarios_bd_SQLite(base_datos As BaseDatos_SQLite, consulta_inserciones_usuarios As String) As Task(Of bd.valores_devueltos_funcion_bd)
         Dim hay_que_reintentar As Boolean = True
         Dim acceso_bd_correcto As Boolean = False
         Dim otro_error As Boolean = False
@@ -188,7 +187,7 @@ Partial Module bd_sqlite
                 transaccion_commandsql.CommandTimeout = 300
 
                 transaccion_commandsql.Transaction = base_datos.transaccion
-                transaccion_commandsql.CommandText = consulta_inserciones_estaciones
+                transaccion_commandsql.CommandText = consulta_inserciones_usuarios
 
                 Await transaccion_commandsql.ExecuteNonQueryAsync().ConfigureAwait(False)
 
@@ -219,7 +218,7 @@ Partial Module bd_sqlite
 
 
                 addtoErrorlog(excepcion.ToString)
-                If hay_que_reintentar = True Then addToSQLErrors(consulta_inserciones_estaciones)
+                If hay_que_reintentar = True Then addToSQLErrors(consulta_inserciones_usuarios)
                 hay_que_reintentar = False
 
 

@@ -203,7 +203,7 @@ Partial Module bd_sqlserver
     ''' <summary>
     ''' Same flow as the station batch, applied to the user-change batch text.
     ''' </summary>
-    Public Async Function add_batch_modificaciones_usuarios_bd_SQLServer(ByVal base_datos As BaseDatos_SQLServer, ByVal consulta_inserciones_estaciones As String) As Task(Of valores_devueltos_funcion_bd)
+    Public Async Function add_batch_modificaciones_usuarios_bd_SQLServer(ByVal base_datos As BaseDatos_SQLServer, ByVal consulta_inserciones_usuarios As String) As Task(Of valores_devueltos_funcion_bd)
         Dim hay_deadlock As Boolean = True
         Dim acceso_bd_correcto As Boolean = False
         Dim cadena_excepcion_guardar As Boolean = False
@@ -218,7 +218,7 @@ Partial Module bd_sqlserver
 
                 cmd3.Transaction = base_datos.transaccion
                 'añadir la consulta
-                cmd3.CommandText = consulta_inserciones_estaciones
+                cmd3.CommandText = consulta_inserciones_usuarios
 
                 Await cmd3.ExecuteNonQueryAsync.ConfigureAwait(False)
 
@@ -239,7 +239,7 @@ Partial Module bd_sqlserver
                 addtoErrorlog(ex.ToString & " primer intento = " & hay_deadlock)
 
 
-                If hay_deadlock Then addToSQLErrors(consulta_inserciones_estaciones)
+                If hay_deadlock Then addToSQLErrors(consulta_inserciones_usuarios)
 
 
                 hay_deadlock = False

@@ -239,7 +239,7 @@ Partial Module bd_sqlserver
                 fecha_minima = DateTime.ParseExact("01/01/2000 00:00:00", "dd\/MM\/yyyy HH\:mm\:ss", Nothing)
             End If
 
-            Dim zeus3 = (estacion = "__ZEUSTEST__$$" OrElse Globales.ModelIs2Generation(Nemos(estacion).Model))
+            Dim estacion_es_2g = (estacion = "__ZEUSTEST__$$" OrElse Globales.ModelIs2Generation(Nemos(estacion).Model))
 
             Dim canales_a_guardar As New List(Of String)
             If estacion <> "__ZEUSTEST__$$" AndAlso Globales.Nemos(estacion).Views.ContainsKey("ZEUSDEFVIEW") AndAlso Globales.Nemos(estacion).Views("ZEUSDEFVIEW").Count > 0 Then
@@ -248,7 +248,7 @@ Partial Module bd_sqlserver
 
             For i As Integer = 0 To bloque_historicos.Count - 1
 
-                If bloque_historicos(i).RegTime > fecha_minima AndAlso bloque_historicos(i).RegTime < fecha_maxima AndAlso Not Double.IsNaN(bloque_historicos(i).Data) AndAlso Not Double.IsInfinity(bloque_historicos(i).Data) AndAlso (zeus3 OrElse canales_a_guardar.Contains(bloque_historicos(i).Channel)) Then
+                If bloque_historicos(i).RegTime > fecha_minima AndAlso bloque_historicos(i).RegTime < fecha_maxima AndAlso Not Double.IsNaN(bloque_historicos(i).Data) AndAlso Not Double.IsInfinity(bloque_historicos(i).Data) AndAlso (estacion_es_2g OrElse canales_a_guardar.Contains(bloque_historicos(i).Channel)) Then
 
                     contador_historicos_nuevos += 1
 
