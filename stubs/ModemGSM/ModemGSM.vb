@@ -1,4 +1,4 @@
-' ModemGSM: stand-in for the GSM modem device that 003_ZeusServer drives through RaltefenGSMClass, for tries and tests.
+' ModemGSM: stand-in for the GSM modem device that ZeusServer drives through RaltefenGSMClass, for tries and tests.
 ' Sustituto del módem GSM (no es un módem): abre un extremo de un par de pseudo-terminales (socat) y contesta a los
 ' comandos AT que manda RaltefenGSMClass, con los SMS en modo PDU (GSM 03.40, alfabeto GSM 03.38 de 7 bits).
 ' Uso: ModemGSM.exe <puerto pty> [fichero de SMS enviados] [carpeta de SMS entrantes]
