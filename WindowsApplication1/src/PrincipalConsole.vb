@@ -204,10 +204,11 @@ Module PrincipalConsole
 
             Dim serviceController As New ServiceController("ZeusService")
 
-            ' If the service is stopped or stopping, it is just started. No stop or kill step is
-            ' attempted.
+            ' If the service is stopped or stopping, it is started once it has stopped. No stop or
+            ' kill step is attempted.
             If serviceController.Status.Equals(System.ServiceProcess.ServiceControllerStatus.Stopped) Or serviceController.Status.Equals(System.ServiceProcess.ServiceControllerStatus.StopPending) Then
                 'esta parado.
+                serviceController.WaitForStatus(ServiceControllerStatus.Stopped)
                 serviceController.Start()
                 serviceController.WaitForStatus(ServiceControllerStatus.Running)
             Else
