@@ -65,14 +65,21 @@ Partial Public Class InterfazUsuario
             .final = final
         }
 
+        ' A late reply to an earlier request that gave up must not pass for this one.
+        General.IsDataSetReceived = False
         If Not SendCommand("CMD_GET_DataSetEstadisticas", myObjeto, General.Host, General.PortWrite) Then
             Console.WriteLine("ERROR: No se pudo enviar el comando -> CMD_GET_DataSetEstadisticas")
+            Exit Sub
         End If
 
-        ' Returns only once another part of the program sets General.IsDataSetReceived, polling
-        ' every 300 ms on the UI thread. Clearing the flag right after makes the next request wait
-        ' again instead of passing straight through.
+        ' Waits until another part of the program sets General.IsDataSetReceived, polling every
+        ' 300 ms on the UI thread, and gives up after 200 polls (one minute) without a reply.
+        ' Clearing the flag right after makes the next request wait again instead of passing
+        ' straight through.
+        Dim esperas As Integer = 0
         While Not General.IsDataSetReceived
+            esperas += 1
+            If esperas > 200 Then Exit Sub
             Thread.Sleep(300)
         End While
 
