@@ -90,11 +90,12 @@ Partial Public Class InterfazUsuario
                             Case Is >= 110 : index = 11
                         End Select
                         ' Si el nuevo índice es distinto, cambiamos la imagen
-                        If index > -1 AndAlso DataGridProgresoClientes.Rows(DictionaryClientsInDataGrid(newClient.Key & "_hardware")).Cells(2).Value IsNot ImagenesProgresoClientes.Images(index) Then
+                        ' The image list returns a new bitmap on each read, so the cell's Tag keeps
+                        ' the index it shows; an unchanged bucket causes no cell write.
+                        If index > -1 AndAlso Not index.Equals(DataGridProgresoClientes.Rows(DictionaryClientsInDataGrid(newClient.Key & "_hardware")).Cells(2).Tag) Then
 
-                            ' Reached only when the bucket's image differs from the one shown, so
-                            ' an unchanged bucket causes no cell write.
                             DataGridProgresoClientes.Rows(DictionaryClientsInDataGrid(newClient.Key & "_hardware")).Cells(2).Value = ImagenesProgresoClientes.Images(index)
+                            DataGridProgresoClientes.Rows(DictionaryClientsInDataGrid(newClient.Key & "_hardware")).Cells(2).Tag = index
 
                         End If
 
