@@ -41,6 +41,14 @@ Public Class DraneVexTests
         Assert.Equal(5, interfaz.ImagenesCobertura.Images.Count)
         Assert.Equal(4, interfaz.ImagenesBateria.Images.Count)
         Assert.Equal(12, interfaz.ImagenesProgresoClientes.Images.Count)
+        ' Un equipo de conexión temporal cuyo progreso no cambia conserva la imagen de su celda
+        DraneVex.comunicaciones_con_server.ConnectedHardwareClients_UI("EQUIPO_TEMPORAL") = New DraneVex.Globales.datos_hebra_hardware With {.progreso_descarga_estacion_no_permanente = 47}
+        Dim refrescar = GetType(DraneVex.InterfazUsuario).GetMethod("RefrescarDataGridProgresoClientes", BindingFlags.Instance Or BindingFlags.NonPublic)
+        refrescar.Invoke(interfaz, Nothing) : refrescar.Invoke(interfaz, Nothing)
+        Dim imagen As Object = interfaz.DataGridProgresoClientes.Rows(0).Cells(2).Value
+        refrescar.Invoke(interfaz, Nothing)
+        Assert.Same(imagen, interfaz.DataGridProgresoClientes.Rows(0).Cells(2).Value)
+        DraneVex.comunicaciones_con_server.ConnectedHardwareClients_UI.Clear()
         Assert.NotNull(interfaz.AddStationBut.Image)
         Assert.NotNull(New DraneVex.General().IconoBandejaZeus.Icon)
         ' Sin su .resx, el diseñador de cada uno lanza MissingManifestResourceException al crearlo.
@@ -85,6 +93,16 @@ Public Class DraneVexTests
         Assert.Equal("linea de log", DraneVex.LogComunicacionesAmpliado.textDescargasEx.Text)
         ampliado.Close()
         Assert.False(DraneVex.InterfazUsuario.log_ampliado_visible)
+    End Sub
+
+    ' Sin servidor que responda, la carga de estadísticas termina y vuelve a habilitar el árbol
+    <Fact>
+    Public Sub EstadisticasSinRespuestaDelServidorDevuelvenElFormulario()
+        Dim interfaz As New DraneVex.InterfazUsuario
+        Dim carga As New Threading.Thread(Sub() GetType(DraneVex.InterfazUsuario).GetMethod("cargarEstadisticasEstacionSeleccionada", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(interfaz, {"EST1", Now.AddDays(-7), Now})) With {.IsBackground = True}
+        carga.Start()
+        Assert.True(carga.Join(90000))
+        Assert.True(interfaz.Tree.Enabled)
     End Sub
 
     <Fact>
