@@ -65,6 +65,8 @@ Public Class ZeusWebTests
             Assert.Contains("Deposito norte", panel.cuerpo)
             Assert.Contains("EST1", Pedir(web & "mapa.html", cookie).cuerpo)
             Assert.Contains("sinoptico.html?e=EST1", Pedir(web & "synoptics.html?estacion=EST1", cookie).cuerpo)
+            ' Una vista con comillas llega al sinóptico codificada, como los demás parámetros de su dirección
+            Assert.Contains("&view=2%22&", Pedir(web & "synoptics.html?estacion=EST1&view=2%22", cookie).cuerpo)
             Assert.Contains("Deposito norte", Pedir(web & "administracion-estaciones.html?estacion=EST1", cookie).cuerpo)
             Assert.Contains("EST1", Pedir(web & "datos_html_tree_estaciones.html", cookie).cuerpo)
             Assert.Equal(200, Pedir(web & "scripts/jquery.min.js").codigo)
