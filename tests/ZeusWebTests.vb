@@ -287,6 +287,28 @@ Public Class ZeusWebTests
                                Return encolados.Contains("EST2")
                            End Function)
             Assert.Equal("EST1 ana OUT1=1,EST2 ana OUT1=1", encolados)
+
+            ' Un botón con contraseña del sinóptico de EST1: la página no lleva su huella, y el comando sale con la contraseña que escribe el usuario, no con la huella
+            Dim syn As String = Path.Combine(CarpetaBin(), "sinoptics", "M100.syn")
+            Directory.CreateDirectory(Path.GetDirectoryName(syn))
+            Using zip As New Ionic.Zip.ZipFile
+                zip.Password = "myzeussynpass"
+                zip.AddEntry("synoptic.xml", "<synoptic version=""2.1"" width=""200"" height=""100"" backcolor=""#FFFFFF""><object type=""button"" x=""10"" y=""10"" width=""80"" height=""30"" backcolor=""#FFFFFF"" state_0_visible=""true""" &
+                             String.Concat({1, 2, 3}.Select(Function(e) " state_" & e & "_visible=""true"" state_" & e & "_blink=""false"" state_" & e & "_condition_type="""" state_" & e & "_condition_value=""0""")) & " text=""Bomba"" text-size=""10"" command=""OUT2=1"" pass=""1234""/></synoptic>")
+                zip.Save(syn)
+            End Using
+            Try
+                Dim marco As String = RegularExpressions.Regex.Match(Pedir(web & "synoptics.html?estacion=EST1", cookie).cuerpo, "src=""(sinoptico\.html\?[^""]+)""").Groups(1).Value
+                Dim huella As String = ZeusServer.ZeusWeb.Sha256OfString("1234")
+                Dim sinoptico As String = Pedir(web & marco).cuerpo
+                Assert.Contains("ejecutarBoton('objeto_1', 'OUT2=1'", sinoptico)
+                Assert.DoesNotContain(huella, sinoptico)
+                Dim boton As String = "comando_a_ejecutar=OUT2%3D1&estaciones%5B%5D=EST1&id_control_sinoptico=objeto_1&syn=M100&sk="
+                Assert.Equal(403, Pedir(web & "envio_comando_sinoptico.html", cookie, boton & huella).codigo)
+                Assert.Equal(200, Pedir(web & "envio_comando_sinoptico.html", cookie, boton & "1234").codigo)
+            Finally
+                File.Delete(syn)
+            End Try
         End Sub)
     End Sub
 

@@ -289,9 +289,11 @@ Partial Public Class CommsServerClass
         parametros_post.TryGetValue("sk", sk)
         If comando = "" OrElse estaciones.Length = 0 OrElse Not DatosUsuarios(usuario).SendCommandsEn OrElse estaciones.Any(Function(estacion) Not Nemos.ContainsKey(estacion) OrElse
            Not DatosUsuarios(usuario).estaciones_a_las_que_tiene_acceso.Contains(estacion, StringComparer.OrdinalIgnoreCase)) Then Return Texto("403", "Forbidden")
-        ' Un control con contraseña guarda su SHA256 en comandos_cifrados_sinopticos; el navegador manda la misma huella en sk
+        ' Un control con contraseña guarda su SHA256 en comandos_cifrados_sinopticos, por su comando y por "<sinóptico>:<control>"; el navegador manda
+        ' en sk la contraseña que escribe el usuario, y su SHA256 ha de ser la guardada
         Dim huella As String = ""
-        If ZeusWeb.comandos_cifrados_sinopticos.TryGetValue(sinoptico & "_" & comando, huella) AndAlso huella <> ZeusWeb.Sha256OfString("") AndAlso Not String.Equals(huella, sk, StringComparison.OrdinalIgnoreCase) Then
+        If (ZeusWeb.comandos_cifrados_sinopticos.TryGetValue(sinoptico & "_" & comando, huella) OrElse ZeusWeb.comandos_cifrados_sinopticos.TryGetValue(sinoptico & ":" & control, huella)) AndAlso
+           huella <> ZeusWeb.Sha256OfString("") AndAlso Not String.Equals(huella, ZeusWeb.Sha256OfString(If(sk, "")), StringComparison.OrdinalIgnoreCase) Then
             Return Texto("403", "Forbidden")
         End If
         ' El sinóptico marca como pendientes los controles "<sinóptico>:<control>"; la cola se guarda en la BD como la de la API

@@ -187,11 +187,15 @@ Partial Module ZeusWeb
 
                                         End Try
                                     End If
-                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Boton).pass <> "", Sha256OfString(CType(objeto_definitivo, Boton).pass), If(CType(objeto_definitivo, Boton).ask_confirmation = True, "true", "false")))
+                                    ' La página sólo marca el control con contraseña ("pass"); su SHA256 queda aquí, también por el control (botones y relés),
+                                    ' y el servidor compara con ella la que escribe el usuario
+                                    comandos_cifrados_sinopticos(sinoptico & ":" & objeto_definitivo.Name) = Sha256OfString(CType(objeto_definitivo, Boton).pass)
+                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Boton).pass <> "", "pass", If(CType(objeto_definitivo, Boton).ask_confirmation = True, "true", "false")))
                                 ElseIf (objeto_definitivo.GetType Is GetType(Rele_programable)) Then
                                     tipo_js = "program-relay"
                                     hay_que_refrescar_valores_reles_programables = True
-                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Rele_programable).pass <> "", Sha256OfString(CType(objeto_definitivo, Rele_programable).pass), "false"))
+                                    comandos_cifrados_sinopticos(sinoptico & ":" & objeto_definitivo.Name) = Sha256OfString(CType(objeto_definitivo, Rele_programable).pass)
+                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Rele_programable).pass <> "", "pass", "false"))
                                     dic_num_periodos.Add(objeto_definitivo.Name, CType(objeto_definitivo, Rele_programable).numero_periodos)
                                     dic_salidas.Add(objeto_definitivo.Name, CType(objeto_definitivo, Rele_programable).salida)
                                     If CType(objeto_definitivo, Rele_programable).m_tipo_periodos = Lang.Translate("salidas consecutivas", 2) Then
@@ -420,6 +424,7 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("var enviarComando = function(params) {")
                     sb_head.AppendLine("try{")
                     sb_head.AppendLine("    var xmlhttp=new XMLHttpRequest();")
+                    sb_head.AppendLine("    xmlhttp.onload = function(){ if (xmlhttp.status == 403 && params.indexOf('&sk=') >= 0) alert(traduccion_sk_erroneo); };")
                     sb_head.AppendLine("    xmlhttp.open('POST','envio_comando_sinoptico.html',true);")
                     sb_head.AppendLine("    xmlhttp.setRequestHeader('Content-type', 'application/x-www-form-urlencoded');")
                     sb_head.AppendLine("    xmlhttp.send(params);")
@@ -489,10 +494,6 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("		if (objetos_sk[id] != '' && objetos_sk[id] != 'true' && objetos_sk[id] != 'false'){")
                     sb_head.AppendLine("			var sk_aux = prompt(traduccion_peticion_sk,'');")
                     sb_head.AppendLine("		    if (sk_aux || sk_aux === """") {")
-                    sb_head.AppendLine("		        if (CryptoJS.SHA256(sk_aux) != objetos_sk[id]) {")
-                    sb_head.AppendLine("		            alert(traduccion_sk_erroneo);")
-                    sb_head.AppendLine("		            return;")
-                    sb_head.AppendLine("		        }")
                     sb_head.AppendLine("		    } else {")
                     sb_head.AppendLine("		        return;")
                     sb_head.AppendLine("		    }")
@@ -513,7 +514,7 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("			if (objetos_sk[id] == 'true'){")
                     sb_head.AppendLine("			    if (confirm(traduccion_confirmacion_boton + ' \'' + document.getElementById(id+'_label').innerHTML + '\'?') == true){ enviarComando('comando_a_ejecutar=' + encodeURIComponent(comando.replace('VALUE', value_escrito_por_usuario)) + '&estaciones[]=' + encodeURIComponent(id_estacion_sinoptico) + '&id_control_sinoptico=' + id + '&syn=" & System.Web.HttpUtility.UrlEncode(sinoptico, System.Text.Encoding.UTF8) & "'); document.getElementById(id+'_contenedor_imagen_espera').style.display = 'inline-block'; }")
                     sb_head.AppendLine("			} else {")
-                    sb_head.AppendLine("			    { enviarComando('comando_a_ejecutar=' + encodeURIComponent(comando.replace('VALUE', value_escrito_por_usuario)) + '&estaciones[]=' + encodeURIComponent(id_estacion_sinoptico) + ((objetos_sk[id] != 'false') ? '&sk=' + CryptoJS.SHA256(sk_aux) : '') + '&id_control_sinoptico=' + id + '&syn=" & System.Web.HttpUtility.UrlEncode(sinoptico, System.Text.Encoding.UTF8) & "'); document.getElementById(id+'_contenedor_imagen_espera').style.display = 'inline-block'; }")
+                    sb_head.AppendLine("			    { enviarComando('comando_a_ejecutar=' + encodeURIComponent(comando.replace('VALUE', value_escrito_por_usuario)) + '&estaciones[]=' + encodeURIComponent(id_estacion_sinoptico) + ((objetos_sk[id] != 'false') ? '&sk=' + encodeURIComponent(sk_aux) : '') + '&id_control_sinoptico=' + id + '&syn=" & System.Web.HttpUtility.UrlEncode(sinoptico, System.Text.Encoding.UTF8) & "'); document.getElementById(id+'_contenedor_imagen_espera').style.display = 'inline-block'; }")
                     sb_head.AppendLine("			}")
                     sb_head.AppendLine("		}")
                     sb_head.AppendLine("}")
@@ -554,10 +555,6 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("		if (objetos_sk[id] != '' && objetos_sk[id] != 'true' && objetos_sk[id] != 'false'){")
                     sb_head.AppendLine("			var sk_aux = prompt(traduccion_peticion_sk,'');")
                     sb_head.AppendLine("		    if (sk_aux || sk_aux === """") {")
-                    sb_head.AppendLine("		        if (CryptoJS.SHA256(sk_aux) != objetos_sk[id]) {")
-                    sb_head.AppendLine("		            alert(traduccion_sk_erroneo);")
-                    sb_head.AppendLine("		            return;")
-                    sb_head.AppendLine("		        }")
                     sb_head.AppendLine("		    } else {")
                     sb_head.AppendLine("		        return;")
                     sb_head.AppendLine("		    }")
@@ -619,7 +616,7 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("		     		comando = comando + ';PRDIS'+rele+'=1';")
                     sb_head.AppendLine("		     }")
                     sb_head.AppendLine("		}")
-                    sb_head.AppendLine("		enviarComando('comando_a_ejecutar=' + encodeURIComponent(comando) + '&estaciones[]=' + encodeURIComponent(id_estacion_sinoptico) + ((objetos_sk[id] != 'false') ? '&sk=' + CryptoJS.SHA256(sk_aux) : '') + '&id_control_sinoptico=' + id + '&syn=" & System.Web.HttpUtility.UrlEncode(sinoptico, System.Text.Encoding.UTF8) & "');")
+                    sb_head.AppendLine("		enviarComando('comando_a_ejecutar=' + encodeURIComponent(comando) + '&estaciones[]=' + encodeURIComponent(id_estacion_sinoptico) + ((objetos_sk[id] != 'false') ? '&sk=' + encodeURIComponent(sk_aux) : '') + '&id_control_sinoptico=' + id + '&syn=" & System.Web.HttpUtility.UrlEncode(sinoptico, System.Text.Encoding.UTF8) & "');")
                     sb_head.AppendLine("		document.getElementById(id+'_contenedor_imagen_espera').style.visibility = 'visible';")
                     sb_head.AppendLine("}")
                     sb_head.AppendLine("")
