@@ -409,6 +409,8 @@ Public Class ZeusWebTests
             Assert.Matches("21[.,]5", Pedir(web & UrlDeDatos(pagina.cuerpo, "csv_"), cookie).cuerpo)
             Assert.Contains("21.5", Pedir(web & UrlDeDatos(Pedir(web & "grafica.html?estacion=EST1", cookie).cuerpo) & "&draw=1&start=0&length=5", cookie).cuerpo)
             Assert.Equal(403, Pedir(web & "graph-fullscreen.html?estacion=EST9", cookie).codigo)
+            ' Los grupos de canales que se ofrecen para una estación de sumas: sólo su canal de sumas
+            Assert.Equal("<option value=""DEFAULT_VIEW"">Sumas</option>", CStr(GetType(ZeusServer.ZeusWeb).GetMethod("DevolverHTMLoptionsSelectCanalesModelo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {"Sumas", "", 0S})).Trim)
             ' Los datos de históricos y de estadísticas de una estación que no es de ana: JSON sin filas
             For Each datos In {UrlDeDatos(pagina.cuerpo), UrlDeDatos(pagina.cuerpo, "datos_json_e")}
                 Assert.Empty(New Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object()))(Pedir(web & datos.Replace("estacion=EST1", "estacion=EST9"), cookie).cuerpo)("data"))

@@ -41,8 +41,10 @@ Partial Module ZeusWeb
         ' TOTAL, MATH, MODBUS_EXPANSION, PROBE. Keep that order when adding a group, so the list
         ' looks the same across models.
         Select Case modelo
+            ' A sum station has only its sums channel (20), which the historical data reads whatever
+            ' group is chosen, so its one option is the default view, named like that channel.
             Case "Sumas"
-                string_resultado.AppendLine("                         break;")
+                string_resultado.AppendLine("						<option value=""DEFAULT_VIEW""" & If(canales_elegidos = "DEFAULT_VIEW", " selected=""selected""", "") & ">" & Lang.Translate("Sumas", idioma) & "</option>")
             ' This branch offers nine options: ANALOG, one digital block (0-7), both flag blocks,
             ' FLOW, TOTAL, math 0-15 in two blocks, and PROBE. It has no Modbus/expansion blocks.
             Case Globales.NEMOS_ALIAS
