@@ -294,7 +294,9 @@ Public Class ZeusWebTests
             Using zip As New Ionic.Zip.ZipFile
                 zip.Password = "myzeussynpass"
                 zip.AddEntry("synoptic.xml", "<synoptic version=""2.1"" width=""200"" height=""100"" backcolor=""#FFFFFF""><object type=""button"" x=""10"" y=""10"" width=""80"" height=""30"" backcolor=""#FFFFFF"" state_0_visible=""true""" &
-                             String.Concat({1, 2, 3}.Select(Function(e) " state_" & e & "_visible=""true"" state_" & e & "_blink=""false"" state_" & e & "_condition_type="""" state_" & e & "_condition_value=""0""")) & " text=""Bomba"" text-size=""10"" command=""OUT2=1"" pass=""1234""/></synoptic>")
+                             String.Concat({1, 2, 3}.Select(Function(e) " state_" & e & "_visible=""true"" state_" & e & "_blink=""false"" state_" & e & "_condition_type="""" state_" & e & "_condition_value=""0""")) & " text=""Bomba"" text-size=""10"" command=""OUT2=1"" pass=""1234""/>" &
+                             "<object type=""button"" x=""10"" y=""50"" width=""80"" height=""30"" backcolor=""#FFFFFF"" state_0_visible=""true""" &
+                             String.Concat({1, 2, 3}.Select(Function(e) " state_" & e & "_visible=""true"" state_" & e & "_blink=""false"" state_" & e & "_condition_type="""" state_" & e & "_condition_value=""0""")) & " text=""Vista"" text-size=""10"" command="""" pass=""99""/></synoptic>")
                 zip.Save(syn)
             End Using
             Try
@@ -303,6 +305,8 @@ Public Class ZeusWebTests
                 Dim sinoptico As String = Pedir(web & marco).cuerpo
                 Assert.Contains("ejecutarBoton('objeto_1', 'OUT2=1'", sinoptico)
                 Assert.DoesNotContain(huella, sinoptico)
+                ' Un botón sin comando no llega al servidor: su contraseña se comprueba en el navegador
+                Assert.Contains(ZeusServer.ZeusWeb.Sha256OfString("99"), sinoptico)
                 Dim boton As String = "comando_a_ejecutar=OUT2%3D1&estaciones%5B%5D=EST1&id_control_sinoptico=objeto_1&syn=M100&sk="
                 Assert.Equal(403, Pedir(web & "envio_comando_sinoptico.html", cookie, boton & huella).codigo)
                 Assert.Equal(200, Pedir(web & "envio_comando_sinoptico.html", cookie, boton & "1234").codigo)

@@ -187,10 +187,10 @@ Partial Module ZeusWeb
 
                                         End Try
                                     End If
-                                    ' La página sólo marca el control con contraseña ("pass"); su SHA256 queda aquí, también por el control (botones y relés),
-                                    ' y el servidor compara con ella la que escribe el usuario
+                                    ' Un control con comando sólo se marca con contraseña ("pass"); su SHA256 queda aquí, también por el control (botones y relés),
+                                    ' y el servidor compara con ella la que escribe el usuario. Un botón sin comando (vista, URL) no llega al servidor: lleva su SHA256
                                     comandos_cifrados_sinopticos(sinoptico & ":" & objeto_definitivo.Name) = Sha256OfString(CType(objeto_definitivo, Boton).pass)
-                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Boton).pass <> "", "pass", If(CType(objeto_definitivo, Boton).ask_confirmation = True, "true", "false")))
+                                    dic_sk.Add(objeto_definitivo.Name, If(CType(objeto_definitivo, Boton).pass <> "", If(CType(objeto_definitivo, Boton).comando <> "", "pass", Sha256OfString(CType(objeto_definitivo, Boton).pass)), If(CType(objeto_definitivo, Boton).ask_confirmation = True, "true", "false")))
                                 ElseIf (objeto_definitivo.GetType Is GetType(Rele_programable)) Then
                                     tipo_js = "program-relay"
                                     hay_que_refrescar_valores_reles_programables = True
@@ -494,6 +494,10 @@ Partial Module ZeusWeb
                     sb_head.AppendLine("		if (objetos_sk[id] != '' && objetos_sk[id] != 'true' && objetos_sk[id] != 'false'){")
                     sb_head.AppendLine("			var sk_aux = prompt(traduccion_peticion_sk,'');")
                     sb_head.AppendLine("		    if (sk_aux || sk_aux === """") {")
+                    sb_head.AppendLine("		        if (objetos_sk[id] != 'pass' && CryptoJS.SHA256(sk_aux) != objetos_sk[id]) {")
+                    sb_head.AppendLine("		            alert(traduccion_sk_erroneo);")
+                    sb_head.AppendLine("		            return;")
+                    sb_head.AppendLine("		        }")
                     sb_head.AppendLine("		    } else {")
                     sb_head.AppendLine("		        return;")
                     sb_head.AppendLine("		    }")
