@@ -94,7 +94,7 @@ Partial Module bd_sqlserver
         Dim fecha As Date
         Dim fecha_minima As New DateTime(1900, 1, 1, 0, 0, 0)
 
-        For i As Integer = 0 To 1000 - 1
+        For i As Integer = 0 To Channel_IDs.CHANNEL_LAST
 
             Dim valor_canal As Single = Nemos(estacion).Channels_last_known_values.Value(i)
             Dim valor_is_valid As Boolean = True
