@@ -18,11 +18,13 @@ Partial Module bd_mysql
     End Function
 
     Sub cerrar_base_datos_MySQL(ByRef base_datos As BaseDatos_MySQL)
+        Dim error_commit As Exception = Nothing
         If Not base_datos.transaccion Is Nothing Then
             Try
                 base_datos.transaccion.Commit()
             Catch ex As Exception
                 addtoErrorlog(ex.ToString)
+                error_commit = ex
             End Try
         End If
 
@@ -48,6 +50,8 @@ Partial Module bd_mysql
             End If
         Catch ex As Exception
         End Try
+        'un commit fallido no ha guardado nada: el llamador lo ve, con la conexión ya cerrada
+        If error_commit IsNot Nothing Then Throw error_commit
     End Sub
     Function obtener_dato_BD_MySQL(ByRef base_datos As BaseDatos_MySQL, ByRef campo As String) As Object
         obtener_dato_BD_MySQL = ""

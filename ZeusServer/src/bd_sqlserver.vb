@@ -20,11 +20,13 @@ Partial Module bd_sqlserver
 
     Public Sub cerrar_base_datos_SQLServer(ByRef base_datos As BaseDatos_SQLServer)
         'si existe la transaccion, será por que hay que hacer commit
+        Dim error_commit As Exception = Nothing
         If base_datos.transaccion IsNot Nothing Then
             Try
                 base_datos.transaccion.Commit()
             Catch ex As Exception
                 addtoErrorlog(ex.ToString)
+                error_commit = ex
             End Try
         End If
 
@@ -68,6 +70,8 @@ Partial Module bd_sqlserver
 
         End Try
 
+        'un commit fallido no ha guardado nada: el llamador lo ve, con la conexión ya cerrada
+        If error_commit IsNot Nothing Then Throw error_commit
 
     End Sub
 
