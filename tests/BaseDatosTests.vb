@@ -78,6 +78,14 @@ Public Class BaseDatosTests
             Assert.Equal(New Date(2026, 1, 2, 3, 5, 5), CDate(bd.obtener_dato_BD(recientes.base_datos, "Fecha")))
             bd.cerrar_base_datos_historicos(recientes.base_datos)
             Assert.Equal("MySQL", GetSetting(Globales.MANUFACTURER, Globales.PNAME, "DBMS", ""))
+            ' Una lectura NaN da un SQL que MySQL rechaza siempre: el guardado acaba como fallido, sin reintentar sin fin
+            Dim guardado_nan = Task.Run(Async Function()
+                                            Dim resultado = Await bd.add_historico_bd((Await bd.abrir_historicos(bd.nueva_variable_bd(), bd.LecturaEscritura.Escritura)).base_datos, estacion, New Date(2026, 1, 2, 3, 6, 5), 0, 3, Double.NaN)
+                                            bd.cerrar_base_datos_historicos(resultado.base_datos)
+                                            Return resultado.acceso_bd_correcto
+                                        End Function)
+            Assert.True(guardado_nan.Wait(20000))
+            Assert.False(guardado_nan.Result)
             Assert.Equal("general.html", Entrar("ana" & estacion, "clave1"))
             comunicaciones_con_ui.guardar_nuevo_usuario_proveniente_de_UI_o_zeusweb("luis" & estacion, "Luis", "", "", "clave2")
             ' Un usuario de dominio se guarda con su barra invertida

@@ -13,8 +13,9 @@ Partial Module bd_mysql
 #Region "Tablas Historicos"
 
 ''' <summary>
-''' Inserts one reading. With hacer_reintentos True it retries every 30 s until success, a duplicate
-''' or a timeout. With False it makes one attempt and reports failure in acceso_bd_correcto.
+''' Inserts one reading. With hacer_reintentos True it retries every 30 s until success, a duplicate,
+''' a timeout or a permanent error. With False it makes one attempt and reports failure in
+''' acceso_bd_correcto.
 ''' </summary>
 Public Async Function add_historico_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVal Estacion As String, ByVal fecha As Date, ByVal Motivo As Int16, ByVal Canal As Int16, ByVal Dato As Double, Optional hacer_reintentos As Boolean = True) As Task(Of valores_devueltos_funcion_bd)
 
@@ -76,6 +77,11 @@ Public Async Function add_historico_bd_MySQL(ByVal base_datos As BaseDatos_MySQL
 
             If ex.ToString.Contains("Duplicate") Then
                 fin = True
+            ElseIf TypeOf ex Is MySqlException AndAlso DirectCast(ex, MySqlException).IsTransient = False Then
+                ' A permanent error, such as invalid SQL or a value too long for its column, fails the
+                ' same way on every attempt, so it ends the loop as a failed insert.
+                fin = True
+                acceso_bd_correcto = False
             End If
 
             If fin = False Then
@@ -91,8 +97,8 @@ Public Async Function add_historico_bd_MySQL(ByVal base_datos As BaseDatos_MySQL
 
     resultad_obj.base_datos = base_datos
     resultad_obj.hay_resultados = True
-    ' This stays True after a timeout or duplicate when retries are enabled. It is False only
-    ' after a failed attempt with hacer_reintentos False.
+    ' This stays True after a timeout or duplicate when retries are enabled. It is False after a
+    ' permanent error, or after a failed attempt with hacer_reintentos False.
     resultad_obj.acceso_bd_correcto = acceso_bd_correcto
 
     Return resultad_obj
@@ -236,6 +242,10 @@ Public Async Function add_sms_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVa
             End If
             If ex.ToString.Contains("Duplicate") Then
                 fin = True
+            ElseIf TypeOf ex Is MySqlException AndAlso DirectCast(ex, MySqlException).IsTransient = False Then
+                ' A permanent error fails the same way on every attempt.
+                fin = True
+                acceso_bd_correcto = False
             End If
 
             If fin = False Then
@@ -250,7 +260,8 @@ Public Async Function add_sms_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVa
 
     resultad_obj.base_datos = base_datos
     resultad_obj.hay_resultados = True
-    ' False when the insert ended on a timeout; True after success or a duplicate.
+    ' False when the insert ended on a timeout or a permanent error; True after success or a
+    ' duplicate.
     resultad_obj.acceso_bd_correcto = acceso_bd_correcto
 
     Return resultad_obj
@@ -258,7 +269,8 @@ Public Async Function add_sms_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVa
 End Function
 
 ''' <summary>
-''' Inserts one connection-statistics row. It retries every 5 s except on timeout or duplicate.
+''' Inserts one connection-statistics row. It retries every 5 s except on timeout, duplicate or a
+''' permanent error, which alone comes back with acceso_bd_correcto False.
 ''' </summary>
 Public Async Function add_estadistica_bd_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVal Estacion As String, ByVal fecha As Date, ByVal num_historicos As Integer, ByVal num_alarmas As Integer _
                                                , ByVal num_bytes_enviados As Integer, ByVal num_bytes_recibidos As Integer, ByVal nueva_conexion As Boolean, ByVal comentarios As String) As Task(Of valores_devueltos_funcion_bd)
@@ -266,6 +278,7 @@ Public Async Function add_estadistica_bd_MySQL(ByVal base_datos As BaseDatos_MyS
     Dim consulta As String = ""
     Dim puedo_cerrar_base_datos As Boolean = True
     Dim fin As Boolean = False
+    Dim acceso_bd_correcto As Boolean = True
     Dim Fecha_txt As String = fecha.ToString("yyyy-MM-dd HH\:mm\:ss")
 
     Do Until fin
@@ -302,6 +315,10 @@ Public Async Function add_estadistica_bd_MySQL(ByVal base_datos As BaseDatos_MyS
 
             If ex.ToString.Contains("Duplicate") Then
                 fin = True
+            ElseIf TypeOf ex Is MySqlException AndAlso DirectCast(ex, MySqlException).IsTransient = False Then
+                ' A permanent error fails the same way on every attempt.
+                fin = True
+                acceso_bd_correcto = False
             End If
 
             If fin = False Then
@@ -316,7 +333,7 @@ Public Async Function add_estadistica_bd_MySQL(ByVal base_datos As BaseDatos_MyS
 
     resultad_obj.base_datos = base_datos
     resultad_obj.hay_resultados = True
-    resultad_obj.acceso_bd_correcto = True
+    resultad_obj.acceso_bd_correcto = acceso_bd_correcto
 
     Return resultad_obj
 
