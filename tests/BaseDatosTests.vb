@@ -136,6 +136,8 @@ Public Class BaseDatosTests
             Await Escribir("VIEJA", Now.AddMonths(-3), Now.AddMinutes(-5))
             Await Task.Run(Sub() Globales.mantenimiento_registros_caducados_BBDD())
             Assert.Single(Await Leer("VIEJA"))
+            ' Las tablas de estaciones.db3 ya existen: el CREATE falla y la creación no se da por buena
+            Assert.False(Await bd_sqlite.crear_bd_estaciones_SQLite())
 
             comunicaciones_con_ui.logMantenimiento = New Concurrent.ConcurrentQueue(Of String)
             comunicaciones_con_ui.OptimizarBDManual_desde_UI()

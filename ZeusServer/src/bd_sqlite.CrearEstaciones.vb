@@ -5,8 +5,8 @@ Partial Module bd_sqlite
 
     ''' <summary>
     ''' Creates every table and index of estaciones.db3, in a fixed order. Each statement commits on
-    ''' its own, so a failure partway leaves the earlier tables in place and skips all the later
-    ''' ones.
+    ''' its own, so a failure partway leaves the earlier tables in place, skips all the later ones
+    ''' and returns False.
     ''' </summary>
     Public Async Function crear_bd_estaciones_SQLite() As Task(Of Boolean)
 
@@ -240,13 +240,11 @@ Partial Module bd_sqlite
             miConexion7.Close()
 
         Catch ex As Exception
-            ' The exception is only logged and not rethrown; execution falls through to the Return
-            ' below.
+            ' The exception is logged and not rethrown; the result tells the caller.
             addtoErrorlog(ex.ToString)
+            Return False
         End Try
 
-        ' Always returns True, whether every table was created or an exception was caught, so a
-        ' caller cannot tell the two apart from the result.
         Return True
 
     End Function

@@ -36,8 +36,8 @@ Partial Module bd_sqlite
 
         Catch ex As Exception
             addtoErrorlog(ex.ToString)
+            Return False
         End Try
-        ' Returns True even when a step failed; failures only reach the error log.
         Return True
     End Function
 

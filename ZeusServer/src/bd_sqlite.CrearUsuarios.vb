@@ -4,8 +4,8 @@ Imports System.Globalization
 Partial Module bd_sqlite
     ''' <summary>
     ''' Creates the tables of usuarios.db3, each on its own connection. There is no IF NOT EXISTS,
-    ''' so on an existing database the first CREATE throws, the rest are skipped, and the error only
-    ''' goes to the error log. The result is True either way.
+    ''' so on an existing database the first CREATE throws, the rest are skipped, the error goes to
+    ''' the error log and the result is False.
     ''' </summary>
     Public Async Function crear_bd_usuarios_SQLite() As Task(Of Boolean)
         Try
@@ -119,6 +119,7 @@ Partial Module bd_sqlite
 
         Catch ex As Exception
             Globales.addtoErrorlog(ex.ToString)
+            Return False
         End Try
 
         Return True

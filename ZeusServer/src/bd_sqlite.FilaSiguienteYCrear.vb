@@ -108,6 +108,7 @@ Partial Module bd_sqlite
         Catch ex As Exception
 
             Globales.addtoErrorlog(ex.ToString())
+            Return False
 
         Finally
 
@@ -115,8 +116,6 @@ Partial Module bd_sqlite
 
         End Try
 
-        ' Returns True even when creation failed, so callers cannot tell the outcome from this
-        ' value.
         Return True
 
     End Function
@@ -155,6 +154,7 @@ Partial Module bd_sqlite
         Catch ex As Exception
 
             Globales.addtoErrorlog(ex.ToString())
+            Return False
 
         Finally
 
