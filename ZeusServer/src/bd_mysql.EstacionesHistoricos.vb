@@ -8,8 +8,9 @@ Partial Module bd_mysql
     ''' <summary>
     ''' Opens a new connection and, for reads, runs SELECT * on tabla and advances to the first row;
     ''' for writes, begins a transaction. Connection, reader and transaction stay open in base_datos
-    ''' for the caller. The call loops until it succeeds or fails with something other than a
-    ''' timeout.
+    ''' for the caller. A failed read or transaction start ends the call unless it timed out; a
+    ''' connection that cannot be opened is retried every 30 seconds until it opens, as in the other
+    ''' engines, so the station load at start and the write thread wait for the server.
     ''' </summary>
     Public Async Function abrir_estaciones_MySQL(ByVal base_datos As BaseDatos_MySQL, ByVal escritura As bd.LecturaEscritura, ByVal tabla As String) As Task(Of bd.valores_devueltos_funcion_bd)
 
