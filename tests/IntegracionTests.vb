@@ -222,6 +222,7 @@ Public Class IntegracionTests
             deposito.Channels_configuration(0).unit = "m"
             deposito.Sinoptic_configuration.TagsSinoptic("T1") = "0"
             deposito.Sinoptic_configuration.TipoTagsSinoptic("T1") = "A"
+            deposito.Sumas(0) = "DEP1:0:+"
             ' Una estación sin ZeusID no la da de alta el servidor
             Assert.True(enlace.Mandar(CMD_SEND_estaciones_nuevas, New List(Of Cliente.TPNemos) From {deposito, Estacion("POZO2", "Pozo"), Estacion("", "")}))
             Assert.True(enlace.Pedir(CMD_GET_Nemos_Reduced_At_Start, Nothing, Function() Cliente.Nemos.ContainsKey("POZO2")))
@@ -240,6 +241,9 @@ Public Class IntegracionTests
             Assert.True(enlace.Pedir(CMD_GET_Nemos_Reduced_At_Start, Nothing, Function() Cliente.Nemos.ContainsKey("DEP1")))
             Assert.Equal({"DEP1"}, Cliente.Nemos.Keys.ToArray)
             Assert.Equal("Aguas", Cliente.Nemos("DEP1").Group)
+            ' Las sumas solas, antes que la estación entera: las que no se guardaron vuelven sin valor
+            Assert.True(enlace.Pedir(CMD_GET_SingleNemosSumas, "DEP1", Function() Cliente.Nemos("DEP1").Data IsNot Nothing AndAlso Cliente.Nemos("DEP1").Data.Sumas(0) = "DEP1:0:+"))
+            Cliente.Nemos("DEP1").Data = Nothing
             Assert.True(enlace.Pedir(CMD_GET_SingleNemos, "DEP1", Function() Cliente.Nemos("DEP1").Data IsNot Nothing))
             Assert.Equal("editada", Cliente.Nemos("DEP1").Data.Remarks)
             Assert.Equal("Nivel", Cliente.Nemos("DEP1").Data.Channels_configuration(0).name_aux)

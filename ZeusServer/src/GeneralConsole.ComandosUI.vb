@@ -84,7 +84,7 @@ Partial Public Module GeneralConsole
                 'si no recibo nada o el dicc es nulo me piro
                 If (reader.data IsNot Nothing AndAlso reader.data <> "" AndAlso Nemos.ContainsKey(reader.data)) Then
                     'envio a la UI
-                    SendCommand("CMD_SET_SingleNemosSumas", New KeyValuePair(Of String, List(Of String))(reader.data, Nemos(reader.data).Sumas.ToList), Host, PortWrite)
+                    SendCommand("CMD_SET_SingleNemosSumas", New KeyValuePair(Of String, List(Of String))(reader.data, Nemos(reader.data).Sumas.Select(Function(suma) If(suma, "")).ToList), Host, PortWrite)
                 End If
             Case "CMD_GET_SingleUser"
                 'recibo el comando con el usuario
