@@ -170,6 +170,9 @@ Public Class AlarmasSMSTests
             web.Headers("Authorization") = "Bearer " & token.Split(""""c)(7)
             Assert.Equal("{""code"":""200"",""message"":""""}", web.UploadString("http://127.0.0.1:" & puerto_web & "/api/v1/SendMsg", "destination=%2B34600333444&messageText=PRUEBA&sendBySMS=true"))
             Assert.EndsWith(vbTab & "+34600333444" & vbTab & "PRUEBA" & vbLf, File.ReadAllText(carpeta & "/enviados.txt"))
+            ' Ocho caracteres caben en siete octetos: la PDU acaba en la longitud (08) y esos siete octetos
+            Assert.Equal("{""code"":""200"",""message"":""""}", web.UploadString("http://127.0.0.1:" & puerto_web & "/api/v1/SendMsg", "destination=%2B34600333444&messageText=PRUEBA08&sendBySMS=true"))
+            Assert.True(Esperar(Function() recibidos.OfType(Of DraneVex.comunicaciones_con_server.CommandPackageListString).Where(Function(p) p.cmd = "CMD_SET_logDebugGSM").SelectMany(Function(p) p.data).Any(Function(l) l.StartsWith("TxGsm: 0011") AndAlso l.EndsWith("AA085069B5280CC270" & ChrW(26))), 10))
 
             ' El correo de prueba de DraneVex con el servidor SMTP apuntando a un puerto sin nadie
             Assert.True(DraneVex.comunicaciones_con_server.SendCommand("CMD_SET_envio_email_test", "admin@example.com", GeneralConsole.Host, GeneralConsole.PortRead))

@@ -708,15 +708,16 @@ bad:
         Next
 
         ' For text of one or more characters Desplazamiento now equals Len(Cadena), so the
-        ' remaining bits of the last character fill the final octet. An empty string still yields
-        ' one octet, "00".
+        ' remaining bits of the last character fill the final octet. When the length is a
+        ' multiple of 8 the last character already went fully into the previous octet, and no
+        ' octet is added.
         Try
             CCadena = Tabla(AscW(Mid(Cadena, Desplazamiento, 1)))
         Catch ex As Exception
             CCadena = Tabla(0)
         End Try
 
-        BCadena &= bintohex(Left(CCadena, Math.Abs(Len(Cadena) Mod TxAdd - TxAdd)))
+        If Len(Cadena) Mod TxAdd <> 0 Then BCadena &= bintohex(Left(CCadena, Math.Abs(Len(Cadena) Mod TxAdd - TxAdd)))
         StringToPdu = BCadena
     End Function
     '----------------------------------------------------------------------
