@@ -94,6 +94,17 @@ Public Class AlarmasSMSTests
             Assert.Contains("To: admin@example.com", mensaje)
             Assert.Contains("TEST email ZeusServer", mensaje)
 
+            ' Sin la hebra de volcado de alarmas la BD de alarmas no se prueba: ni aviso crítico ni correo de incidencia
+            SaveSetting(Globales.MANUFACTURER, Globales.PNAME, "email_incidence", "admin@example.com")
+            Globales.InstanciaCommsServer = New CommsServerClass
+            bd.MyDBMS = bd.tipo_DBMS.MySQL
+            Try
+                CType(GetType(GeneralConsole).GetMethod("ComprobarAccesoBD", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing), Task).Wait()
+            Finally
+                bd.MyDBMS = bd.tipo_DBMS.SQLite
+            End Try
+            Assert.Single(Correos(Path.Combine(carpeta, "correo")))
+
             Parar(correo)
             correo.WaitForExit()
             Assert.False(Globales.InstanciaCommsServer.EnviarEmailsAlarma(New List(Of String) From {"admin@example.com"}, "texto", "asunto", ""))

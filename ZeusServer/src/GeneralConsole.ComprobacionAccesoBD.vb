@@ -232,15 +232,14 @@ Partial Public Module GeneralConsole
 
             End If
 
-            If (InstanciaCommsServer.VolcadoBDAlarmasThread IsNot Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-20)) OrElse (InstanciaCommsServer.VolcadoBDAlarmasThread Is Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-180)) Then
+            If InstanciaCommsServer.VolcadoBDAlarmasThread IsNot Nothing AndAlso ((InstanciaCommsServer.VolcadoBDAlarmasThread IsNot Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-20)) OrElse (InstanciaCommsServer.VolcadoBDAlarmasThread Is Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-180))) Then
 
                 'Puede darse el caso de que Zeus tenga el volcado a la BD de Alarmas desactivado, en cuyo caso no se puede comprobar este tipo de acceso
 
                 Try
 
                     ' Setting the date to Now before alerting limits repeats. If later reads find
-                    ' no row, the next alarm comes only after another 20 or 180 minutes, not on
-                    ' every run.
+                    ' no row, the next alarm comes only after another 20 minutes, not on every run.
                     fecha_test_recuperada_BD_SMS = Now
 
                     Globales.addtoErrorlog("******************************************************************************************************************************************************" & vbCrLf &
