@@ -24,9 +24,10 @@ Public Class PropiedadRSSI
 
     ''' <summary>
     ''' Disposes every cached image and then clears the references, so a second call finds nothing
-    ''' left to release. The disposed flag is set only on the disposing path.
+    ''' left to release. The disposed flag is set only on the disposing path. The base cleanup
+    ''' runs after it.
     ''' </summary>
-    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
 
         If Not Me.disposed Then
             If disposing Then
@@ -79,6 +80,7 @@ Public Class PropiedadRSSI
                 Me.disposed = True
             End If
         End If
+        MyBase.Dispose(disposing)
 
     End Sub
 

@@ -7,7 +7,7 @@ Partial Class TransPicBox
         GC.SuppressFinalize(Me)
     End Sub
 
-    Protected Overridable Overloads Sub Dispose(disposing As Boolean)
+    Protected Overrides Sub Dispose(disposing As Boolean)
         If Not Me.disposed Then
             If disposing Then
                 'Una vez que hemos iniciado la animación, debemos 
@@ -47,6 +47,7 @@ Partial Class TransPicBox
                 disposed = True
             End If
         End If
+        MyBase.Dispose(disposing)
     End Sub
 
 #End Region
