@@ -310,6 +310,11 @@ Public Class ZeusWebTests
                 Dim boton As String = "comando_a_ejecutar=OUT2%3D1&estaciones%5B%5D=EST1&id_control_sinoptico=objeto_1&syn=M100&sk="
                 Assert.Equal(403, Pedir(web & "envio_comando_sinoptico.html", cookie, boton & huella).codigo)
                 Assert.Equal(200, Pedir(web & "envio_comando_sinoptico.html", cookie, boton & "1234").codigo)
+                ' Un control de cobertura del sinóptico que se libera como cualquier control libera sus iconos
+                Dim rssi As New ZeusServer.PropiedadRSSI With {.imagen_cobertura_1 = New Drawing.Bitmap(1, 1)}
+                Dim icono As Drawing.Image = rssi.imagen_cobertura_1
+                rssi.Dispose()
+                Assert.Throws(Of ArgumentException)(Function() icono.Width)
             Finally
                 File.Delete(syn)
             End Try
