@@ -232,7 +232,7 @@ Partial Public Module GeneralConsole
 
             End If
 
-            If InstanciaCommsServer.VolcadoBDAlarmasThread IsNot Nothing AndAlso ((InstanciaCommsServer.VolcadoBDAlarmasThread IsNot Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-20)) OrElse (InstanciaCommsServer.VolcadoBDAlarmasThread Is Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-180))) Then
+            If InstanciaCommsServer.VolcadoBDAlarmasThread IsNot Nothing AndAlso fecha_test_recuperada_BD_SMS < Now.AddMinutes(-20) Then
 
                 'Puede darse el caso de que Zeus tenga el volcado a la BD de Alarmas desactivado, en cuyo caso no se puede comprobar este tipo de acceso
 
